@@ -1,0 +1,24 @@
+#Region " TransferList "
+
+
+#End Region
+
+#Region " Portal "
+
+
+#End Region
+
+#Region " Rail "
+
+
+#End Region
+
+#Region " RailSleeve "
+
+
+#End Region
+
+#Region " Restraint "
+
+
+#End Region

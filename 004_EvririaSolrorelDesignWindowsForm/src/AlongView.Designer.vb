@@ -1,0 +1,32 @@
+Partial Class AlongView
+    Inherits ViewFormBase
+
+	'Form overrides dispose to clean up the component list.
+	Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+		If disposing Then
+			If Not (components Is Nothing) Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(disposing)
+	End Sub
+
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.  
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		'
+		'AlongView
+		'
+		Me.SuspendLayout()
+		Me.dsu.BackColor = System.Drawing.Color.FromArgb(CType(216, Byte), CType(228, Byte), CType(248, Byte))
+		Me.ClientSize = New System.Drawing.Size(292, 266)
+		Me.Name = "AlongView"
+		Me.ResumeLayout(False)
+
+	End Sub
+
+End Class

@@ -1,0 +1,36 @@
+Partial Class BuildingAcrossView
+    Inherits Evriria.Solrorel.Design.Windows.Forms.ViewFormBase
+
+#Region "Dispose"
+
+    'Overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+#End Region
+
+#Region "Windows Form Designer generated code"
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        '
+        'BuildingAcrossView
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(292, 266)
+        Me.Name = "BuildingAcrossView"
+        Me.Text = "BuildingAcrossView"
+    End Sub
+#End Region
+
+End Class
