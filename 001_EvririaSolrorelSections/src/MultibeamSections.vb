@@ -36,7 +36,7 @@ Public Class MultibeamSections
         _parent = parent
     End Sub
 
-    Public ReadOnly Property Item(ByVal index As Integer) As MultibeamSection
+    Default Public ReadOnly Property Item(ByVal index As Integer) As MultibeamSection
         Get
             Return Me.List.Item(index)
         End Get
@@ -46,7 +46,7 @@ Public Class MultibeamSections
     ''' argument, or Nothing when none matches. When references are duplicated, only the first of
     ''' them can be reached through this property.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal sectionReference As String) As MultibeamSection
+    Default Public ReadOnly Property Item(ByVal sectionReference As String) As MultibeamSection
         Get
             Dim result As MultibeamSection = Nothing
             For Each aMultibeamSection As MultibeamSection In Me

@@ -30,7 +30,7 @@ Public NotInheritable Class Sections
 	''' This is a weight-ordered view over the multibeam catalogue. It is rebuilt whenever that
 	''' catalogue is assigned or imported, so it follows the current collection.
 	''' </summary>
-	Private _multibeamSectionsSortedByWeight As Collections.SortedCollectionBase
+	Private _multibeamSectionsSortedByWeight As SortedCollectionBase
 	Private _eavesBeamSections As EavesBeamSections
 	Private _multichannelSections As MultichannelSections
 	Private _windUpliftModificationFactors As WindUpliftModificationFactors
@@ -68,15 +68,15 @@ Public NotInheritable Class Sections
 			_multibeamSections = value
 			' Assigning a new multibeam collection also rebuilds the sorted view, so the view
 			' never keeps wrapping a collection that has been replaced.
-			MultibeamSectionsSortedByWeight = New Collections.SortedCollectionBase(_multibeamSections)
+			MultibeamSectionsSortedByWeight = New SortedCollectionBase(_multibeamSections)
 		End Set
 	End Property
 
-	Public Property MultibeamSectionsSortedByWeight() As Collections.SortedCollectionBase
+	Public Property MultibeamSectionsSortedByWeight() As SortedCollectionBase
 		Get
 			Return _multibeamSectionsSortedByWeight
 		End Get
-		Set(ByVal value As Collections.SortedCollectionBase)
+		Set(ByVal value As SortedCollectionBase)
 			_multibeamSectionsSortedByWeight = value
 			' Every view assigned here is sorted ascending on SelfWeight_W_kgm at the moment
 			' of assignment. For example, multibeams of 30, 12 and 21 kg/m come out in the
@@ -126,7 +126,7 @@ Public NotInheritable Class Sections
 		Me.UniversalBeamSections = New UniversalBeamSections
 		Me.UniversalColumnSections = New UniversalColumnSections
 		Me.MultibeamSections = New MultibeamSections()
-		MultibeamSectionsSortedByWeight = New Collections.SortedCollectionBase(_multibeamSections)
+		MultibeamSectionsSortedByWeight = New SortedCollectionBase(_multibeamSections)
 		Me.EavesBeamSections = New EavesBeamSections
 		Me.MultichannelSections = New MultichannelSections
 		' The factors are stored straight into the field, since their setter would add
@@ -184,7 +184,7 @@ Public NotInheritable Class Sections
 										' The multibeam import appends to the same collection,
 										' so the view is rebuilt through the setter to re-sort
 										' it by weight.
-										MultibeamSectionsSortedByWeight = New Collections.SortedCollectionBase(_multibeamSections)
+										MultibeamSectionsSortedByWeight = New SortedCollectionBase(_multibeamSections)
 									Case "EavesBeamSections"
 										_eavesBeamSections.Import(.ChildNodes)
 									Case "MultichannelSections"
