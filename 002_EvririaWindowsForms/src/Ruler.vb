@@ -1635,7 +1635,7 @@ Public Class Ruler
          AndAlso (mousePosOnClient.X >= 0) AndAlso (mousePosOnClient.Y >= 0) AndAlso (mousePosOnClient.X < Me.Width) AndAlso _
          (mousePosOnClient.Y < Me.Height) Then
 
-            OnTrackerMove(New TrackerEventArgs)
+            OnTrackerMove(New TrackerEventArgs(If(_rulerOrientation = RulerOrientation.RulerOrientationHorizontal, mousePosOnClient.X, mousePosOnClient.Y)))
         End If
     End Function
 #End Region

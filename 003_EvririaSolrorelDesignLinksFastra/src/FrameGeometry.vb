@@ -139,7 +139,7 @@ Public Class FrameGeometry
     Public ReadOnly Property MinimumXCoordinate_mm() As Double
         Get
 
-            Dim minimumXCoordinate_mm As Double = Double.MaxValue
+            minimumXCoordinate_mm = Double.MaxValue
 
             ' Grid lines add only to the X extent, through their distance along the building. For
             ' example, grid lines starting at 0 and columns whose lowest x is -150 give a minimum
@@ -166,7 +166,7 @@ Public Class FrameGeometry
     Public ReadOnly Property MinimumYCoordinate_mm() As Double
         Get
 
-            Dim minimumYCoordinate_mm As Double = Double.MaxValue
+            minimumYCoordinate_mm = Double.MaxValue
 
             minimumYCoordinate_mm = Math.Min(minimumYCoordinate_mm, _columnList.MinimumYCoordinate_mm)
             minimumYCoordinate_mm = Math.Min(minimumYCoordinate_mm, _rafterList.MinimumYCoordinate_mm)
@@ -188,7 +188,7 @@ Public Class FrameGeometry
     Public ReadOnly Property MinimumZCoordinate_mm() As Double
         Get
 
-            Dim minimumZCoordinate_mm As Double = Double.MaxValue
+            minimumZCoordinate_mm = Double.MaxValue
 
             minimumZCoordinate_mm = Math.Min(minimumZCoordinate_mm, _columnList.MinimumZCoordinate_mm)
             minimumZCoordinate_mm = Math.Min(minimumZCoordinate_mm, _rafterList.MinimumZCoordinate_mm)
@@ -212,7 +212,7 @@ Public Class FrameGeometry
     Public ReadOnly Property MaximumXCoordinate_mm() As Double
         Get
 
-            Dim maximumXCoordinate_mm As Double = Double.MinValue
+            maximumXCoordinate_mm = Double.MinValue
 
             ' For example, grid lines ending at 30000 and a column reaching x 30150 give a maximum
             ' X of 30150.
@@ -237,7 +237,7 @@ Public Class FrameGeometry
     Public ReadOnly Property MaximumYCoordinate_mm() As Double
         Get
 
-            Dim maximumYCoordinate_mm As Double = Double.MinValue
+            maximumYCoordinate_mm = Double.MinValue
 
             maximumYCoordinate_mm = Math.Max(maximumYCoordinate_mm, _columnList.MaximumYCoordinate_mm)
             maximumYCoordinate_mm = Math.Max(maximumYCoordinate_mm, _rafterList.MaximumYCoordinate_mm)
@@ -259,7 +259,7 @@ Public Class FrameGeometry
     Public ReadOnly Property MaximumZCoordinate_mm() As Double
         Get
 
-            Dim maximumZCoordinate_mm As Double = Double.MinValue
+            maximumZCoordinate_mm = Double.MinValue
 
             maximumZCoordinate_mm = Math.Max(maximumZCoordinate_mm, _columnList.MaximumZCoordinate_mm)
             maximumZCoordinate_mm = Math.Max(maximumZCoordinate_mm, _rafterList.MaximumZCoordinate_mm)

@@ -71,9 +71,9 @@ Public Class HipRaker
             ' end y 6000 gives Back; start y 6000 to end y 0 gives Front; equal y values also give
             ' Front.
             If _startCoordinates_mm.y < _endCoordinates_mm.y Then
-                Return Projects.BayPurlin.BayPositions.Back
+                Return Projects.BayPurlin.BayPositions.LeftHand
             Else
-                Return Projects.BayPurlin.BayPositions.Front
+                Return Projects.BayPurlin.BayPositions.RightHand
             End If
         End Get
     End Property
@@ -83,9 +83,9 @@ Public Class HipRaker
             ' The same test on x decides the position across the building, again with equal values
             ' falling to Front.
             If _startCoordinates_mm.x < _endCoordinates_mm.x Then
-                Return Projects.BayPurlin.BayPositions.Back
+                Return Projects.BayPurlin.BayPositions.LeftHand
             Else
-                Return Projects.BayPurlin.BayPositions.Front
+                Return Projects.BayPurlin.BayPositions.RightHand
             End If
         End Get
     End Property

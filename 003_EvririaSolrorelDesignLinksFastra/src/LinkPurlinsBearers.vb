@@ -59,10 +59,10 @@ Public Class JackRafter
     Public ReadOnly Property BayPosition() As BayPurlin.BayPositions
         Get
             If _startCoordinates_mm.x < _endCoordinates_mm.x Then
-                Return BayPurlin.BayPositions.front
+                Return BayPurlin.BayPositions.RightHand
             End If
 
-            Return BayPurlin.BayPositions.rear
+            Return BayPurlin.BayPositions.LeftHand
         End Get
     End Property
 

@@ -48,7 +48,7 @@ Public Class MemberBeamList
             ' Reaches the frame geometry through the owning list's parent, so Parent and its
             ' own Parent must both be set before a new id is assigned; otherwise this line
             ' throws.
-            Dim currentFrameGeometry As Evriria.Solrorel.Design.Projects.Frame.FrameGeometry = _parent.Parent.FrameGeometry
+            Dim currentFrameGeometry As FrameGeometry = _parent.Parent.FrameGeometry
 
             ' Cleared first, so an id that matches nothing leaves no link to a previously
             ' found member.

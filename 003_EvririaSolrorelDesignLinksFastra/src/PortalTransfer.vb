@@ -207,7 +207,7 @@ Public Class PortalTransfer
 
                 Select Case roofRafter.MemberType
                     Case Rafter.MemberTypes.MonopitchRafter
-                        Return BuildingDimensions.RoofTypes.Monopitch
+                        Return BuildingDimensions.RoofTypes.MonoPitched
                     Case Rafter.MemberTypes.LHRafter
                         rafterPitchFace1 = roofRafter.Pitch_degrees
                     Case Rafter.MemberTypes.RHRafter
@@ -223,17 +223,17 @@ Public Class PortalTransfer
             ' When there are no left or right rafters at all (for example only mansard or
             ' flat-roof rafter types), the roof is reported Flat.
             If rafterPitchFace1 = Double.MinValue AndAlso rafterPitchFace3 = Double.MinValue Then
-                Return BuildingDimensions.RoofTypes.Flat
+                Return BuildingDimensions.RoofTypes.FlatWithSharpEaves
             End If
 
             ' Both pitches must be under 6 degrees for Flat. A missing side still holds
             ' Double.MinValue, which counts as under 6. So a lone left rafter at 3 degrees
             ' gives Flat, while pitches of 5 and 8 degrees give Pitched.
             If rafterPitchFace1 < 6 AndAlso rafterPitchFace3 < 6 Then
-                Return BuildingDimensions.RoofTypes.Flat
+                Return BuildingDimensions.RoofTypes.FlatWithSharpEaves
             End If
 
-            Return BuildingDimensions.RoofTypes.Pitched
+            Return BuildingDimensions.RoofTypes.DuoPitched
         End Get
     End Property
 
@@ -671,7 +671,7 @@ Public Class PortalTransfer
         Dim importedRoofSheetingDimension_mm As Double
 
         ' Section catalogue used to turn rafter, column and purlin section names into depths.
-        Dim allSections As Sections = Sections.SharedInstance
+        Dim allSections As Sections.Sections = Sections.Sections.SharedInstance
 
         ' Holds one ArrayList per grid line. Each inner list holds that grid line's spans
         ' across the building, as BuildingDimensionsFrame objects in sorted rafter order.
@@ -789,7 +789,7 @@ Public Class PortalTransfer
                                 apexHt =
                                     ApexHeightFromRafterSlopeTop_mm(
                                         maxZCoord,
-                                        BuildingDimensions.RoofTypes.Pitched,
+                                        BuildingDimensions.RoofTypes.DuoPitched,
                                         roofRafter.Pitch_degrees,
                                         apexSideIntercept,
                                         wallTopSideIntercept)
@@ -882,7 +882,7 @@ Public Class PortalTransfer
                                 apexHt =
                                     ApexHeightFromRafterSlopeTop_mm(
                                         maxZCoord,
-                                        BuildingDimensions.RoofTypes.Pitched,
+                                        BuildingDimensions.RoofTypes.DuoPitched,
                                         roofRafter.Pitch_degrees,
                                         apexSideIntercept,
                                         wallTopSideIntercept)
@@ -909,7 +909,7 @@ Public Class PortalTransfer
                         End If
 
                         bdf.Face1RoofPitch_degrees = roofRafter.Pitch_degrees
-                        bdf.RoofType = BuildingDimensions.RoofTypes.Pitched
+                        bdf.RoofType = BuildingDimensions.RoofTypes.DuoPitched
                         ' The width runs from the origin Y set by the span's left rafter to
                         ' this rafter's highest Y. With no left rafter before it, the origin
                         ' is whatever a fresh frame object holds.
@@ -1007,13 +1007,13 @@ Public Class PortalTransfer
                             ' Monopitch adds tan(pitch) times the face stack of the higher
                             ' end. For example, 7000 + 300 / cos 5° + tan 5° × 450 ≈ 7340.5.
                             apexHt = ApexHeightFromRafterSlopeTop_mm(maxZCoord,
-                                                                     BuildingDimensions.RoofTypes.Monopitch,
+                                                                     BuildingDimensions.RoofTypes.MonoPitched,
                                                                      roofRafter.Pitch_degrees,
                                                                      wallTopSideIntercept,
                                                                      sideIntercept1)
                         Else
                             apexHt = ApexHeightFromRafterSlopeTop_mm(maxZCoord,
-                                                                     BuildingDimensions.RoofTypes.Monopitch,
+                                                                     BuildingDimensions.RoofTypes.MonoPitched,
                                                                      roofRafter.Pitch_degrees,
                                                                      wallTopSideIntercept,
                                                                      sideIntercept2)
@@ -1026,7 +1026,7 @@ Public Class PortalTransfer
                         ' the face 1 or face 3 pitch fields.
                         bdf.RoofPitch_degrees = roofRafter.Pitch_degrees
                         bdf.Origin_mm = New Point3DF(CType(sourceGridLine.DistanceAlongBuilding_mm, Single), CType(System.Math.Min(roofRafter.StartCoordinates_mm.y, roofRafter.EndCoordinates_mm.y), Single), 0.0)
-                        bdf.RoofType = BuildingDimensions.RoofTypes.Monopitch
+                        bdf.RoofType = BuildingDimensions.RoofTypes.MonoPitched
                         bdf.Width_mm = roofRafter.MaximumYCoordinate_mm - bdf.Origin_mm.Y
                         bdfArrayList.Add(bdf)
                         bdf = New BuildingDimensionsFrame
@@ -1076,7 +1076,7 @@ Public Class PortalTransfer
                         apexHt =
                             ApexHeightFromRafterSlopeTop_mm(
                                 maxZCoord,
-                                BuildingDimensions.RoofTypes.Pitched,
+                                BuildingDimensions.RoofTypes.DuoPitched,
                                 roofRafter.Pitch_degrees,
                                 wallTopSideIntercept,
                                 apexSideIntercept)
@@ -1157,7 +1157,7 @@ Public Class PortalTransfer
                         apexHt =
                             ApexHeightFromRafterSlopeTop_mm(
                                 maxZCoord,
-                                BuildingDimensions.RoofTypes.Pitched,
+                                BuildingDimensions.RoofTypes.DuoPitched,
                                 roofRafter.Pitch_degrees,
                                 wallTopSideIntercept,
                                 apexSideIntercept)
@@ -1264,7 +1264,7 @@ Public Class PortalTransfer
                 bdf = bdfArrayList.Item(i)
 
                 Select Case bdf.RoofType
-                    Case BuildingDimensions.RoofTypes.Pitched
+                    Case BuildingDimensions.RoofTypes.DuoPitched
 
                         ' A pitched span with both pitches from 0 to 5 degrees inclusive is
                         ' treated as Flat, using the face 3 pitch as the single roof pitch.
@@ -1273,10 +1273,10 @@ Public Class PortalTransfer
                             bdf.Face3RoofPitch_degrees <= 5 AndAlso _
                             bdf.Face1RoofPitch_degrees >= 0 AndAlso _
                             bdf.Face1RoofPitch_degrees <= 5 Then
-                            importedRoofType = BuildingDimensions.RoofTypes.Flat
+                            importedRoofType = BuildingDimensions.RoofTypes.FlatWithSharpEaves
                             roofPitch_degrees = bdf.Face3RoofPitch_degrees
                         Else
-                            importedRoofType = BuildingDimensions.RoofTypes.Pitched
+                            importedRoofType = BuildingDimensions.RoofTypes.DuoPitched
                             face3RoofPitch_degrees = bdf.Face3RoofPitch_degrees
                             face1RoofPitch_degrees = bdf.Face1RoofPitch_degrees
                         End If
@@ -1285,8 +1285,8 @@ Public Class PortalTransfer
                         importedRoofType = BuildingDimensions.RoofTypes.Hipped
                         hippedRoofPitch_degrees = bdf.HippedRoofPitch_degrees
 
-                    Case BuildingDimensions.RoofTypes.Monopitch
-                        importedRoofType = BuildingDimensions.RoofTypes.Monopitch
+                    Case BuildingDimensions.RoofTypes.MonoPitched
+                        importedRoofType = BuildingDimensions.RoofTypes.MonoPitched
                         roofPitch_degrees = bdf.RoofPitch_degrees
 
                     Case BuildingDimensions.RoofTypes.Mansard
@@ -1327,7 +1327,7 @@ Public Class PortalTransfer
             Return "Import Aborted: Hipped roof types not fully tested!"
         End If
 
-        If importedRoofType = BuildingDimensions.RoofTypes.Monopitch Then
+        If importedRoofType = BuildingDimensions.RoofTypes.MonoPitched Then
         End If
 
         ' All spans of the first grid line must share the type chosen for the last span index.
@@ -1566,18 +1566,18 @@ Public Class PortalTransfer
                 ' The purlin system type starts as Cassette. A member list with more than one
                 ' sleeve makes it Overlap, and any purlin with more than one support member
                 ' makes it Continuous and ends the scan. So Continuous always beats Overlap.
-                importedPurlinSystemType = BayPurlin.SystemTypes.Cassette
+                importedPurlinSystemType = BayPurlin.SystemTypes.SingleSpanLengths
                 For Each mPurlinList As MemberPurlinList In _purlinList
                     If mPurlinList.Sleeves.Count > 1 Then
-                        importedPurlinSystemType = BayPurlin.SystemTypes.Overlap
+                        importedPurlinSystemType = BayPurlin.SystemTypes.SingleSpanSleeved
                     End If
                     For Each sourcePurlin As Purlin In mPurlinList.Purlins
                         If sourcePurlin.SupportMembers.Count > 1 Then
-                            importedPurlinSystemType = BayPurlin.SystemTypes.Continuous
+                            importedPurlinSystemType = BayPurlin.SystemTypes.DoubleSpanSleeved
                             Exit For
                         End If
                     Next
-                    If importedPurlinSystemType = BayPurlin.SystemTypes.Continuous Then
+                    If importedPurlinSystemType = BayPurlin.SystemTypes.DoubleSpanSleeved Then
                         Exit For
                     End If
                 Next
@@ -1593,14 +1593,14 @@ Public Class PortalTransfer
                 ' With restraints only, the defaults are a continuous system with an
                 ' overridden layout, overridden section selection and a restricted section
                 ' depth.
-                importedPurlinSystemType = BayPurlin.SystemTypes.Continuous
+                importedPurlinSystemType = BayPurlin.SystemTypes.DoubleSpanSleeved
                 useRestrictMaximumSectionDepth = True
                 importedPurlinOverrideLayout = True
                 importedPurlinOverrideSectionSelection = True
 
             End If
 
-            importedPurlinPositionFrom = BayPurlin.DistanceFromTypes.Centerline_Of_FirstRafter
+            importedPurlinPositionFrom = BayPurlin.DistanceFromTypes.SupportStartOnSlope
 
             ' Deflection limits come from application settings, defaulting to "180" and "150".
             ' CInt throws if a stored setting is not numeric.
@@ -1728,8 +1728,8 @@ Public Class PortalTransfer
                                         ' or the last-position support and the purlin ends on
                                         ' it. Support members are compared by reference, not
                                         ' by id.
-                                        If roofRafter.BayPosition <> BayPurlin.BayPositions.First OrElse sourcePurlin.PurlinStartSupportMember IsNot roofRafter Then
-                                            If roofRafter.BayPosition <> BayPurlin.BayPositions.Last OrElse sourcePurlin.PurlinEndSupportMember IsNot roofRafter Then
+                                        If roofRafter.BayPosition <> BayPurlin.BayPositions.LeftHand OrElse sourcePurlin.PurlinStartSupportMember IsNot roofRafter Then
+                                            If roofRafter.BayPosition <> BayPurlin.BayPositions.RightHand OrElse sourcePurlin.PurlinEndSupportMember IsNot roofRafter Then
                                                 Continue For
                                             End If
                                         End If
@@ -1755,7 +1755,7 @@ Public Class PortalTransfer
                                             Dim firstOffset As Double = SheetingDimensionOffsetLength_mm(firstlineSlope_radians, sourcePurlin.SheetingDimension_mm)
                                             Dim purlinPositionYFrom As Double
 
-                                            If roofRafter.BayPosition = BayPurlin.BayPositions.First Then
+                                            If roofRafter.BayPosition = BayPurlin.BayPositions.LeftHand Then
                                                 purlinPositionYFrom = sourcePurlin.StartCoordinates_mm.y + firstOffset
                                             Else
                                                 purlinPositionYFrom = sourcePurlin.StartCoordinates_mm.y - firstOffset
@@ -1763,7 +1763,7 @@ Public Class PortalTransfer
 
                                             firstOffset = SheetingDimensionOffsetLength_mm(firstlineSlope_radians, maxCladdingDimension_mm)
 
-                                            If roofRafter.BayPosition = BayPurlin.BayPositions.First Then
+                                            If roofRafter.BayPosition = BayPurlin.BayPositions.LeftHand Then
                                                 purlinPositionYFrom -= firstOffset
                                             Else
                                                 purlinPositionYFrom += firstOffset
@@ -1800,9 +1800,9 @@ Public Class PortalTransfer
                                                 .MemberID = sourcePurlin.MemberId
                                                 .SystemType = importedPurlinSystemType
                                                 If sourcePurlin.SupportMembers.Count > 1 Then
-                                                    .SpanType = BayPurlin.SpanTypes.MultiBay
+                                                    .SpanType = BayPurlin.SpanTypes.DoubleSpan
                                                 Else
-                                                    .SpanType = BayPurlin.SpanTypes.SingleBay
+                                                    .SpanType = BayPurlin.SpanTypes.SingleSpan
                                                 End If
                                                 .InitialSpanType = .SpanType
                                                 .BayPosition = roofRafter.BayPosition
@@ -1826,7 +1826,7 @@ Public Class PortalTransfer
                                                 Dim firstOffset As Double = SheetingDimensionOffsetLength_mm(firstlineSlope_radians, sourcePurlin.SheetingDimension_mm)
                                                 Dim purlinPositionYFrom As Double
 
-                                                If roofRafter.BayPosition = BayPurlin.BayPositions.First Then
+                                                If roofRafter.BayPosition = BayPurlin.BayPositions.LeftHand Then
                                                     purlinPositionYFrom = sourcePurlin.StartCoordinates_mm.y + firstOffset
                                                 Else
                                                     purlinPositionYFrom = sourcePurlin.StartCoordinates_mm.y - firstOffset
@@ -1834,7 +1834,7 @@ Public Class PortalTransfer
 
                                                 firstOffset = SheetingDimensionOffsetLength_mm(firstlineSlope_radians, maxCladdingDimension_mm)
 
-                                                If roofRafter.BayPosition = BayPurlin.BayPositions.First Then
+                                                If roofRafter.BayPosition = BayPurlin.BayPositions.LeftHand Then
                                                     purlinPositionYFrom -= firstOffset
                                                 Else
                                                     purlinPositionYFrom += firstOffset
@@ -1950,8 +1950,8 @@ Public Class PortalTransfer
                                         ' along the building and can sit on a hip raker here.
                                         If sourcePurlin.StartCoordinates_mm.y = sourcePurlin.EndCoordinates_mm.y Then
 
-                                            If sourceHipRaker.BayPositionAlong <> BayPurlin.BayPositions.First OrElse sourcePurlin.PurlinStartSupportMember IsNot sourceHipRaker Then
-                                                If sourceHipRaker.BayPositionAlong <> BayPurlin.BayPositions.Last OrElse sourcePurlin.PurlinEndSupportMember IsNot sourceHipRaker Then
+                                            If sourceHipRaker.BayPositionAlong <> BayPurlin.BayPositions.LeftHand OrElse sourcePurlin.PurlinStartSupportMember IsNot sourceHipRaker Then
+                                                If sourceHipRaker.BayPositionAlong <> BayPurlin.BayPositions.RightHand OrElse sourcePurlin.PurlinEndSupportMember IsNot sourceHipRaker Then
                                                     Continue For
                                                 End If
                                             End If
@@ -1964,9 +1964,9 @@ Public Class PortalTransfer
                                                 .MemberID = sourcePurlin.MemberId
                                                 .SystemType = importedPurlinSystemType
                                                 If sourcePurlin.SupportMembers.Count > 1 Then
-                                                    .SpanType = BayPurlin.SpanTypes.MultiBay
+                                                    .SpanType = BayPurlin.SpanTypes.DoubleSpan
                                                 Else
-                                                    .SpanType = BayPurlin.SpanTypes.SingleBay
+                                                    .SpanType = BayPurlin.SpanTypes.SingleSpan
                                                 End If
                                                 .InitialSpanType = .SpanType
                                                 .BayPosition = sourceHipRaker.BayPositionAlong
@@ -1990,7 +1990,7 @@ Public Class PortalTransfer
                                                 Dim lineOffset As Double = SheetingDimensionOffsetLength_mm(rakerSlope_radians, sourcePurlin.SheetingDimension_mm)
                                                 Dim purlinPositionXFrom As Double
 
-                                                If sourceHipRaker.BayPositionAlong = BayPurlin.BayPositions.First Then
+                                                If sourceHipRaker.BayPositionAlong = BayPurlin.BayPositions.LeftHand Then
                                                     purlinPositionXFrom = sourcePurlin.StartCoordinates_mm.y + lineOffset
                                                 Else
                                                     purlinPositionXFrom = sourcePurlin.StartCoordinates_mm.y - lineOffset
@@ -1998,7 +1998,7 @@ Public Class PortalTransfer
 
                                                 lineOffset = SheetingDimensionOffsetLength_mm(rakerSlope_radians, maxCladdingDimension_mm)
 
-                                                If sourceHipRaker.BayPositionAlong = BayPurlin.BayPositions.First Then
+                                                If sourceHipRaker.BayPositionAlong = BayPurlin.BayPositions.LeftHand Then
                                                     purlinPositionXFrom -= lineOffset
                                                 Else
                                                     purlinPositionXFrom += lineOffset
@@ -2102,7 +2102,7 @@ Public Class PortalTransfer
                                 End If
                             Next
                             Dim bayPosition As BayPurlin.BayPositions = gridLineMembers(j)
-                            If bayPosition = BayPurlin.BayPositions.Last Then
+                            If bayPosition = BayPurlin.BayPositions.RightHand Then
                                 Exit For
                             End If
                             ' A continuous system alternates MultiBay and SingleBay runs
@@ -2113,13 +2113,13 @@ Public Class PortalTransfer
                             Dim firstBayPurlins As BayPurlins = bl.AlongTheBuildingBays(0).BayPurlins
                             Dim spanType As BayPurlin.SpanTypes
                             Select Case importedPurlinSystemType
-                                Case BayPurlin.SystemTypes.Cassette, BayPurlin.SystemTypes.Overlap, BayPurlin.SystemTypes.Anticrippling
-                                    spanType = BayPurlin.SpanTypes.SingleBay
+                                Case BayPurlin.SystemTypes.SingleSpanLengths, BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths
+                                    spanType = BayPurlin.SpanTypes.SingleSpan
                                 Case Else
                                     If alternator Mod 2 = 0 Then
-                                        spanType = BayPurlin.SpanTypes.MultiBay
+                                        spanType = BayPurlin.SpanTypes.DoubleSpan
                                     Else
-                                        spanType = BayPurlin.SpanTypes.SingleBay
+                                        spanType = BayPurlin.SpanTypes.SingleSpan
                                     End If
                                     alternator += 1
                             End Select
@@ -2151,19 +2151,19 @@ Public Class PortalTransfer
                                 End If
                             Next
                             Dim bayPosition As BayPurlin.BayPositions = gridLineMembers(j)
-                            If bayPosition = BayPurlin.BayPositions.First Then
+                            If bayPosition = BayPurlin.BayPositions.LeftHand Then
                                 Exit For
                             End If
                             Dim firstBayPurlins As BayPurlins = bl.AlongTheBuildingBays(0).BayPurlins
                             Dim spanType As BayPurlin.SpanTypes
                             Select Case importedPurlinSystemType
-                                Case BayPurlin.SystemTypes.Cassette, BayPurlin.SystemTypes.Overlap, BayPurlin.SystemTypes.Anticrippling
-                                    spanType = BayPurlin.SpanTypes.SingleBay
+                                Case BayPurlin.SystemTypes.SingleSpanLengths, BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths
+                                    spanType = BayPurlin.SpanTypes.SingleSpan
                                 Case Else
                                     If alternator Mod 2 = 0 Then
-                                        spanType = BayPurlin.SpanTypes.MultiBay
+                                        spanType = BayPurlin.SpanTypes.DoubleSpan
                                     Else
-                                        spanType = BayPurlin.SpanTypes.SingleBay
+                                        spanType = BayPurlin.SpanTypes.SingleSpan
                                     End If
                                     alternator += 1
                             End Select
@@ -2203,19 +2203,19 @@ Public Class PortalTransfer
                                 End If
                             Next
                             Dim bayPosition As BayPurlin.BayPositions = eavesBeamBayPositions(j)
-                            If bayPosition = BayPurlin.BayPositions.Last Then
+                            If bayPosition = BayPurlin.BayPositions.RightHand Then
                                 Exit For
                             End If
                             Dim firstBayPurlins As BayPurlins = bl.AlongTheBuildingBays(0).BayPurlins
                             Dim spanType As BayPurlin.SpanTypes
                             Select Case importedPurlinSystemType
-                                Case BayPurlin.SystemTypes.Cassette, BayPurlin.SystemTypes.Overlap, BayPurlin.SystemTypes.Anticrippling
-                                    spanType = BayPurlin.SpanTypes.SingleBay
+                                Case BayPurlin.SystemTypes.SingleSpanLengths, BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths
+                                    spanType = BayPurlin.SpanTypes.SingleSpan
                                 Case Else
                                     If alternator Mod 2 = 0 Then
-                                        spanType = BayPurlin.SpanTypes.MultiBay
+                                        spanType = BayPurlin.SpanTypes.DoubleSpan
                                     Else
-                                        spanType = BayPurlin.SpanTypes.SingleBay
+                                        spanType = BayPurlin.SpanTypes.SingleSpan
                                     End If
                                     alternator += 1
                             End Select
@@ -2247,19 +2247,19 @@ Public Class PortalTransfer
                                 End If
                             Next
                             Dim bayPosition As BayPurlin.BayPositions = eavesBeamBayPositions(j)
-                            If bayPosition = BayPurlin.BayPositions.First Then
+                            If bayPosition = BayPurlin.BayPositions.LeftHand Then
                                 Exit For
                             End If
                             Dim firstBayPurlins As BayPurlins = bl.AlongTheBuildingBays(0).BayPurlins
                             Dim spanType As BayPurlin.SpanTypes
                             Select Case importedPurlinSystemType
-                                Case BayPurlin.SystemTypes.Cassette, BayPurlin.SystemTypes.Overlap, BayPurlin.SystemTypes.Anticrippling
-                                    spanType = BayPurlin.SpanTypes.SingleBay
+                                Case BayPurlin.SystemTypes.SingleSpanLengths, BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths
+                                    spanType = BayPurlin.SpanTypes.SingleSpan
                                 Case Else
                                     If alternator Mod 2 = 0 Then
-                                        spanType = BayPurlin.SpanTypes.MultiBay
+                                        spanType = BayPurlin.SpanTypes.DoubleSpan
                                     Else
-                                        spanType = BayPurlin.SpanTypes.SingleBay
+                                        spanType = BayPurlin.SpanTypes.SingleSpan
                                     End If
                                     alternator += 1
                             End Select
@@ -2308,8 +2308,8 @@ Public Class PortalTransfer
                                                 ' along-building case: first position pairs with the
                                                 ' purlin's end support, and last position with its
                                                 ' start support.
-                                                If sourceJackRafter.BayPosition <> BayPurlin.BayPositions.First OrElse sourcePurlin.PurlinEndSupportMember IsNot sourceJackRafter Then
-                                                    If sourceJackRafter.BayPosition <> BayPurlin.BayPositions.Last OrElse sourcePurlin.PurlinStartSupportMember IsNot sourceJackRafter Then
+                                                If sourceJackRafter.BayPosition <> BayPurlin.BayPositions.LeftHand OrElse sourcePurlin.PurlinEndSupportMember IsNot sourceJackRafter Then
+                                                    If sourceJackRafter.BayPosition <> BayPurlin.BayPositions.RightHand OrElse sourcePurlin.PurlinStartSupportMember IsNot sourceJackRafter Then
                                                         Continue For
                                                     End If
                                                 End If
@@ -2322,9 +2322,9 @@ Public Class PortalTransfer
                                                     .MemberID = sourcePurlin.MemberId
                                                     .SystemType = importedPurlinSystemType
                                                     If sourcePurlin.SupportMembers.Count > 1 Then
-                                                        .SpanType = BayPurlin.SpanTypes.MultiBay
+                                                        .SpanType = BayPurlin.SpanTypes.DoubleSpan
                                                     Else
-                                                        .SpanType = BayPurlin.SpanTypes.SingleBay
+                                                        .SpanType = BayPurlin.SpanTypes.SingleSpan
                                                     End If
                                                     .InitialSpanType = .SpanType
                                                     .BayPosition = sourceJackRafter.BayPosition
@@ -2348,7 +2348,7 @@ Public Class PortalTransfer
                                                     Dim lineOffset As Double = SheetingDimensionOffsetLength_mm(rafterSlope_radians, sourcePurlin.SheetingDimension_mm)
                                                     Dim purlinPositionXFrom As Double
 
-                                                    If sourceJackRafter.BayPosition = BayPurlin.BayPositions.First Then
+                                                    If sourceJackRafter.BayPosition = BayPurlin.BayPositions.LeftHand Then
                                                         purlinPositionXFrom = sourcePurlin.StartCoordinates_mm.x + lineOffset
                                                     Else
                                                         purlinPositionXFrom = sourcePurlin.StartCoordinates_mm.x - lineOffset
@@ -2356,7 +2356,7 @@ Public Class PortalTransfer
 
                                                     lineOffset = SheetingDimensionOffsetLength_mm(rafterSlope_radians, maxCladdingDimension_mm)
 
-                                                    If sourceJackRafter.BayPosition = BayPurlin.BayPositions.First Then
+                                                    If sourceJackRafter.BayPosition = BayPurlin.BayPositions.LeftHand Then
                                                         purlinPositionXFrom -= lineOffset
                                                     Else
                                                         purlinPositionXFrom += lineOffset
@@ -2411,8 +2411,8 @@ Public Class PortalTransfer
                                                 ' here.
                                                 If sourcePurlin.StartCoordinates_mm.x = sourcePurlin.EndCoordinates_mm.x Then
 
-                                                    If sourceHipRaker.BayPositionAcross <> BayPurlin.BayPositions.First OrElse sourcePurlin.PurlinEndSupportMember IsNot sourceHipRaker Then
-                                                        If sourceHipRaker.BayPositionAcross <> BayPurlin.BayPositions.Last OrElse sourcePurlin.PurlinStartSupportMember IsNot sourceHipRaker Then
+                                                    If sourceHipRaker.BayPositionAcross <> BayPurlin.BayPositions.LeftHand OrElse sourcePurlin.PurlinEndSupportMember IsNot sourceHipRaker Then
+                                                        If sourceHipRaker.BayPositionAcross <> BayPurlin.BayPositions.RightHand OrElse sourcePurlin.PurlinStartSupportMember IsNot sourceHipRaker Then
                                                             Continue For
                                                         End If
                                                     End If
@@ -2425,9 +2425,9 @@ Public Class PortalTransfer
                                                         .MemberID = sourcePurlin.MemberId
                                                         .SystemType = importedPurlinSystemType
                                                         If sourcePurlin.SupportMembers.Count > 1 Then
-                                                            .SpanType = BayPurlin.SpanTypes.MultiBay
+                                                            .SpanType = BayPurlin.SpanTypes.DoubleSpan
                                                         Else
-                                                            .SpanType = BayPurlin.SpanTypes.SingleBay
+                                                            .SpanType = BayPurlin.SpanTypes.SingleSpan
                                                         End If
                                                         .InitialSpanType = .SpanType
                                                         .BayPosition = sourceHipRaker.BayPositionAcross
@@ -2448,7 +2448,7 @@ Public Class PortalTransfer
                                                         Dim lineOffset As Double = SheetingDimensionOffsetLength_mm(rakerSlope_radians, sourcePurlin.SheetingDimension_mm)
                                                         Dim purlinPositionXFrom As Double
 
-                                                        If sourceHipRaker.BayPositionAcross = BayPurlin.BayPositions.First Then
+                                                        If sourceHipRaker.BayPositionAcross = BayPurlin.BayPositions.LeftHand Then
                                                             purlinPositionXFrom = sourcePurlin.StartCoordinates_mm.x + lineOffset
                                                         Else
                                                             purlinPositionXFrom = sourcePurlin.StartCoordinates_mm.x - lineOffset
@@ -2456,7 +2456,7 @@ Public Class PortalTransfer
 
                                                         lineOffset = SheetingDimensionOffsetLength_mm(rakerSlope_radians, maxCladdingDimension_mm)
 
-                                                        If sourceHipRaker.BayPositionAcross = BayPurlin.BayPositions.First Then
+                                                        If sourceHipRaker.BayPositionAcross = BayPurlin.BayPositions.LeftHand Then
                                                             purlinPositionXFrom -= lineOffset
                                                         Else
                                                             purlinPositionXFrom += lineOffset
@@ -2532,7 +2532,7 @@ Public Class PortalTransfer
                                 ' bay 2 purlin three spans, or four when it is MultiBay.
                                 ' BaySpan is always set to 1.
                                 _bayPurlin.NumberOfBaySpans = alongBay.Index - startBayIndex1 + 1
-                                If _bayPurlin.SpanType = BayPurlin.SpanTypes.MultiBay Then
+                                If _bayPurlin.SpanType = BayPurlin.SpanTypes.DoubleSpan Then
                                     _bayPurlin.NumberOfBaySpans += 1
                                 End If
                                 _bayPurlin.BaySpan = offset
@@ -2560,7 +2560,7 @@ Public Class PortalTransfer
                                     Next
                                 Next
                                 _bayPurlin.NumberOfBaySpans = acrossBay.Index - startBayIndex1 + 1
-                                If _bayPurlin.SpanType = BayPurlin.SpanTypes.MultiBay Then
+                                If _bayPurlin.SpanType = BayPurlin.SpanTypes.DoubleSpan Then
                                     _bayPurlin.NumberOfBaySpans += 1
                                 End If
                                 _bayPurlin.BaySpan = offset
@@ -2642,11 +2642,11 @@ errorExit:
             ' roof type keeps just the roof offset over cos(slope).
             Select Case roofType
                 Case BuildingDimensions.RoofTypes.Hipped
-                Case BuildingDimensions.RoofTypes.Monopitch
+                Case BuildingDimensions.RoofTypes.MonoPitched
                     apexHeightFromRafterSlopeTop_mm += (Tan(rafterSlopeRadians) * offsetFromFace_mm)
-                Case BuildingDimensions.RoofTypes.Pitched
-                Case BuildingDimensions.RoofTypes.Flat
-                Case BuildingDimensions.RoofTypes.Special
+                Case BuildingDimensions.RoofTypes.DuoPitched
+                Case BuildingDimensions.RoofTypes.FlatWithSharpEaves
+                Case BuildingDimensions.RoofTypes.Mansard
             End Select
 
         End If
@@ -2672,7 +2672,7 @@ errorExit:
         Dim roofPurlinDistanceFromRafterTopFlange_mm As Double
 
         Dim roofSheetingDimension As Single = sourceObject.BuildingDimensions.RoofSheetingDimension_mm
-        roofPurlinDistanceFromRafterTopFlange_mm = Sections.SharedInstance.UniversalSection(sourceObject.BuildingDimensions.RoofRafterSectionName).SectionDepth_mm / 2
+        roofPurlinDistanceFromRafterTopFlange_mm = Sections.Sections.SharedInstance.UniversalSection(sourceObject.BuildingDimensions.RoofRafterSectionName).SectionDepth_mm / 2
         ' The reverse of the import's subtraction: roof sheeting plus half the roof rafter
         ' depth. For example, 50 + 250 = 300 is written as every purlin's sheeting dimension.
         Dim maxCladdingDimension_mm As Double = roofSheetingDimension + roofPurlinDistanceFromRafterTopFlange_mm
@@ -2709,12 +2709,12 @@ errorExit:
                 id1 = _frameGeometry.RafterList( _
                     bdf.Origin_mm, _
                     bdf.Width_mm, _
-                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.First)
+                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.LeftHand)
                 If id1 Is Nothing Then
                     id1 = _frameGeometry.HipRakerList( _
                     bdf.Origin_mm, _
                     bdf.Width_mm, _
-                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.First, True)
+                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.LeftHand, True)
                     If id1 IsNot Nothing Then
                         id11 = DirectCast(id1, HipRaker).MemberId
                     End If
@@ -2733,12 +2733,12 @@ errorExit:
                 id2 = _frameGeometry.RafterList( _
                     bdf.Origin_mm, _
                     bdf.Width_mm, _
-                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.Last)
+                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.RightHand)
                 If id2 Is Nothing Then
                     id2 = _frameGeometry.HipRakerList( _
                     bdf.Origin_mm, _
                     bdf.Width_mm, _
-                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.Last, True)
+                    alongBay.BayOrigin_mm, BayPurlin.BayPositions.RightHand, True)
                     If id2 IsNot Nothing Then
                         id21 = DirectCast(id2, HipRaker).MemberId
                     End If
@@ -2757,7 +2757,7 @@ errorExit:
                     Dim bayRafter As Object
                     Dim bayRafterMemberId As String
 
-                    If sourceBayPurlin.BayPosition = BayPurlin.BayPositions.First Then
+                    If sourceBayPurlin.BayPosition = BayPurlin.BayPositions.LeftHand Then
                         mpl = mp1
                         bayRafter = id1
                         bayRafterMemberId = id11
@@ -2778,7 +2778,7 @@ errorExit:
                         End With
                         _purlinList.Add(mpl)
 
-                        If sourceBayPurlin.BayPosition = BayPurlin.BayPositions.First Then
+                        If sourceBayPurlin.BayPosition = BayPurlin.BayPositions.LeftHand Then
                             mp1 = mpl
                         Else
                             mp2 = mpl
@@ -2789,9 +2789,9 @@ errorExit:
                     ' Bay i lies between support lines i and i+1, so a SingleBay purlin spans
                     ' two support lines and a MultiBay purlin three.
                     Select Case sourceBayPurlin.SpanType
-                        Case BayPurlin.SpanTypes.MultiBay
+                        Case BayPurlin.SpanTypes.DoubleSpan
                             endBayIndex = startBayIndex + 2
-                        Case BayPurlin.SpanTypes.SingleBay
+                        Case BayPurlin.SpanTypes.SingleSpan
                             endBayIndex = startBayIndex + 1
                     End Select
 
@@ -2805,7 +2805,7 @@ errorExit:
                         .SheetingDimension_mm = maxCladdingDimension_mm
                         ' The project section name is mapped back with Mark3Reference, and
                         ' fixed manufacturer and range strings are written with it.
-                        .SectionSize.SectionName = Sections.SharedInstance.MultibeamSections.Mark3Reference(sourceBayPurlin.SelectedSectionName)
+                        .SectionSize.SectionName = Sections.Sections.SharedInstance.MultibeamSections.Mark3Reference(sourceBayPurlin.SelectedSectionName)
                         .SectionSize.Manufacturer = "Fabrikam"
                         .SectionSize.RangeName = "MultiBeam"
 
@@ -2863,7 +2863,7 @@ errorExit:
 
                         ' The start and end supports are the bay's own member and the last
                         ' support found, with their order swapped for last-position purlins.
-                        If sourceBayPurlin.BayPosition = BayPurlin.BayPositions.First Then
+                        If sourceBayPurlin.BayPosition = BayPurlin.BayPositions.LeftHand Then
                             newPurlin.SetStartAndEndSupportMembers(bayRafter, supportRafterId)
                         Else
                             newPurlin.SetStartAndEndSupportMembers(supportRafterId, bayRafter)
@@ -2885,7 +2885,7 @@ errorExit:
                             .DistanceAlongMember_mm = newPurlin.DistanceAlongMember_mm
                             .Length_mm = 1000
                             .CentreCoordinates_mm = newPurlin.StartCoordinates_mm
-                            Dim ms As MultibeamSection = Sections.SharedInstance.MultibeamSections(sourceBayPurlin.SelectedSectionName)
+                            Dim ms As MultibeamSection = Sections.Sections.SharedInstance.MultibeamSections(sourceBayPurlin.SelectedSectionName)
                             If ms IsNot Nothing Then
                                 .SectionSize.SectionName = ms.SleeveReference
                             End If
@@ -3065,7 +3065,7 @@ errorExit:
 
         ' The highest rafter's section is looked up before the sentinel test, so that rafter
         ' must exist and be catalogued even when there are no purlins.
-        roofSheetingSectionDepth_mm = Sections.SharedInstance.UniversalSection(RoofRafterSectionName).SectionDepth_mm
+        roofSheetingSectionDepth_mm = Sections.Sections.SharedInstance.UniversalSection(RoofRafterSectionName).SectionDepth_mm
 
         sheetDimension_mm = PurlinMaximumSheetingDimension_mm()
 

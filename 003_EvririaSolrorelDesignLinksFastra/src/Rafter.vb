@@ -98,11 +98,11 @@ Public Class Rafter
       ' report LH, so a bay search for LH can return a monopitch rafter.
       Select Case _memberType
         Case MemberTypes.LHRafter, MemberTypes.FlatLHRafter, MemberTypes.MansardLHRafter1, MemberTypes.MansardLHRafter2
-          Return Projects.BayPurlin.BayPositions.LH
+          Return Projects.BayPurlin.BayPositions.LeftHand
         Case MemberTypes.RHRafter, MemberTypes.FlatRHRafter, MemberTypes.MansardRHRafter1, MemberTypes.MansardRHRafter2
-          Return Projects.BayPurlin.BayPositions.RH
+          Return Projects.BayPurlin.BayPositions.RightHand
         Case Else
-          Return Projects.BayPurlin.BayPositions.LH
+          Return Projects.BayPurlin.BayPositions.LeftHand
       End Select
     End Get
   End Property

@@ -310,12 +310,12 @@ Public Class Rail
 		End Set
 	End Property
 
-    Private _sectionSize As Evriria.Solrorel.Sections.SectionSize
-    Public Property SectionSize() As Evriria.Solrorel.Sections.SectionSize
+    Private _sectionSize As SectionSize
+    Public Property SectionSize() As SectionSize
         Get
             Return _sectionSize
         End Get
-        Set(ByVal Value As Evriria.Solrorel.Sections.SectionSize)
+        Set(ByVal Value As SectionSize)
             _sectionSize = Value
         End Set
     End Property
@@ -357,7 +357,7 @@ Public Class Rail
     Public Sub New()
         _startCoordinates_mm = New Coordinates
         _endCoordinates_mm = New Coordinates
-        _sectionSize = New Evriria.Solrorel.Sections.SectionSize
+        _sectionSize = New SectionSize
 
         _supportMembers = New SupportMembers
         _supportMembers.Parent = Me

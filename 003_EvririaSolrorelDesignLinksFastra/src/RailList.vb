@@ -11,7 +11,7 @@ Public Class RailList
     ''' Owning transfer. Import sets it from its parent argument, and the Parent property can also
     ''' set it.
     ''' </summary>
-    Private _parent As Links.PortalTransfer
+    Private _parent As PortalTransfer
     ''' <summary>
     ''' Created in the constructor, so Import and Export can call into it directly, unless the
     ''' ChangeControl setter later replaces it with Nothing.
@@ -20,11 +20,11 @@ Public Class RailList
 #End Region
 #Region " Public Properties "
     ''' <summary>The rail list parent.</summary>
-    Public Property Parent() As Links.PortalTransfer
+    Public Property Parent() As PortalTransfer
         Get
             Return _parent
         End Get
-        Set(ByVal Value As Links.PortalTransfer)
+        Set(ByVal Value As PortalTransfer)
             _parent = Value
         End Set
     End Property
@@ -133,7 +133,7 @@ Public Class RailList
     ''' Matches sibling nodes by element name, so ChangeControl and MemberRailList may come in any
     ''' order. Nodes with any other name, including text and comment nodes, are skipped.
     ''' </summary>
-    Friend Sub Import(ByVal parent As Links.PortalTransfer, ByVal sourceNodes As XmlNodeList)
+    Friend Sub Import(ByVal parent As PortalTransfer, ByVal sourceNodes As XmlNodeList)
         _parent = parent
         Dim sourceNode As XmlNode
         Dim memberList As MemberRailList

@@ -142,7 +142,7 @@ Public Class RestraintList
     ''' Matches children by name, in any order, and skips unrecognised nodes. Member lists are added
     ''' in document order, so index access follows the XML.
     ''' </summary>
-    Friend Sub Import(ByVal parent As Links.PortalTransfer, ByVal sourceNodes As XmlNodeList)
+    Friend Sub Import(ByVal parent As PortalTransfer, ByVal sourceNodes As XmlNodeList)
         _parent = parent
         Dim sourceNode As XmlNode
         Dim memberList As MemberRestraintList

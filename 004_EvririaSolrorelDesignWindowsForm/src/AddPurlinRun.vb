@@ -89,7 +89,7 @@ Public Class AddPurlinRun
         Dim bays As Bays = bay.Parent
         Dim buildingBays As BuildingBays = bays.Parent
         Dim buildingDimensionsFrame As BuildingDimensionsFrame = buildingBays.Parent
-        If buildingDimensionsFrame.RoofType = BuildingDimensions.RoofTypes.Monopitch Then
+        If buildingDimensionsFrame.RoofType = BuildingDimensions.RoofTypes.MonoPitched Then
             'Purlin bay position is not applicable for monopitch roofs.
             lblPurlinBayPosition.Enabled = False
             cboPurlinBayPosition.Enabled = False
@@ -151,20 +151,20 @@ Public Class AddPurlinRun
                         cboStartBaySpanType.Text = "Single Span"
                 End Select
                 ' Monopitch roofs always show the left-hand position, matching the disabled combo.
-                If buildingDimensionsFrame.RoofType = BuildingDimensions.RoofTypes.Monopitch Then
+                If buildingDimensionsFrame.RoofType = BuildingDimensions.RoofTypes.MonoPitched Then
                     cboPurlinBayPosition.Text = "Left Hand Side of Bay"
                 Else
                     Select Case .BayPosition
-                        Case BayPurlin.BayPositions.LeftHandSide
+                        Case BayPurlin.BayPositions.LeftHand
                             cboPurlinBayPosition.Text = "Left Hand Side of Bay"
-                        Case BayPurlin.BayPositions.RightHandSide
+                        Case BayPurlin.BayPositions.RightHand
                             cboPurlinBayPosition.Text = "Right Hand Side of Bay"
                     End Select
                 End If
                 Select Case .DistanceFromType
-                    Case BayPurlin.DistanceFromTypes.ApexToEaves
+                    Case BayPurlin.DistanceFromTypes.ApexToEavesOnSlope
                         cboPurlinDistanceFrom.Text = "Apex to Eaves"
-                    Case BayPurlin.DistanceFromTypes.EavesToApex
+                    Case BayPurlin.DistanceFromTypes.EavesToApexOnSlope
                         cboPurlinDistanceFrom.Text = "Eaves to Apex"
                 End Select
                 ' Only edit mode copies the distance. In add mode the box stays blank, so each new
@@ -279,15 +279,15 @@ Public Class AddPurlinRun
 
         'Get the bay position.
         Select Case cboPurlinBayPosition.Text
-            Case "Left Hand Side of Bay" : bayPosition = BayPurlin.BayPositions.LeftHandSide
-            Case "Right Hand Side of Bay" : bayPosition = BayPurlin.BayPositions.RightHandSide
+            Case "Left Hand Side of Bay" : bayPosition = BayPurlin.BayPositions.LeftHand
+            Case "Right Hand Side of Bay" : bayPosition = BayPurlin.BayPositions.RightHand
         End Select
 
         ' Each combo is a drop-down list, so its text is always one of the strings added in
         ' FormInitialization and one case always matches.
         Select Case cboPurlinDistanceFrom.Text
-            Case "Apex to Eaves" : distanceFromType = BayPurlin.DistanceFromTypes.ApexToEaves
-            Case "Eaves to Apex" : distanceFromType = BayPurlin.DistanceFromTypes.EavesToApex
+            Case "Apex to Eaves" : distanceFromType = BayPurlin.DistanceFromTypes.ApexToEavesOnSlope
+            Case "Eaves to Apex" : distanceFromType = BayPurlin.DistanceFromTypes.EavesToApexOnSlope
         End Select
 
         'AddPurlinRun may return Nothing.

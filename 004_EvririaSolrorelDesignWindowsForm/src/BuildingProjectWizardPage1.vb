@@ -101,6 +101,25 @@ Partial Public Class BuildingProjectWizardPage1
     Private Const TXT_CHANGES As String = "The Selected Project has Changed,If You continue the changes will be lost. Do You Want to Continue?"
 
     ''' <summary>
+    ''' The working header and the two lists exist before InitializeComponent, whose checking of
+    ''' rbNewProject already runs the TextChanged handlers; the lists are read in the Load handler
+    ''' from beside the executable, as the explorer reads them.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New(1, 0, 2, "Building Project Wizard", "Project Details", "Start a new project, or choose an existing or imported project, and enter its details")
+
+        _projectHeader = New Projects.ProjectHeader
+        _projects = New Projects.Projects
+        _portalTransfers = New PortalTransfers
+        _portalTransfersPath = Application.StartupPath + "\PortalTransfers.xml"
+        _transferSchemaPath = Application.StartupPath + "\PortalTransfer.xsd"
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    ''' <summary>
     ''' Moves focus out of the page to the buttons of the hosting container, so Tab from the
     ''' last box and Shift+Tab from the mode buttons leave the page instead of cycling inside
     ''' it. Returning True marks the key as handled, and False leaves it to normal processing.
@@ -152,7 +171,7 @@ Partial Public Class BuildingProjectWizardPage1
 
     End Function
 
-    Private Sub BuildingProjectWizardPage1_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The project list always lives in Projects.xml under the application's startup
         ' folder, and OpenProjectDialog saves to this same path.

@@ -50,7 +50,7 @@ Partial Public Class BuildingProjectWizardPage2
         End Select
     End Function
 
-    Private Sub BuildingProjectWizardPage2_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Dim aw As Integer = Me.ClientRectangle.Width / 2
     End Sub
 
@@ -183,7 +183,7 @@ Partial Public Class BuildingProjectWizardPage2
         ' The TypeConverter parses the combo's display text as an enum member name, so the text
         ' must exactly match a RoofTypes name or the conversion throws.
         Select Case CType(typeConv.ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes)
-            Case BuildingDimensions.RoofTypes.DuoRoof
+            Case BuildingDimensions.RoofTypes.DuoPitched
                 If txtFace1RoofPitch.Value < 0 Then
                     ShowImage("NoFrames_3DuoNeg.png")
                 ElseIf txtFace1RoofPitch.Value >= 0 Then
@@ -194,10 +194,10 @@ Partial Public Class BuildingProjectWizardPage2
                 End If
             ' All four flat roof variants share one picture because their frame layout is drawn
             ' the same way.
-            Case BuildingDimensions.RoofTypes.FlatRoofCurvedEaves, BuildingDimensions.RoofTypes.FlatRoofMansard, BuildingDimensions.RoofTypes.FlatRoofParapets, _
-                 BuildingDimensions.RoofTypes.FlatRoofSharpEaves
+            Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves, BuildingDimensions.RoofTypes.FlatWithMansardEaves, BuildingDimensions.RoofTypes.FlatWithParapets, _
+                 BuildingDimensions.RoofTypes.FlatWithSharpEaves
                 ShowImage("NoFrames_3Flat.png")
-            Case BuildingDimensions.RoofTypes.HippedRoof
+            Case BuildingDimensions.RoofTypes.Hipped
                 If txtRoofPitches.Value < 0 Then
                     ShowImage("NoFrames_3HippedNeg.png")
                 ElseIf txtRoofPitches.Value >= 0 Then
@@ -205,7 +205,7 @@ Partial Public Class BuildingProjectWizardPage2
                 Else
                     ShowImage(Nothing)
                 End If
-            Case BuildingDimensions.RoofTypes.MonoRoof
+            Case BuildingDimensions.RoofTypes.MonoPitched
                 ShowImage("NoFrames_3Mono.png")
         End Select
     End Sub
@@ -225,7 +225,7 @@ Partial Public Class BuildingProjectWizardPage2
             ' Only DuoRoof uses two face pitches and only HippedRoof uses the single hipped pitch;
             ' every other type uses the single roof pitch. Eaves radius, parapet height and
             ' mansard slope each belong to exactly one flat roof variant.
-            Case BuildingDimensions.RoofTypes.DuoRoof
+            Case BuildingDimensions.RoofTypes.DuoPitched
                 SwitchRoofPitch(False)
                 SwitchFacePitch(True)
                 SwitchRoofPitches(False)
@@ -240,7 +240,7 @@ Partial Public Class BuildingProjectWizardPage2
                 txtApexHeight.Tag = "DuoRoofApexHeight.png"
                 txtWallHeight.Tag = "DuoRoofWallHeight.png"
                 txtGableHeight.Tag = "DuoRoofGableHeight.png"
-            Case BuildingDimensions.RoofTypes.FlatRoofCurvedEaves
+            Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                 SwitchRoofPitch(True)
                 SwitchFacePitch(False)
                 SwitchRoofPitches(False)
@@ -255,7 +255,7 @@ Partial Public Class BuildingProjectWizardPage2
                 txtApexHeight.Tag = "FlatRoofCurvedEavesApexHeight.png"
                 txtWallHeight.Tag = "FlatRoofCurvedEavesWallHeight.png"
                 txtGableHeight.Tag = "FlatRoofCurvedEavesGableHeight.png"
-            Case BuildingDimensions.RoofTypes.FlatRoofMansard
+            Case BuildingDimensions.RoofTypes.FlatWithMansardEaves
                 SwitchRoofPitch(True)
                 SwitchFacePitch(False)
                 SwitchRoofPitches(False)
@@ -270,7 +270,7 @@ Partial Public Class BuildingProjectWizardPage2
                 txtApexHeight.Tag = "FlatRoofMansardApexHeight.png"
                 txtWallHeight.Tag = "FlatRoofMansardWallHeight.png"
                 txtGableHeight.Tag = "FlatRoofMansardGableHeight.png"
-            Case BuildingDimensions.RoofTypes.FlatRoofParapets
+            Case BuildingDimensions.RoofTypes.FlatWithParapets
                 SwitchRoofPitch(True)
                 SwitchFacePitch(False)
                 SwitchRoofPitches(False)
@@ -285,7 +285,7 @@ Partial Public Class BuildingProjectWizardPage2
                 txtApexHeight.Tag = "FlatRoofParapetsApexHeight.png"
                 txtWallHeight.Tag = "FlatRoofParapetsWallHeight.png"
                 txtGableHeight.Tag = "FlatRoofParapetsGableHeight.png"
-            Case BuildingDimensions.RoofTypes.FlatRoofSharpEaves
+            Case BuildingDimensions.RoofTypes.FlatWithSharpEaves
                 SwitchRoofPitch(True)
                 SwitchFacePitch(False)
                 SwitchRoofPitches(False)
@@ -299,7 +299,7 @@ Partial Public Class BuildingProjectWizardPage2
                 txtApexHeight.Tag = "FlatRoofSharpApexHeight.png"
                 txtWallHeight.Tag = "FlatRoofSharpWallHeight.png"
                 txtGableHeight.Tag = "FlatRoofSharpGableHeight.png"
-            Case BuildingDimensions.RoofTypes.HippedRoof
+            Case BuildingDimensions.RoofTypes.Hipped
                 SwitchRoofPitch(False)
                 SwitchFacePitch(False)
                 SwitchRoofPitches(True)
@@ -313,7 +313,7 @@ Partial Public Class BuildingProjectWizardPage2
                 txtFace13Length.Tag = "HippedFaces1and3.png"
                 txtWallHeight.Tag = "HippedRoofWallHeight.png"
                 txtGableHeight.Tag = "HippedRoofGableHeight.png"
-            Case BuildingDimensions.RoofTypes.MonoRoof
+            Case BuildingDimensions.RoofTypes.MonoPitched
                 SwitchRoofPitch(True)
                 SwitchFacePitch(False)
                 SwitchRoofPitches(False)
@@ -337,7 +337,7 @@ Partial Public Class BuildingProjectWizardPage2
         ' other than the first entry, and face pitches more than 10 degrees apart. For example,
         ' pitches of 5 and 18 differ by 13, which gives the warning, while 5 and 15 differ by
         ' exactly 10 and clear the footer.
-        If CType(typeConv.ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.DuoRoof AndAlso _
+        If CType(typeConv.ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.DuoPitched AndAlso _
         cboNoFrames.SelectedIndex <> 0 AndAlso CDbl(Math.Abs(txtFace1RoofPitch.Value - txtFace3RoofPitch.Value)) > 10 Then
             FooterText = "Warning: The wind coefficients in the software are based on a maximum difference in roof pitches of 10 degrees. You should enter the Cpe values manually by selecting ‘Override Calculated Pressure Coefficients’ in the ‘External Wind Pressure Coefficients’ screen."
         Else
@@ -398,12 +398,12 @@ Partial Public Class BuildingProjectWizardPage2
     ''' </summary>
     Private Sub RenderUniversalBeamGraphic(ByVal cmb As System.Windows.Forms.ComboBox)
         Dim uc As UniversalBeamSection = CType(cmb.SelectedItem, UniversalBeamSection)
-        Dim gObj As GraphicObject = New UniversalBeamElevationGraphic(0, _
+        Dim gObj As GraphicObject = New UniversalBeamElevationGraphic(New Evriria.Drawing.Point3DR(0, _
                                 0, _
+                                0), _
+                                New Evriria.Drawing.Point3DR(0, _
                                 0, _
-                                0, _
-                                0, _
-                                0, _
+                                0), _
                                 uc.SectionDepth_mm, _
                                 uc.FlangeWidth_mm, _
                                 uc.FlangeThickness_mm, _

@@ -229,7 +229,7 @@ Partial Public Class BuildingProjectWizardPage2
             Dim w As System.ComponentModel.TypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes))
             ' The roof type is read again from the combo text, so the pitch rule follows what is
             ' on screen, not the saved value.
-            If CType(w.ConvertFromString(Me.cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.Hipped_Roof Then
+            If CType(w.ConvertFromString(Me.cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.Hipped Then
                 If Me.txtRoofPitch.Value >= 5 AndAlso Me.txtRoofPitch.Value <= 75 Then
                     Return True
                 Else
@@ -286,7 +286,7 @@ Partial Public Class BuildingProjectWizardPage2
     ''' NextValidation. It then shows or clears the duo-pitch warning, raises NextStateChanged with
     ''' NextButton, and puts focus on the roof type combo.
     ''' </summary>
-    Private Sub BuildingProjectWizardPage2_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage2_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ShowWindow
         Dim BD As BuildingDimensions = Project.SharedInstance.BuildingDimensions
         Dim w As System.ComponentModel.TypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes))
         Dim i As Integer
@@ -383,7 +383,7 @@ Partial Public Class BuildingProjectWizardPage2
         ' example, 15 and 3 differ by 12 and show it, while 15 and 5 differ by exactly 10 and
         ' clear it. The same test appears in the three handlers below, so all four must be changed
         ' together.
-        If CType(w.ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.Duo_Pitch_Roof AndAlso _
+        If CType(w.ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.DuoPitched AndAlso _
            Me.cboNoFrames.SelectedIndex <> 0 AndAlso Math.Abs(txtFace1RoofPitch.Value - txtFace3RoofPitch.Value) > 10 Then
             FooterText = "Warning: The wind coefficients in the software are based on a maximum difference in roof pitches of 10 degrees. You should enter the Cpe values manually by selecting ‘Override Calculated Pressure Coefficients’ in the ‘External Wind Pressure Coefficients’ screen."
         Else
@@ -417,7 +417,7 @@ Partial Public Class BuildingProjectWizardPage2
             InternalEavesBeamOffsetTextBox.Enabled = True
         End If
 
-        If CType(System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes)).ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.Duo_Pitch_Roof AndAlso _
+        If CType(System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes)).ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.DuoPitched AndAlso _
            Me.cboNoFrames.SelectedIndex <> 0 AndAlso Math.Abs(txtFace1RoofPitch.Value - txtFace3RoofPitch.Value) > 10 Then
             FooterText = "Warning: The wind coefficients in the software are based on a maximum difference in roof pitches of 10 degrees. You should enter the Cpe values manually by selecting ‘Override Calculated Pressure Coefficients’ in the ‘External Wind Pressure Coefficients’ screen."
         Else
@@ -490,7 +490,7 @@ Partial Public Class BuildingProjectWizardPage2
     ''' pitch boxes.
     ''' </summary>
     Private Sub txtFace1RoofPitch_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFace3RoofPitch.Leave
-        If CType(System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes)).ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.Duo_Pitch_Roof AndAlso _
+        If CType(System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes)).ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.DuoPitched AndAlso _
            Me.cboNoFrames.SelectedIndex <> 0 AndAlso Math.Abs(txtFace1RoofPitch.Value - txtFace3RoofPitch.Value) > 10 Then
             FooterText = "Warning: The wind coefficients in the software are based on a maximum difference in roof pitches of 10 degrees. You should enter the Cpe values manually by selecting ‘Override Calculated Pressure Coefficients’ in the ‘External Wind Pressure Coefficients’ screen."
         Else
@@ -502,7 +502,7 @@ Partial Public Class BuildingProjectWizardPage2
     ''' Runs when txtFace1RoofPitch loses focus. It uses the same warning test as the handler above.
     ''' </summary>
     Private Sub txtFace3RoofPitch_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFace1RoofPitch.Leave
-        If CType(System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes)).ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.Duo_Pitch_Roof AndAlso _
+        If CType(System.ComponentModel.TypeDescriptor.GetConverter(GetType(BuildingDimensions.RoofTypes)).ConvertFromString(cmbRoofType.Text), BuildingDimensions.RoofTypes) = BuildingDimensions.RoofTypes.DuoPitched AndAlso _
            Me.cboNoFrames.SelectedIndex <> 0 AndAlso Math.Abs(txtFace1RoofPitch.Value - txtFace3RoofPitch.Value) > 10 Then
             FooterText = "Warning: The wind coefficients in the software are based on a maximum difference in roof pitches of 10 degrees. You should enter the Cpe values manually by selecting ‘Override Calculated Pressure Coefficients’ in the ‘External Wind Pressure Coefficients’ screen."
         Else

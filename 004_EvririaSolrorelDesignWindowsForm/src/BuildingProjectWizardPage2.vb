@@ -82,4 +82,27 @@ Partial Public Class BuildingProjectWizardPage2
     ''' </summary>
     Private _sections As Evriria.Solrorel.Sections.Sections
 
+    Public Sub New()
+        MyBase.New(2, 1, 3, "Building Project Wizard", "Building Dimensions", "Enter the dimensions of the building's roof and walls")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Fills the combos that ShowWindow selects from: one to ten frames, the catalogue's
+        ' universal beams for the rafters, and its beams and columns for the wall columns.
+        _sections = Evriria.Solrorel.Sections.Sections.SharedInstance
+        For frames As Integer = 1 To 10
+            cboNoFrames.Items.Add(frames.ToString)
+        Next
+        For Each section As Object In _sections.UniversalBeamSections
+            cmbRoofRafterSection.Items.Add(section)
+            cboOuterWallColumnSection.Items.Add(section)
+            cboInnerWallColumnSection.Items.Add(section)
+        Next
+        For Each section As Object In _sections.UniversalColumnSections
+            cboOuterWallColumnSection.Items.Add(section)
+            cboInnerWallColumnSection.Items.Add(section)
+        Next
+    End Sub
+
 End Class

@@ -377,7 +377,7 @@ Public Class BuildingProjectWizardPage3
             prjBB = prjBD.BuildingDimensionsFrames(0).BuildingBays
             ' Only the duopitch gable roof has bays across the building; for other roofs the
             ' across count is shown as 0 and its grid is unbound.
-            If prjBD.RoofType = BuildingDimensions.RoofTypes.BasicDuopitchGableRoof Then
+            If prjBD.RoofType = BuildingDimensions.RoofTypes.DuoPitched Then
                 txtBaysAcross.Enabled = True
                 dgAcross.Enabled = True
                 txtBaysAcross.Text = prjBB.NumberOfBaysAcrossTheBuilding.ToString
@@ -474,9 +474,9 @@ Public Class BuildingProjectWizardPage3
         ' Re-read so the roof type, pitches and heights reflect the current project state.
         prjBD = Project.SharedInstance.BuildingDimensions()
         Select Case prjBD.RoofType
-            Case BuildingDimensions.RoofTypes.BasicMonopitchLeanAwayFromArrisRoof
+            Case BuildingDimensions.RoofTypes.MonoPitched
                 bg = New Evriria.Solrorel.Design.Controls.BayGraphic(txtBaysAlong.Value, 0, BDimensions_mm, txtBaysAcross.Value, 0, ADimensions_mm, prjBD.BuildingDimensionsFrames.Item(0).Length_mm, prjBD.BuildingDimensionsFrames.Item(0).Width_mm, CInt(prjBD.RoofPitch_degrees), CInt(prjBD.Face1RoofPitch_degrees), CInt(prjBD.Face3RoofPitch_degrees), prjBD.WallHeight_mm, prjBD.ApexHeight_mm, prjBD.RoofType, prjBD.HippedRoofPitch_degrees)
-            Case BuildingDimensions.RoofTypes.BasicDuopitchGableRoof
+            Case BuildingDimensions.RoofTypes.DuoPitched
                 bg = New Evriria.Solrorel.Design.Controls.BayGraphic(txtBaysAlong.Value, 0, BDimensions_mm, txtBaysAcross.Value, 0, ADimensions_mm, prjBD.BuildingDimensionsFrames.Item(0).Length_mm, prjBD.BuildingDimensionsFrames.Item(0).Width_mm, CInt(prjBD.RoofPitch_degrees), CInt(prjBD.Face1RoofPitch_degrees), CInt(prjBD.Face3RoofPitch_degrees), prjBD.WallHeight_mm, prjBD.ApexHeight_mm, prjBD.RoofType, prjBD.HippedRoofPitch_degrees)
             Case Else
                 bg = New Evriria.Solrorel.Design.Controls.BayGraphic(txtBaysAlong.Value, 0, BDimensions_mm, txtBaysAcross.Value, 0, ADimensions_mm, prjBD.BuildingDimensionsFrames.Item(0).Length_mm, prjBD.BuildingDimensionsFrames.Item(0).Width_mm, CInt(prjBD.RoofPitch_degrees), CInt(prjBD.Face1RoofPitch_degrees), CInt(prjBD.Face3RoofPitch_degrees), prjBD.WallHeight_mm, prjBD.ApexHeight_mm, prjBD.RoofType, prjBD.HippedRoofPitch_degrees)

@@ -28,6 +28,14 @@ Public Class BuildingProjectWizardPage5
     Dim bDurationEnabled As Boolean
 #End Region
 
+    Public Sub New()
+        MyBase.New(5, 4, 6, "Building Project Wizard", "Site Details", "Enter the details of the building's site, or override the calculated wind loads")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
 #Region " Private Method "
 
     ''' <summary>
@@ -320,7 +328,7 @@ Public Class BuildingProjectWizardPage5
     ''' change handlers that fire while the combos and check box are filled write the same values
     ''' straight back to the Site instead of being skipped.
     ''' </summary>
-    Private Sub BuildingProjectWizardPage4_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage4_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ShowWindow
 
         prjSite = Project.SharedInstance.Site
 
@@ -676,7 +684,7 @@ Public Class BuildingProjectWizardPage5
                 lblStartMonth.Enabled = False
                 cmbStartMonth.Enabled = False
                 cmbStartMonth.SelectedIndex = 0
-            Case Projects.Site.Durations.WinterMonths, Projects.Site.Durations.SummerMonths
+            Case Projects.Site.Durations.Winter, Projects.Site.Durations.Summer
                 cmbStartMonth.Enabled = False
                 lblStartMonth.Enabled = False
                 cmbStartMonth.SelectedIndex = -1

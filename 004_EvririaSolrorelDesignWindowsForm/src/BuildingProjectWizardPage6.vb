@@ -18,6 +18,14 @@ Public Class BuildingProjectWizardPage6
     ''' </summary>
     Private prjWinds As Projects.DynamicPressureWindDirections
 
+    Public Sub New()
+        MyBase.New(6, 5, 7, "Building Project Wizard", "Dynamic Wind Pressures", "View the roof dynamic wind pressures for each wind direction, or override them")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
     ' wizard control handlers
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         ' keyData combines the key with its modifiers, so Tab and Shift+Tab are separate cases.
@@ -283,7 +291,7 @@ Public Class BuildingProjectWizardPage6
         End If
     End Function
 
-    Private Sub BuildingProjectWizardPage5_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage5_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ShowWindow
         ' Tells the host to show the Next button for this page.
         OnNextStateChanged(New NextStateChangedEventArgs(Windows.Forms.NextState.NextButton))
 

@@ -27,6 +27,14 @@ Public Class BuildingProjectWizardPage7
     ''' </summary>
     Private prjEPCO As ExternalPressureCoefficients
 
+    Public Sub New()
+        MyBase.New(7, 6, 8, "Building Project Wizard", "External Wind Pressure Coefficients", "View the external wind pressure coefficients of each frame's roof zones, or override them")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
     ''' <summary>
     ''' Returning True consumes the key so the default focus change does not happen; returning False
     ''' lets Windows Forms move focus normally.
@@ -173,7 +181,7 @@ Public Class BuildingProjectWizardPage7
     ''' builds the table styles, picks the diagram, restores the override state and sets or clears
     ''' the pitch warning.
     ''' </summary>
-    Private Sub BuildingProjectWizardPage6_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage6_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ShowWindow
 
         OnNextStateChanged(New NextStateChangedEventArgs(Windows.Forms.NextState.NextButton))
         prjEPCO = Project.SharedInstance.ExternalPressureCoefficients
@@ -231,7 +239,7 @@ Public Class BuildingProjectWizardPage7
         ' The warning appears only for duo roofs with more than one frame whose face 1 and face 3
         ' pitches differ by more than 10 degrees. For example, 15 and 3 differ by 12 and show it,
         ' while 12 and 5 differ by 7 and clear it.
-        If Project.SharedInstance.BuildingDimensions.RoofType = BuildingDimensions.RoofTypes.Duo Then
+        If Project.SharedInstance.BuildingDimensions.RoofType = BuildingDimensions.RoofTypes.DuoPitched Then
             If (Project.SharedInstance.BuildingDimensions.NumberOfFrames <> 1 AndAlso
                 Math.Abs(Project.SharedInstance.BuildingDimensions.Face1RoofPitch_degrees - Project.SharedInstance.BuildingDimensions.Face3RoofPitch_degrees) > 10.0F) Then
                 FooterText = "Warning: The wind coefficients in the software are based on a maximum difference in roof pitches of 10 degrees. You should enter the Cpe values manually by selecting ‘Override Calculated Pressure Coefficients’ at the top of this screen."
@@ -329,7 +337,7 @@ Public Class BuildingProjectWizardPage7
 
         ' Duo roofs use their own zone label column type. Both variants are read-only, 50 wide and
         ' bound to ZoneString.
-        If Project.SharedInstance.BuildingDimensions.RoofType = BuildingDimensions.RoofTypes.Duo Then
+        If Project.SharedInstance.BuildingDimensions.RoofType = BuildingDimensions.RoofTypes.DuoPitched Then
             ZoneColumn = New DataGridDuoZoneLabelColumn()
             With ZoneColumn
                 .MappingName = "ZoneString"
@@ -532,7 +540,7 @@ Public Class BuildingProjectWizardPage7
 
         If Project IsNot Nothing Then
             Select Case Project.BuildingDimensions.RoofType
-                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.Duo
+                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.DuoPitched
                     ResourceName = "Duo"
 
                     'Project is negative pitch (upside down)
@@ -610,15 +618,15 @@ Public Class BuildingProjectWizardPage7
                         End If
                     End If
 
-                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.Curved
+                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                     ' Flat roof variants are named only by edge type and face number. For example,
                     ' tab 2 on a parapet roof gives FlatRoofParapetFace2.
                     ResourceName = String.Format("FlatRoofCurvedFace{0}", tabFaces.SelectedIndex + 1)
-                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.Mansard
+                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.FlatWithMansardEaves
                     ResourceName = String.Format("FlatRoofMansardFace{0}", tabFaces.SelectedIndex + 1)
-                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.Parapet
+                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.FlatWithParapets
                     ResourceName = String.Format("FlatRoofParapetFace{0}", tabFaces.SelectedIndex + 1)
-                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.Sharp
+                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.FlatWithSharpEaves
                     ResourceName = String.Format("FlatRoofSharpFace{0}", tabFaces.SelectedIndex + 1)
                 Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.Hipped
                     ResourceName = "Hipped"
@@ -630,7 +638,7 @@ Public Class BuildingProjectWizardPage7
                         ResourceName = String.Format("{0}PlusFace{1}", ResourceName, tabFaces.SelectedIndex + 1)
                     End If
 
-                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.MonoPitch
+                Case Evriria.Solrorel.Design.Projects.BuildingDimensions.RoofTypes.MonoPitched
                     ResourceName = String.Format("MonoFace{0}", tabFaces.SelectedIndex + 1)
 
             End Select

@@ -16,6 +16,14 @@ Public Class BuildingProjectWizardPage8
     ''' </summary>
     Dim prjIPCO As InternalPressureCoefficients
 
+    Public Sub New()
+        MyBase.New(8, 7, 9, "Building Project Wizard", "Internal Wind Pressure Coefficients", "Enter the internal wind pressure coefficients of each frame")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
     ''' <summary>
     ''' Returning True marks the key as handled. Each branch moves focus itself, giving the order
     ''' frame, volume, tabs, Cpi (Pressure), Cpi (Suction), option links, then the container's Next
@@ -104,15 +112,15 @@ Public Class BuildingProjectWizardPage8
     ''' cmbFrame.SelectedIndex is set, because that assignment raises SelectedIndexChanged, which
     ''' reads prjIPCO and binds the grids.
     ''' </summary>
-    Private Sub BuildingProjectWizardPage6_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage6_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ShowWindow
         OnNextStateChanged(New NextStateChangedEventArgs(NextState.NextButton))
         prjIPCO = Project.SharedInstance.InternalPressureCoefficients
 
         If prjIPCO.InternalPressureCoefficientFrames.Count > 0 Then
             cmbFrame.Items.Clear()
-            ' Canopy structures get no wall-permeability options, so the whole option panel is
+            ' Open (canopy) structures get no wall-permeability options, so the whole option panel is
             ' hidden.
-            If Project.SharedInstance.BuildingDimensions.TypeOfStructure = BuildingDimensions.StructureTypes.CanopyStructure Then
+            If Project.SharedInstance.BuildingDimensions.TypeOfStructure = BuildingDimensions.StructureTypes.OpenBuilding Then
                 Panel1.Visible = False
             Else
                 Panel1.Visible = True

@@ -17,6 +17,14 @@ Public Class BuildingProjectWizardPage9
     ''' </summary>
     Dim prjRoof As OverallAppliedWindLoads
 
+    Public Sub New()
+        MyBase.New(9, 8, 10, "Building Project Wizard", "Overall Applied Wind Loads", "View the overall applied wind loads of each frame's roof zones")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
     ''' <summary>
     ''' Keeps Tab and Shift+Tab moving between this page and the host's buttons; in every other case
     ''' the function ends without a Return, so it yields False and the key is left unhandled here.
@@ -110,7 +118,7 @@ Public Class BuildingProjectWizardPage9
     ''' Prepares the page each time it is shown: Finish is offered, frames and grids are filled when
     ''' wind loads exist, and the checkbox and footer are synced from the project.
     ''' </summary>
-    Private Sub BuildingProjectWizardPage6_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BuildingProjectWizardPage6_ShowWindow(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ShowWindow
 
         ' set the Dialog Box Availability
         OnNextStateChanged(New NextStateChangedEventArgs(NextState.FinishButton))
@@ -272,7 +280,7 @@ Public Class BuildingProjectWizardPage9
         Dim Dcol As DataGridColumnStyle
         ' Duo roofs get their own zone label column type; every other roof type uses the standard
         ' label column.
-        If Project.SharedInstance.BuildingDimensions.RoofType = BuildingDimensions.RoofTypes.Duo Then
+        If Project.SharedInstance.BuildingDimensions.RoofType = BuildingDimensions.RoofTypes.DuoPitched Then
             Dcol = New DataGridDuoZoneLabelColumn
 
             With Dcol
@@ -356,7 +364,7 @@ Public Class BuildingProjectWizardPage9
         If Not prj Is Nothing Then
             With prj.BuildingDimensions
                 Select Case prj.BuildingDimensions.RoofType
-                    Case BuildingDimensions.RoofTypes.Duo
+                    Case BuildingDimensions.RoofTypes.DuoPitched
                         resourceName = "Duo"
                         ' A negative Face1 pitch selects the Minus set; zero pitch falls through
                         ' both tests and keeps the bare prefix, giving Duo.png.
@@ -426,15 +434,15 @@ Public Class BuildingProjectWizardPage9
                                 End Select
                             End If
                         End If
-                    Case BuildingDimensions.RoofTypes.FlatCurved
+                    Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                         ' Flat roof diagrams depend only on the face, e.g. tab 2 on a parapet roof
                         ' gives FlatRoofParapetFace2.png.
                         resourceName = String.Format("FlatRoofCurvedFace{0}", tabFaces.SelectedIndex + 1)
-                    Case BuildingDimensions.RoofTypes.FlatMansard
+                    Case BuildingDimensions.RoofTypes.FlatWithMansardEaves
                         resourceName = String.Format("FlatRoofMansardFace{0}", tabFaces.SelectedIndex + 1)
-                    Case BuildingDimensions.RoofTypes.FlatParapet
+                    Case BuildingDimensions.RoofTypes.FlatWithParapets
                         resourceName = String.Format("FlatRoofParapetFace{0}", tabFaces.SelectedIndex + 1)
-                    Case BuildingDimensions.RoofTypes.FlatSharp
+                    Case BuildingDimensions.RoofTypes.FlatWithSharpEaves
                         resourceName = String.Format("FlatRoofSharpFace{0}", tabFaces.SelectedIndex + 1)
                     Case BuildingDimensions.RoofTypes.Hipped
                         resourceName = "Hipped"
@@ -445,7 +453,7 @@ Public Class BuildingProjectWizardPage9
                         ElseIf .HippedRoofPitch_degrees > 0 Then
                             resourceName = String.Format("{0}PlusFace{1}", resourceName, tabFaces.SelectedIndex + 1)
                         End If
-                    Case BuildingDimensions.RoofTypes.Mono
+                    Case BuildingDimensions.RoofTypes.MonoPitched
                         resourceName = String.Format("MonoFace{0}", tabFaces.SelectedIndex + 1)
                 End Select
                 ' The extension is added for every roof type after the Select.

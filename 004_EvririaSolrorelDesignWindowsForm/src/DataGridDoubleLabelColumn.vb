@@ -15,13 +15,13 @@ Public Class DataGridDoubleLabelColumn
     ''' <summary>
     ''' Fill colour, applied only when _useBackColor is True. It is Gray by default.
     ''' </summary>
-    Private _BackColor As Drawing.Color = Drawing.Color.Gray
+    Private _BackColor As Color = Color.Gray
     Private _useBackColor As Boolean = False
     Private _useForeColor As Boolean = False
     ''' <summary>
     ''' Text colour, applied only when _useForeColor is True.
     ''' </summary>
-    Private _ForeColor As Drawing.Color = Drawing.Color.Black
+    Private _ForeColor As Color = Color.Black
     Private _AutoScale As Boolean = False
     ''' <summary>
     ''' Decimal places for numeric cells, 0 by default. Math.Round accepts only 0 to 15, so a value
@@ -47,11 +47,11 @@ Public Class DataGridDoubleLabelColumn
         End Set
     End Property
 
-    Public Property [BackColor]() As Drawing.Color
+    Public Property [BackColor]() As Color
         Get
             Return Me._BackColor
         End Get
-        Set(ByVal value As Drawing.Color)
+        Set(ByVal value As Color)
             Me._BackColor = value
         End Set
     End Property
@@ -74,11 +74,11 @@ Public Class DataGridDoubleLabelColumn
         End Set
     End Property
 
-    Public Property [ForeColor]() As Drawing.Color
+    Public Property [ForeColor]() As Color
         Get
             Return Me._ForeColor
         End Get
-        Set(ByVal value As Drawing.Color)
+        Set(ByVal value As Color)
             Me._ForeColor = value
         End Set
     End Property

@@ -29,31 +29,31 @@ Public Class DataGridDuoZoneLabelColumn
         ' D is checked before the row. Row 2 holding D gets (192,255,255), while row 2 holding
         ' anything else gets (192,255,192). The D colour does not appear in the row list below.
         If GetColumnValueAtRow(source, rowNum).ToString = "D" Then
-            BackColor = Drawing.Color.FromArgb(255, 192, 255, 255)
+            BackColor = Color.FromArgb(255, 192, 255, 255)
         Else
             ' Rows 0 to 8 each have their own colour and row 9 onwards is Gray, so a cell's colour
             ' follows where its row sits, not its label.
             Select Case rowNum
                 Case 0
-                    BackColor = Drawing.Color.FromArgb(255, 255, 192, 192)
+                    BackColor = Color.FromArgb(255, 255, 192, 192)
                 Case 1
-                    BackColor = Drawing.Color.FromArgb(255, 255, 255, 192)
+                    BackColor = Color.FromArgb(255, 255, 255, 192)
                 Case 2
-                    BackColor = Drawing.Color.FromArgb(255, 192, 255, 192)
+                    BackColor = Color.FromArgb(255, 192, 255, 192)
                 Case 3
-                    BackColor = Drawing.Color.FromArgb(255, 192, 192, 255)
+                    BackColor = Color.FromArgb(255, 192, 192, 255)
                 Case 4
-                    BackColor = Drawing.Color.FromArgb(255, 255, 192, 255)
+                    BackColor = Color.FromArgb(255, 255, 192, 255)
                 Case 5
-                    BackColor = Drawing.Color.FromArgb(255, 255, 64, 64)
+                    BackColor = Color.FromArgb(255, 255, 64, 64)
                 Case 6
-                    BackColor = Drawing.Color.FromArgb(255, 255, 255, 64)
+                    BackColor = Color.FromArgb(255, 255, 255, 64)
                 Case 7
-                    BackColor = Drawing.Color.FromArgb(255, 64, 255, 64)
+                    BackColor = Color.FromArgb(255, 64, 255, 64)
                 Case 8
-                    BackColor = Drawing.Color.FromArgb(255, 64, 255, 255)
+                    BackColor = Color.FromArgb(255, 64, 255, 255)
                 Case Else
-                    BackColor = Drawing.Color.Gray 'Back Colour
+                    BackColor = Color.Gray 'Back Colour
             End Select
         End If
 

@@ -15,13 +15,13 @@ Public Class DataGridPressureLabelColumn
     ''' <summary>
     ''' Fill colour, applied only when _useBackColor is True. It is Gray by default.
     ''' </summary>
-    Private _BackColor As Drawing.Color = Drawing.Color.Gray
+    Private _BackColor As Color = Color.Gray
     Private _useBackColor As Boolean = False
     Private _useForeColor As Boolean = False
     ''' <summary>
     ''' Text colour, applied only when _useForeColor is True.
     ''' </summary>
-    Private _ForeColor As Drawing.Color = Drawing.Color.Black
+    Private _ForeColor As Color = Color.Black
     Private _AutoScale As Boolean = False
 
     Public Property AutoScale() As Boolean
@@ -33,11 +33,11 @@ Public Class DataGridPressureLabelColumn
         End Set
     End Property
 
-    Public Property [BackColor]() As Drawing.Color
+    Public Property [BackColor]() As Color
         Get
             Return Me._BackColor
         End Get
-        Set(ByVal value As Drawing.Color)
+        Set(ByVal value As Color)
             Me._BackColor = value
         End Set
     End Property
@@ -60,11 +60,11 @@ Public Class DataGridPressureLabelColumn
         End Set
     End Property
 
-    Public Property [ForeColor]() As Drawing.Color
+    Public Property [ForeColor]() As Color
         Get
             Return Me._ForeColor
         End Get
-        Set(ByVal value As Drawing.Color)
+        Set(ByVal value As Color)
             Me._ForeColor = value
         End Set
     End Property

@@ -27,29 +27,29 @@ Public Class DataGridZoneLabelColumn
         Select Case GetColumnValueAtRow(source, rowNum).ToString()
 
             Case "A", "AU", "AL"
-                BackColor = Drawing.Color.FromArgb(255, 255, 192, 192)
+                BackColor = Color.FromArgb(255, 255, 192, 192)
             Case "B"
-                BackColor = Drawing.Color.FromArgb(255, 255, 255, 192)
+                BackColor = Color.FromArgb(255, 255, 255, 192)
             Case "C"
-                BackColor = Drawing.Color.FromArgb(255, 192, 255, 192)
+                BackColor = Color.FromArgb(255, 192, 255, 192)
             Case "D"
-                BackColor = Drawing.Color.FromArgb(255, 192, 255, 255)
+                BackColor = Color.FromArgb(255, 192, 255, 255)
             Case "E"
-                BackColor = Drawing.Color.FromArgb(255, 192, 192, 255)
+                BackColor = Color.FromArgb(255, 192, 192, 255)
             Case "F"
-                BackColor = Drawing.Color.FromArgb(255, 255, 192, 255)
+                BackColor = Color.FromArgb(255, 255, 192, 255)
             Case "G"
-                BackColor = Drawing.Color.FromArgb(255, 255, 64, 64)
+                BackColor = Color.FromArgb(255, 255, 64, 64)
             Case "H"
-                BackColor = Drawing.Color.FromArgb(255, 255, 255, 64)
+                BackColor = Color.FromArgb(255, 255, 255, 64)
             Case "I"
-                BackColor = Drawing.Color.FromArgb(255, 64, 255, 64)
+                BackColor = Color.FromArgb(255, 64, 255, 64)
             Case "J"
-                BackColor = Drawing.Color.FromArgb(255, 64, 255, 255)
+                BackColor = Color.FromArgb(255, 64, 255, 255)
             ' Any other text, including an empty cell or a label with surrounding spaces, is
             ' painted Gray.
             Case Else
-                BackColor = Drawing.Color.Gray 'Back Colour
+                BackColor = Color.Gray 'Back Colour
         End Select
 
         ' The base Paint is called only after BackColor is chosen, so the colour picked above is

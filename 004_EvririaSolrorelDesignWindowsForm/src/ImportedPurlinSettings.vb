@@ -133,11 +133,11 @@ Public Class ImportedPurlinSettings
         ' unchanged, which is False on a new form.
         Select Case importedPurlinsSystemType
             Case SystemTypes.DoubleSpanSleeved, _
-                 SystemTypes.heavyEndBayDoubleSpanLength
+                 SystemTypes.HeavyEndBayDoubleSpanLengths
                 _defaultSingleSpanLayout = False
             Case SystemTypes.SingleSpanSleeved, _
-                 SystemTypes.heavyEndBaySingleSpanLength, _
-                 SystemTypes.singleSpanLength
+                 SystemTypes.HeavyEndBaySingleSpanLengths, _
+                 SystemTypes.SingleSpanLengths
                 _defaultSingleSpanLayout = True
         End Select
 

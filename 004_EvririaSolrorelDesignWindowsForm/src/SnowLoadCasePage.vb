@@ -33,6 +33,18 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
     ''' </summary>
     Private ZoomAll As Boolean
 
+    Public Sub New()
+        MyBase.New(1, 0, 0, "Snow Load Case", "Snow Load Case", "Enter the details of the snow load case")
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' The location and drift type lists that the show handler selects from.
+        SetLocations()
+        SetDriftTypes()
+
+    End Sub
+
 #Region " Form Properties "
     ''' <summary>
     ''' False while the page loads its controls from the model. Setting combo text then raises
@@ -132,7 +144,7 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
         cboDriftScenario.Items.Clear()
 
         Select Case Evriria.Solrorel.Design.Projects.Project.SharedInstance.BuildingDimensions.RoofType
-            Case Projects.BuildingDimensions.RoofTypes.DoublePitch, Projects.BuildingDimensions.RoofTypes.FlatRoofUsingTrapezoidalSheeting, Projects.BuildingDimensions.RoofTypes.MonoPitchedJunction, Projects.BuildingDimensions.RoofTypes.Parapet
+            Case Projects.BuildingDimensions.RoofTypes.DuoPitched, Projects.BuildingDimensions.RoofTypes.FlatWithSharpEaves, Projects.BuildingDimensions.RoofTypes.FlatWithMansardEaves, Projects.BuildingDimensions.RoofTypes.FlatWithCurvedEaves, Projects.BuildingDimensions.RoofTypes.FlatWithParapets
                 If cboDriftType.Text = "Drift Across Building" Then
                     cboDriftScenario.Items.Add("Snow behind parapet at eaves")
                     cboDriftScenario.Items.Add("Snow in area of abrupt change of height")
@@ -141,7 +153,7 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
                     cboDriftScenario.Items.Add("Snow drift behind parapet")
                 End If
 
-            Case Projects.BuildingDimensions.RoofTypes.MonoPitch, Projects.BuildingDimensions.RoofTypes.MultiSpanSawTooth
+            Case Projects.BuildingDimensions.RoofTypes.MonoPitched
 
                 If cboDriftType.Text = "Drift Across Building" Then
                     cboDriftScenario.Items.Add("Snow behind parapet at eaves")
@@ -160,7 +172,7 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
     ''' first, because the drift type decides which scenarios UpdateControls can select. The
     ''' initialized flag is raised only after every control holds model values.
     ''' </summary>
-    Private Sub BuildingProjectWizardPage4_ShowWindow(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BuildingProjectWizardPage4_ShowWindow(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.ShowWindow
         'Sets the next button
         OnNextStateChanged(New NextStateChangedEventArgs(NextState.NextButton))
 
@@ -225,15 +237,15 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
 
         Select Case Scenario
             Case "Drift in valleys multispan roof"
-                Return Projects.SnowLoadCase.DriftScenarios.DriftInValleysMultispan
+                Return Projects.SnowLoadCase.DriftScenarios.DriftInValleysMultispanRoof
             Case "Snow behind parapet at eaves"
-                Return Projects.SnowLoadCase.DriftScenarios.SnowBehindParapetAtEavers
+                Return Projects.SnowLoadCase.DriftScenarios.SnowBehindParapetAtEaves
             Case "Snow in area of abrupt change of height, pitched roof"
                 Return Projects.SnowLoadCase.DriftScenarios.SnowInAreaOfAbruptChangeOfHeightPitchedRoof
             Case "Snow in area of abrupt change of height"
-                Return Projects.SnowLoadCase.DriftScenarios.SnowInAreaOfAbrubtChangeOfHeightFlatOrMonoPitch
+                Return Projects.SnowLoadCase.DriftScenarios.SnowInAreaOfAbruptChangeOfHeightFlatOrMonopitchRoof
             Case "Snow drift behind parapet"
-                Return Projects.SnowLoadCase.DriftScenarios.SnowDriftBehindParapet
+                Return Projects.SnowLoadCase.DriftScenarios.SnowDriftBehindParapetFlatRoof
             Case "Significant obstruction on flat roof"
                 Return Projects.SnowLoadCase.DriftScenarios.SignificantObstructionOnFlatRoof
             Case "Significant obstruction on pitched roof"
@@ -290,11 +302,11 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
     ''' </summary>
     Private Function DriftScenarioText() As String
         Select Case prjSnowLoadCase.DriftScenario
-            Case Projects.SnowLoadCase.DriftScenarios.DriftInValleysMultispan : Return "Drift in valleys multispan roof"
-            Case Projects.SnowLoadCase.DriftScenarios.SnowBehindParapetAtEavers : Return "Snow behind parapet at eaves"
+            Case Projects.SnowLoadCase.DriftScenarios.DriftInValleysMultispanRoof : Return "Drift in valleys multispan roof"
+            Case Projects.SnowLoadCase.DriftScenarios.SnowBehindParapetAtEaves : Return "Snow behind parapet at eaves"
             Case Projects.SnowLoadCase.DriftScenarios.SnowInAreaOfAbruptChangeOfHeightPitchedRoof : Return "Snow in area of abrupt change of height, pitched roof"
-            Case Projects.SnowLoadCase.DriftScenarios.SnowInAreaOfAbrubtChangeOfHeightFlatOrMonoPitch : Return "Snow in area of abrupt change of height"
-            Case Projects.SnowLoadCase.DriftScenarios.SnowDriftBehindParapet : Return "Snow drift behind parapet"
+            Case Projects.SnowLoadCase.DriftScenarios.SnowInAreaOfAbruptChangeOfHeightFlatOrMonopitchRoof : Return "Snow in area of abrupt change of height"
+            Case Projects.SnowLoadCase.DriftScenarios.SnowDriftBehindParapetFlatRoof : Return "Snow drift behind parapet"
             Case Projects.SnowLoadCase.DriftScenarios.SignificantObstructionOnFlatRoof : Return "Significant obstruction on flat roof"
             Case Projects.SnowLoadCase.DriftScenarios.SignificantObstructionOnPitchedRoof : Return "Significant obstruction on pitched roof"
             Case Projects.SnowLoadCase.DriftScenarios.SnowOnDoorcanopy : Return "Snow on door canopy"
@@ -357,7 +369,7 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
             maxHeight = 99999
             ' Drift along the building with snow drift behind a parapet caps Ho1 at 2500 mm
             ' instead of 99999.
-            If GetDriftType() = Projects.SnowLoadCase.DriftTypes.DriftAlongBuilding AndAlso GetDriftScenario() = Projects.SnowLoadCase.DriftScenarios.SnowDriftBehindParapet Then
+            If GetDriftType() = Projects.SnowLoadCase.DriftTypes.DriftAlongBuilding AndAlso GetDriftScenario() = Projects.SnowLoadCase.DriftScenarios.SnowDriftBehindParapetFlatRoof Then
                 maxHeight = 2500
             End If
             If Not ValidateTextBox(errorCount, errorMessage, lblHo1, txtHo1, 0, maxHeight) AndAlso firstInvalid Is Nothing Then firstInvalid = txtHo1
@@ -672,7 +684,7 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
     ''' Reapplies the current zoom mode after a resize, with the matching enabled state: the map
     ''' stays interactive and diagrams do not.
     ''' </summary>
-    Private Sub SnowLoadCasePage_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SnowLoadCasePage_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         DesignView1.NonPrintingAreaColor = Color.FromArgb(255, 196, 217, 253)
 
         If ZoomAll Then

@@ -199,7 +199,7 @@ Public Class BuildingReport
                 sImage = Me.GetImage(sImageLocation)
 
                 ' The picture is placed at the BuildingImage bookmark with a size of 200 by 100.
-                g.PopulateBookMarkWithImage("BuildingImage", sImage, New Drawing.SizeF(200, 100), False)
+                g.PopulateBookMarkWithImage("BuildingImage", sImage, New System.Drawing.SizeF(200, 100), False)
                 sImageLocation = String.Format("{0}.png", sImageLocation)
             End If
 
@@ -220,10 +220,10 @@ Public Class BuildingReport
             ' neither.
             Select Case Me.Project.BuildingDimensions.RoofType
 
-                Case BuildingDimensions.RoofTypes.Duo, _
-                      BuildingDimensions.RoofTypes.Eaves, _
+                Case BuildingDimensions.RoofTypes.DuoPitched, _
+                      BuildingDimensions.RoofTypes.FlatWithCurvedEaves, _
                       BuildingDimensions.RoofTypes.Mansard, _
-                      BuildingDimensions.RoofTypes.Parapet
+                      BuildingDimensions.RoofTypes.FlatWithParapets
 
                     g.PopulateBookMark("FooterSheetingDimension", String.Format("{0} mm", bd.RoofSheetingDimension_mm), False)
                     g.PopulateBookMark("FooterCladdingThickness", String.Format("{0} mm", bd.RoofCladdingThickness_mm), False)
@@ -231,8 +231,8 @@ Public Class BuildingReport
                     g.RemoveTextFromSection(BUILDING_DETAILS_SECTION_MSH_FOOTER)
 
                 Case BuildingDimensions.RoofTypes.Hipped, _
-                      BuildingDimensions.RoofTypes.MonoSharp, _
-                      BuildingDimensions.RoofTypes.ModHipped
+                      BuildingDimensions.RoofTypes.MonoPitched, _
+                      BuildingDimensions.RoofTypes.FlatWithSharpEaves
 
                     g.PopulateBookMark("MSHCladdingThickness", String.Format("{0} mm", bd.RoofCladdingThickness_mm), False)
                     g.PopulateBookMark("MSHRoofRafterSection", String.Format("{0}", bd.RoofRafterSectionName), False)
@@ -246,7 +246,7 @@ Public Class BuildingReport
             ' because their footer has none.
             Select Case Me.Project.BuildingDimensions.RoofType
 
-                Case BuildingDimensions.RoofTypes.Duo
+                Case BuildingDimensions.RoofTypes.DuoPitched
 
                     ' Pitches print with three decimals and at least one integer digit, so 5.5
                     ' becomes 5.500º and 0.25 becomes 0.250º.
@@ -258,7 +258,7 @@ Public Class BuildingReport
                     g.RemoveTextFromSection(4)
                     g.RemoveTextFromSection(3)
 
-                Case BuildingDimensions.RoofTypes.Eaves
+                Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves
 
                     g.PopulateBookMark("EavesRoofPitch", String.Format("{0:#0.000}º", bd.RoofPitch_degrees), False)
                     g.PopulateBookMark("EavesRadius", String.Format("{0} mm", bd.EavesRadius_mm), False)
@@ -278,7 +278,7 @@ Public Class BuildingReport
                     g.RemoveTextFromSection(3)
                     g.RemoveTextFromSection(2)
 
-                Case BuildingDimensions.RoofTypes.Parapet
+                Case BuildingDimensions.RoofTypes.FlatWithParapets
 
                     g.PopulateBookMark("ParapetRoofPitch", String.Format("{0:#0.000}º", bd.RoofPitch_degrees), False)
                     g.PopulateBookMark("ParaetHeight", String.Format("{0} mm", bd.ParapetHeight_mm), False)
@@ -298,7 +298,7 @@ Public Class BuildingReport
                     g.RemoveTextFromSection(3)
                     g.RemoveTextFromSection(2)
 
-                Case BuildingDimensions.RoofTypes.MonoSharp, BuildingDimensions.RoofTypes.ModHipped
+                Case BuildingDimensions.RoofTypes.MonoPitched, BuildingDimensions.RoofTypes.FlatWithSharpEaves
 
                     g.PopulateBookMark("MonoSharpRoofPitch", String.Format("{0:#0.000}º", bd.RoofPitch_degrees), False)
                     g.PopulateBookMark("MonoSharpSheetingDimension", String.Format("{0} mm", bd.RoofSheetingDimension_mm), False)
@@ -403,7 +403,7 @@ Public Class BuildingReport
             ' Duo adds two pitch items and every other type one; that count decides which column
             ' later roof items fall into.
             Select Case Me.Project.BuildingDimensions.RoofType
-                Case BuildingDimensions.RoofTypes.Duo
+                Case BuildingDimensions.RoofTypes.DuoPitched
                     PrintBuildingLine(e, PointOfOrigin, BUILDING_DETAILS_HEADER_8, String.Format("{0:#0.000}º", .Face1RoofPitch_degrees), Alignment, F10, NextLine, Ignore, LineNumber)
                     PrintBuildingLine(e, PointOfOrigin, BUILDING_DETAILS_HEADER_9, String.Format("{0:#0.000}º", .Face3RoofPitch_degrees), Alignment, F10, NextLine, Ignore, LineNumber)
                 Case BuildingDimensions.RoofTypes.Hipped
@@ -414,9 +414,9 @@ Public Class BuildingReport
 
             ' Parapet, Eaves and Mansard add one more item; other roof types add none.
             Select Case Me.Project.BuildingDimensions.RoofType
-                Case BuildingDimensions.RoofTypes.Parapet
+                Case BuildingDimensions.RoofTypes.FlatWithParapets
                     PrintBuildingLine(e, PointOfOrigin, BUILDING_DETAILS_HEADER_11, String.Format("{0} mm", .ParapetHeight_mm), Alignment, F10, NextLine, Ignore, LineNumber)
-                Case BuildingDimensions.RoofTypes.Eaves
+                Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                     PrintBuildingLine(e, PointOfOrigin, BUILDING_DETAILS_HEADER_12, String.Format("{0} mm", .EavesRadius_mm), Alignment, F10, NextLine, Ignore, LineNumber)
                 Case BuildingDimensions.RoofTypes.Mansard
                     PrintBuildingLine(e, PointOfOrigin, BUILDING_DETAILS_HEADER_13, String.Format("{0:#0.000}º", .MansardSlope_degrees), Alignment, F10, NextLine, Ignore, LineNumber)

@@ -374,7 +374,7 @@ Public Class ExternalWindPressureCoEfficientsReport
             Dim ImageBitMap As Bitmap
 
             ' The stream from GetResource is decoded into an image and cast to Bitmap.
-            ImageBitMap = CType(Drawing.Image.FromStream(GetResource(GetResourceName)), Bitmap)
+            ImageBitMap = CType(System.Drawing.Image.FromStream(GetResource(GetResourceName)), Bitmap)
 
             ' Check the size of the bitmap against the page size
             If Not e.PageSettings.Landscape Then
@@ -406,7 +406,7 @@ Public Class ExternalWindPressureCoEfficientsReport
             Select Case currentProject.BuildingDimensions.RoofType
                 ' Duo-pitch roofs choose by the sign of the face 1 pitch; at a pitch of exactly 0
                 ' the name stays Duo, giving Duo.png.
-                Case BuildingDimensions.RoofTypes.DuoPitchRoof
+                Case BuildingDimensions.RoofTypes.DuoPitched
 
                     ' duo pitch roof
                     returnValue = "Duo"
@@ -487,17 +487,17 @@ Public Class ExternalWindPressureCoEfficientsReport
                             End Select
                         End If
                     End If
-                Case BuildingDimensions.RoofTypes.FlatCurvedRoof
+                Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                     ' Flat roof variants have one diagram per face number, for example
                     ' FlatRoofCurvedFace2 for face 2.
                     returnValue = String.Format("FlatRoofCurvedFace{0}", Me._currentFaceNumber)
-                Case BuildingDimensions.RoofTypes.FlatMansardRoof
+                Case BuildingDimensions.RoofTypes.FlatWithMansardEaves
                     returnValue = String.Format("FlatRoofMansardFace{0}", Me._currentFaceNumber)
-                Case BuildingDimensions.RoofTypes.FlatParapetRoof
+                Case BuildingDimensions.RoofTypes.FlatWithParapets
                     returnValue = String.Format("FlatRoofParapetFace{0}", Me._currentFaceNumber)
-                Case BuildingDimensions.RoofTypes.FlatSharpRoof
+                Case BuildingDimensions.RoofTypes.FlatWithSharpEaves
                     returnValue = String.Format("FlatRoofSharpFace{0}", Me._currentFaceNumber)
-                Case BuildingDimensions.RoofTypes.HippedRoof
+                Case BuildingDimensions.RoofTypes.Hipped
                     ' Hipped roofs follow the sign of the hipped pitch, so face 3 with a negative
                     ' pitch becomes HippedMinusFace3; a pitch of exactly 0 leaves Hipped.png.
                     returnValue = "Hipped"
@@ -506,7 +506,7 @@ Public Class ExternalWindPressureCoEfficientsReport
                     ElseIf currentProject.BuildingDimensions.HippedRoofPitch_degrees > 0 Then
                         returnValue = String.Format("{0}PlusFace{1}", returnValue, Me._currentFaceNumber)
                     End If
-                Case BuildingDimensions.RoofTypes.MonoFlatRoof
+                Case BuildingDimensions.RoofTypes.MonoPitched
                     ' Mono roofs use MonoFace plus the face number, with no end-bay variants.
                     returnValue = String.Format("MonoFace{0}", Me._currentFaceNumber)
             End Select

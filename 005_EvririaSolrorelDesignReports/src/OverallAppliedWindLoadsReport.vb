@@ -407,8 +407,7 @@ Public Class OverallAppliedWindLoadsReport
         If Not _project Is Nothing Then
 
             Select Case _project.BuildingDimensions.RoofType
-                Case BuildingDimensions.RoofTypes.Flat
-                Case BuildingDimensions.RoofTypes.Duo
+                Case BuildingDimensions.RoofTypes.DuoPitched
                     resPrefix = "Duo"
 
                     ' A negative face 1 pitch selects the Minus diagrams. Face 1 shows its end
@@ -480,18 +479,18 @@ Public Class OverallAppliedWindLoadsReport
                         End If
                     End If
 
-                Case BuildingDimensions.RoofTypes.Flat_Curved
+                Case BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                     ' Flat roof variants differ only by face; for example, face 2 of a parapet
                     ' roof gives FlatRoofParapetFace2.
                     resPrefix = String.Format("FlatRoofCurvedFace{0}", _currentFaceNumber)
 
-                Case BuildingDimensions.RoofTypes.Flat_Mansard
+                Case BuildingDimensions.RoofTypes.FlatWithMansardEaves
                     resPrefix = String.Format("FlatRoofMansardFace{0}", _currentFaceNumber)
 
-                Case BuildingDimensions.RoofTypes.Flat_Parapet
+                Case BuildingDimensions.RoofTypes.FlatWithParapets
                     resPrefix = String.Format("FlatRoofParapetFace{0}", _currentFaceNumber)
 
-                Case BuildingDimensions.RoofTypes.Flat_Sharp
+                Case BuildingDimensions.RoofTypes.FlatWithSharpEaves
                     resPrefix = String.Format("FlatRoofSharpFace{0}", _currentFaceNumber)
 
                 Case BuildingDimensions.RoofTypes.Hipped
@@ -502,7 +501,7 @@ Public Class OverallAppliedWindLoadsReport
                         resPrefix = String.Format("{0}PlusFace{1}", resPrefix, _currentFaceNumber)
                     End If
 
-                Case BuildingDimensions.RoofTypes.Mono
+                Case BuildingDimensions.RoofTypes.MonoPitched
                     resPrefix = String.Format("MonoFace{0}", _currentFaceNumber)
             End Select
             ' Every name gets the .png extension before it is passed to GetImage or

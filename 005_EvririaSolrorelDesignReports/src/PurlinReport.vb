@@ -242,7 +242,7 @@ Public Class PurlinReport
                 ' 1 pastes into section 4; later frames call PasteClipboardToSection(0, True).
                 If frame.FrameNumber <> ReportFrameCount Then
                     If frame.FrameNumber = 1 Then
-                        report.PasteClipboardToSection(4)
+                        report.PasteClipboardToSection(4, False)
                     Else
                         report.PasteClipboardToSection(0, True)
                     End If
@@ -857,25 +857,25 @@ Public Class PurlinReport
         ' Any SystemType without a case here leaves the cell as an empty string; the same holds
         ' for the other enum cells below.
         Select Case purlin.SystemType
-            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.DS : sSystemType = "DS"
-            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.HEBD : sSystemType = "HEBD"
-            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.HEBS : sSystemType = "HEBS"
-            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.S : sSystemType = "S"
-            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.SS : sSystemType = "SS"
+            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.DoubleSpanSleeved : sSystemType = "DS"
+            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths : sSystemType = "HEBD"
+            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths : sSystemType = "HEBS"
+            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.SingleSpanLengths : sSystemType = "S"
+            Case Evriria.Solrorel.Design.Projects.BayPurlin.SystemTypes.SingleSpanSleeved : sSystemType = "SS"
         End Select
         Vals(iRowCount, 1) = sSystemType
 
         Dim sSpanType As String = ""
         Select Case purlin.SpanType
-            Case Solrorel.Design.Projects.BayPurlin.SpanTypes.Double : sSpanType = "Double"
-            Case Solrorel.Design.Projects.BayPurlin.SpanTypes.Single : sSpanType = "Single"
+            Case Solrorel.Design.Projects.BayPurlin.SpanTypes.DoubleSpan : sSpanType = "Double"
+            Case Solrorel.Design.Projects.BayPurlin.SpanTypes.SingleSpan : sSpanType = "Single"
         End Select
         Vals(iRowCount, 2) = sSpanType
 
         Dim sLocation As String = ""
         Select Case purlin.BayLocation
-            Case Solrorel.Design.Projects.BayPurlin.BayLocations.EBay : sLocation = "E Bay"
-            Case Solrorel.Design.Projects.BayPurlin.BayLocations.IBay : sLocation = "I Bay"
+            Case Solrorel.Design.Projects.BayPurlin.BayLocations.ExternalBay : sLocation = "E Bay"
+            Case Solrorel.Design.Projects.BayPurlin.BayLocations.InternalBay : sLocation = "I Bay"
         End Select
         Vals(iRowCount, 3) = sLocation
 

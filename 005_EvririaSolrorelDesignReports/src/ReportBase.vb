@@ -193,7 +193,7 @@ Public MustInherit Class ReportBase
 	''' page body can begin. Fonts must already exist and Project must be set.
 	''' </summary>
 	<Description("This Function Prints The Header of the Document Using the PrintDocument Features")> _
-	Public Sub PrintHeader(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal PageNumber As Integer, ByRef PointOfOrigin As Drawing.PointF)
+	Public Sub PrintHeader(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal PageNumber As Integer, ByRef PointOfOrigin As System.Drawing.PointF)
 
 		Dim positionX As Single = 10
 		Dim positionY As Single = 10
@@ -391,7 +391,7 @@ Public MustInherit Class ReportBase
 	''' Draws the first header row, then moves the caller's origin down one 8-point line: page title
 	''' centred, date and time on the right, page number on the left.
 	''' </summary>
-	Private Sub PrintTopLine(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef PointofOrigin As Drawing.PointF, ByVal PageNumber As Integer)
+	Private Sub PrintTopLine(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef PointofOrigin As System.Drawing.PointF, ByVal PageNumber As Integer)
 
 		Dim textHeight As Single = _F8.Height
 		' Create A Graphics Object To Draw With
@@ -429,7 +429,7 @@ Public MustInherit Class ReportBase
 	''' the block's right edge and the top of its last line. The origin is taken by value and is not
 	''' moved.
 	''' </summary>
-	Private Sub PrintAddress(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal PointofOrigin As Drawing.PointF, ByRef PointOfAddressEnd As Drawing.PointF)
+	Private Sub PrintAddress(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal PointofOrigin As System.Drawing.PointF, ByRef PointOfAddressEnd As System.Drawing.PointF)
 
 		Dim x As Single, y As Single, maxWidth As Single
 		Dim MaxWidth_Temp As Single
@@ -507,7 +507,7 @@ Public MustInherit Class ReportBase
 	''' Draws the details block as a label column and a value column, then moves the origin to just
 	''' below the sixth row.
 	''' </summary>
-	Private Sub PrintProjectDetails(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef PointOfOrigin As Drawing.PointF)
+	Private Sub PrintProjectDetails(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef PointOfOrigin As System.Drawing.PointF)
 
 		Dim y As Single
 
@@ -574,7 +574,7 @@ Public MustInherit Class ReportBase
 	''' Draws the report title in white on a dark blue bar one 10-point line high, ten units below
 	''' the details.
 	''' </summary>
-	Private Sub PrintReportTitle(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef PointOfOrigin As Drawing.PointF)
+	Private Sub PrintReportTitle(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef PointOfOrigin As System.Drawing.PointF)
 
 		Dim x As Single
 		Dim y As Single
@@ -720,11 +720,23 @@ Public MustInherit Class ReportBase
 
 #Region "Footer Report Information"
 	''' <summary>
+	''' Draws the project details as a footer in the bottom-left corner of the area and returns,
+	''' in PointOfOrigin, the top of the footer block, where the page body above it must end.
+	''' Fonts must already exist and Project must be set.
+	''' </summary>
+	Public Sub PrintFooter(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal rectArea As RectangleF, ByRef PointOfOrigin As System.Drawing.PointF)
+
+		PointOfOrigin = New PointF(rectArea.Left + 10, rectArea.Bottom - 10)
+		PrintFooterDetails(e, PointOfOrigin)
+
+	End Sub
+
+	''' <summary>
 	''' Draws the project details upward from a bottom point. Each row first moves Y up one line, so
 	''' Printed ends lowest and Job Number highest, and the caller's origin ends at the top of the
 	''' block.
 	''' </summary>
-	Private Sub PrintFooterDetails(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef pointofOrigin As Drawing.PointF)
+	Private Sub PrintFooterDetails(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByRef pointofOrigin As System.Drawing.PointF)
 
 		Dim MaxWidth As Single
 		Dim LabelBounds As New List(Of SizeF)

@@ -1034,15 +1034,15 @@ Public Class ReportPurlin
             ' Enum values map to short codes. A value not listed leaves the cell blank,
             ' because there is no Case Else; the next three columns work the same way.
             Select Case _purlin.SystemType
-                Case BayPurlin.SystemTypes.DoubleSpan
+                Case BayPurlin.SystemTypes.DoubleSpanSleeved
                     sSystem = "DS"
-                Case BayPurlin.SystemTypes.HansenExtraBold_DoubleSpan
+                Case BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths
                     sSystem = "HEBD"
-                Case BayPurlin.SystemTypes.HansenExtraBold_SingleSpan
+                Case BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths
                     sSystem = "HEBS"
-                Case BayPurlin.SystemTypes.SingleSpan
+                Case BayPurlin.SystemTypes.SingleSpanLengths
                     sSystem = "S"
-                Case BayPurlin.SystemTypes.StepSpan
+                Case BayPurlin.SystemTypes.SingleSpanSleeved
                     sSystem = "SS"
             End Select
 
@@ -1055,9 +1055,9 @@ Public Class ReportPurlin
             Dim sSpanType As String = String.Empty
 
             Select Case _purlin.SpanType
-                Case BayPurlin.SpanTypes.Double
+                Case BayPurlin.SpanTypes.DoubleSpan
                     sSpanType = "Double"
-                Case BayPurlin.SpanTypes.Single
+                Case BayPurlin.SpanTypes.SingleSpan
                     sSpanType = "Single"
             End Select
 
@@ -1070,7 +1070,7 @@ Public Class ReportPurlin
             Dim sLocation As String = String.Empty
 
             Select Case _purlin.BayLocation
-                Case BayPurlin.BayLocations.EndBay
+                Case BayPurlin.BayLocations.ExternalBay
                     sLocation = "E Bay"
                 Case BayPurlin.BayLocations.InternalBay
                     sLocation = "I Bay"
@@ -1085,9 +1085,9 @@ Public Class ReportPurlin
             Dim sPosition As String = String.Empty
 
             Select Case _purlin.BayPosition
-                Case BayPurlin.BayPositions.Left
+                Case BayPurlin.BayPositions.LeftHand
                     sPosition = "Left"
-                Case BayPurlin.BayPositions.Right
+                Case BayPurlin.BayPositions.RightHand
                     sPosition = "Right"
             End Select
 

@@ -299,7 +299,7 @@ Public Class SnowReport : Inherits ReportBase
     ''' </summary>
     Private Sub PrintSnowImage(ByVal e As PrintPageEventArgs, ByRef PointOfOrigin As PointF, ByVal CurrentCase As Integer)
 
-        Dim bmp As Bitmap = Drawing.Bitmap.FromStream(Me.GetResource(String.Format("{0}.png", Project.SnowLoadCases(CurrentCase).DriftScenario.ToString)))
+        Dim bmp As Bitmap = System.Drawing.Bitmap.FromStream(Me.GetResource(String.Format("{0}.png", Project.SnowLoadCases(CurrentCase).DriftScenario.ToString)))
         If e.PageSettings.Landscape Then
             bmp = New Bitmap(bmp, bmp.Width, 400)
         Else

@@ -186,11 +186,11 @@ Public Class BayGraphic : Inherits ShapeGraphic
     '####################################################################################### Path ######################################################################
 
     Public Overrides Function Path() As GraphicsPath
-        ' A curved round roof gives the rectangle _p plus the polygon _pts, and a hipped roof
+        ' A flat roof with curved eaves gives the rectangle _p plus the polygon _pts, and a hipped roof
         ' gives the rectangle alone. Any other roof type returns an empty path.
         Dim shapePath As New GraphicsPath
         Select Case _RoofType
-            Case Projects.BuildingDimensions.RoofTypes.CurvedRound
+            Case Projects.BuildingDimensions.RoofTypes.FlatWithCurvedEaves
                 shapePath.AddRectangle(_p)
                 shapePath.AddPolygon(_pts)
             Case Projects.BuildingDimensions.RoofTypes.Hipped : shapePath.AddRectangle(_p)

@@ -1,7 +1,7 @@
 Imports Evriria.Drawing
 Imports System.Windows.Forms
 Imports System.ComponentModel
-Imports TallaTra.ComponentModel
+Imports GenesisIT.ComponentModel
 
 ''' <summary>
 ''' UserControl whose fields are shared by the mouse handlers, painting and zoom methods.
@@ -156,6 +156,25 @@ Public Class DesignSurface
     ''' </summary>
     Public Event Zooming(ByVal sender As Object, ByVal e As ZoomingEventArgs)
     Public Event ModeChanged(ByVal sender As Object, ByVal e As ModeChangedEventArgs)
+#End Region
+
+#Region " Constructor "
+    ''' <summary>
+    ''' Starts in Select mode at zoom 1 with empty drawing and selection collections and an empty
+    ''' zoom history; the page stays hidden until SurfaceVisible is set.
+    ''' </summary>
+    Public Sub New()
+        m_drawingObjects = New GraphicObjects
+        m_selectedObjects = New GraphicObjects
+        m_zoomHistory = New ZoomHistory
+        m_zoom = 1
+        m_GridLineWidth = 1
+        m_Mode = SelectionMode.Select
+        m_useAutoScroll = True
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
 #End Region
 
 #Region " zoom selection and history "
@@ -689,17 +708,72 @@ Public Class DesignSurface
     End Sub
 #End Region
 
+#Region " MouseDown "
+    ''' <summary>
+    ''' The graphic last found under the mouse, whatever its AllowHighlight, so HighlightChanged
+    ''' is raised only when that graphic changes.
+    ''' </summary>
+    Private m_hoverObject As GraphicObject
+
+    ''' <summary>
+    ''' While no button is pressed, keeps track of the graphic under the mouse.
+    ''' </summary>
+    Private Sub GraphicsSurface_MouseHover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+        If e.Button = MouseButtons.None Then
+            HoverObjectAtPoint(gscTogoc(e.X, e.Y))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A press anchors the rubber band or zoom rectangle on the mouse point, and, over a
+    ''' selectable graphic, the drag offset and the rotation start that MouseMove works from.
+    ''' A left press in Select mode on an unselected graphic selects it, so that a drag moves it
+    ''' and MoveComplete reports it; with Control held, MouseUp toggles it instead.
+    ''' </summary>
+    Private Sub GraphicsSurface_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        Dim goPT As Point = gscTogoc(e.X, e.Y)
+        HoverObjectAtPoint(goPT)
+        m_originalPoint = New Point(e.X, e.Y)
+        selectionRect = New Rectangle(e.X, e.Y, 0, 0)
+        If Not m_objGO Is Nothing Then
+            If e.Button = MouseButtons.Left AndAlso m_Mode = SelectionMode.Select AndAlso Not m_objGO.Selected AndAlso Not bControlOn Then SelectedObject = m_objGO
+            dragOffset = New Point(m_objGO.Position.X - goPT.X, m_objGO.Position.Y - goPT.Y)
+            startingRotation = AngleToPoint(m_objGO.Position, goPT)
+            originalRotation = m_objGO.Rotation
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The topmost visible graphic at goPT becomes m_objGO if it allows selection, and is
+    ''' highlighted if it allows highlighting. When it differs from the last one, the last one's
+    ''' highlight is cleared and HighlightChanged is raised with it, or with Nothing over empty
+    ''' space.
+    ''' </summary>
+    Private Sub HoverObjectAtPoint(ByVal goPT As Point)
+        Dim go As GraphicObject = FindObjectAtPoint(goPT)
+        m_objGO = Nothing
+        If Not go Is Nothing AndAlso go.AllowSelection Then m_objGO = go
+        If go Is m_hoverObject Then Exit Sub
+
+        If Not m_hoverObject Is Nothing AndAlso m_hoverObject.AllowHighlight Then m_hoverObject.Highlighted = False
+        m_hoverObject = go
+        If Not go Is Nothing AndAlso go.AllowHighlight Then go.Highlighted = True
+        RaiseEvent HighlightChanged(Me, New HighlightChangedEventArgs(go))
+        Invalidate()
+    End Sub
+#End Region
+
 #Region " MouseMove "
     ''' <summary>
     ''' Every move raises StatusUpdate with the pointer in drawing coordinates. The work then
     ''' depends on Mode and the pressed button.
     ''' </summary>
-    Private Sub GraphicsSurface_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub GraphicsSurface_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         ' Convert surface coords to drawing coords
         Dim goPT As Point = gscTogoc(e.X, e.Y)
 
         'Send a StatusUpdateMove Event.To the map form
-        RaiseEvent StatusUpdate(Me, New StatusUpdateEventArgs(StatusUpdateType.MouseMoved, m_objGO, String.Format("Mouse Moved to {0},{1}", goPT.X, goPT.Y), goPT, 0.0!))
+        RaiseEvent StatusUpdate(Me, New StatusUpdateEventArgs(StatusUpdateType.MouseMove, m_objGO, String.Format("Mouse Moved to {0},{1}", goPT.X, goPT.Y), goPT, 0.0!))
 
         Dim go As GraphicObject
         ' ------------------
@@ -850,7 +924,7 @@ Public Class DesignSurface
 #End Region
 
 #Region " MouseUp "
-    Private Sub GraphicsSurface_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub GraphicsSurface_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' For a left release in Select mode, the branches tell a plain click, the end of a
         ' rubber band and the end of a drag apart by the two flags.
         If e.Button = MouseButtons.Left AndAlso m_Mode = SelectionMode.Select Then
@@ -1144,7 +1218,7 @@ Public Class DesignSurface
 #End Region
 
 #Region " DesignSurface_KeyDown "
-    Private Sub DesignSurface_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DesignSurface_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyData
             Case Keys.Delete
                 ' Deletion happens only when the object allows it.
@@ -1242,6 +1316,28 @@ Public Class DesignSurface
     Public Sub ZoomToRectangle(ByVal rect As Rectangle)
         ZoomIt(rect)
         m_zoomHistory.Add(m_zoom, New Point(0, 0))
+    End Sub
+#End Region
+
+#Region " ZoomObject "
+    ''' <summary>
+    ''' Fits the bounds of the selected graphics to the control, scrolls to them and records the
+    ''' result in the history. Does nothing without a selection.
+    ''' </summary>
+    Public Sub ZoomObject()
+        If m_selectedObjects.Count = 0 Then Exit Sub
+        Dim bounds As RectangleF = m_selectedObjects(0).ObjectBounds()
+        For Each go As GraphicObject In m_selectedObjects
+            bounds = RectangleF.Union(bounds, go.ObjectBounds())
+        Next
+        Dim rect As Rectangle = Rectangle.Round(bounds)
+        ZoomIt(rect)
+        ' As after a zoom rectangle: DrawGrid scrolls once to the bounds' corner, then the
+        ' resulting scroll is stored with the zoom.
+        m_nonAutoScrollPoint = rect.Location
+        m_useAutoScroll = False
+        OnPaint(New PaintEventArgs(CreateGraphics, ClientRectangle))
+        m_zoomHistory.Add(m_zoom, AutoScrollPosition)
     End Sub
 #End Region
 

@@ -230,6 +230,8 @@ Public MustInherit Class EavesBeamGraphic
             ' Rotation is recomputed from the stored start point to the new end point each time
             ' the end is set, so the start point must already be in place.
             Rotation = Line2DF.AngleF(m_startCoordinates_mm.ToPointF, m_endCoordinates_mm.ToPointF)
+            ' The position, which Path builds from and Draw rotates about, is the start point.
+            m_position = Point.Round(m_startCoordinates_mm.ToPointF())
         End Set
     End Property
 

@@ -421,13 +421,17 @@ Partial Public MustInherit Class MultibeamGraphic
     End Property
 
     ''' <summary>
-    ''' Overridable and without a setter. A derived class may supply its own start point, while
-    ''' outside callers can only read it.
+    ''' Overridable, so a derived class may add to what setting the start point does. The
+    ''' graphic's position follows the start point.
     ''' </summary>
-    Public Overridable ReadOnly Property StartCoordinates_mm() As Point3DR
+    Public Overridable Property StartCoordinates_mm() As Point3DR
         Get
             Return m_startCoordinates_mm
         End Get
+        Set(ByVal value As Point3DR)
+            m_startCoordinates_mm = value
+            m_position = Point.Round(value.ToPointF())
+        End Set
     End Property
 
     ''' <summary>
@@ -934,6 +938,75 @@ Partial Public MustInherit Class MultibeamGraphic
         Me._sectionFailed = sectionFailed
         Me._coverAreaPolygon = coverAreaPolygon
 
+    End Sub
+
+    ''' <summary>
+    ''' Places a plan purlin and sets its status and loading values, keeping its section. Setting
+    ''' the end after the start re-aims the graphic.
+    ''' </summary>
+    Public Sub SetProperties(ByVal startCoordinates_mm As Point3DR, _
+                             ByVal endCoordinates_mm As Point3DR, _
+                             ByVal sectionFailed As Boolean, _
+                             ByVal coverAreaPolygon As Polygon2DF, _
+                             ByVal isPurlinInStartBay As Boolean, _
+                             ByVal rafterStay As Boolean, _
+                             ByVal selectedNumberOfRestraintsA As Integer, _
+                             ByVal selectedNumberOfRestraintsB As Integer, _
+                             ByVal spanType As BayPurlin.SpanTypes, _
+                             ByVal multibeamSectionKey As String, _
+                             ByVal sectionColor As Color)
+        Me.SetPositionDetails(startCoordinates_mm, endCoordinates_mm, coverAreaPolygon)
+        _sectionFailed = sectionFailed
+        _isPurlinInStartBay = isPurlinInStartBay
+        _rafterStay = rafterStay
+        _selectedNumberOfRestraintsA = selectedNumberOfRestraintsA
+        _selectedNumberOfRestraintsB = selectedNumberOfRestraintsB
+        _spantype = spanType
+        _multibeamSectionKey = multibeamSectionKey
+        _sectionColor = sectionColor
+    End Sub
+
+    ''' <summary>
+    ''' Places an elevation purlin with its dimension and failed flag, keeping its section.
+    ''' </summary>
+    Public Sub SetProperties(ByVal startCoordinates_mm As Point3DR, _
+                             ByVal endCoordinates_mm As Point3DR, _
+                             ByVal rotation As Single, _
+                             ByVal dimensionText As String, _
+                             ByVal backOfWebOnLeft As Boolean, _
+                             ByVal dimensionFromEaves As Boolean, _
+                             ByVal sectionFailed As Boolean)
+        Me.SetPositionDetails(startCoordinates_mm, endCoordinates_mm, dimensionText, backOfWebOnLeft, dimensionFromEaves, rotation)
+        _sectionFailed = sectionFailed
+    End Sub
+
+    ''' <summary>
+    ''' Moves a plan purlin to new end points with its new cover area.
+    ''' </summary>
+    Public Sub SetPositionDetails(ByVal startCoordinates_mm As Point3DR, _
+                                  ByVal endCoordinates_mm As Point3DR, _
+                                  ByVal coverAreaPolygon As Polygon2DF)
+        Me.StartCoordinates_mm = startCoordinates_mm
+        Me.EndCoordinates_mm = endCoordinates_mm
+        _coverAreaPolygon = coverAreaPolygon
+    End Sub
+
+    ''' <summary>
+    ''' Moves an elevation purlin to new end points with its dimension; the given rotation
+    ''' replaces the angle derived from the points.
+    ''' </summary>
+    Public Sub SetPositionDetails(ByVal startCoordinates_mm As Point3DR, _
+                                  ByVal endCoordinates_mm As Point3DR, _
+                                  ByVal dimensionText As String, _
+                                  ByVal backOfWebOnLeft As Boolean, _
+                                  ByVal dimensionFromEaves As Boolean, _
+                                  ByVal rotation As Single)
+        Me.StartCoordinates_mm = startCoordinates_mm
+        Me.EndCoordinates_mm = endCoordinates_mm
+        Me.Rotation = rotation
+        _dimensionText = dimensionText
+        _backOfWebOnLeft = backOfWebOnLeft
+        _dimensionFromEaves = dimensionFromEaves
     End Sub
 
 #End Region

@@ -79,19 +79,19 @@ Public Class NumberOfFramesGraphic
 
         Dim framePath As New GraphicsPath
 
-        ' Every listed roof type adds the rectangle _p, and only LeanTo also adds the polygon
+        ' Every listed roof type adds the rectangle _p, and only MonoPitched (a lean-to) also adds the polygon
         ' _pts. A roof type outside these five adds nothing, so the path comes back empty.
         Select Case (_RoofType)
-            Case RoofTypes.LeanTo
+            Case RoofTypes.MonoPitched
                 framePath.AddRectangle(_p)
                 framePath.AddPolygon(_pts)
-            Case RoofTypes.SingleSpan
+            Case RoofTypes.FlatWithSharpEaves
                 framePath.AddRectangle(_p)
-            Case RoofTypes.TwinSpan
+            Case RoofTypes.FlatWithParapets
                 framePath.AddRectangle(_p)
-            Case RoofTypes.MultiSpanPitched
+            Case RoofTypes.FlatWithMansardEaves
                 framePath.AddRectangle(_p)
-            Case RoofTypes.MultiSpan
+            Case RoofTypes.FlatWithCurvedEaves
                 framePath.AddRectangle(_p)
 
         End Select

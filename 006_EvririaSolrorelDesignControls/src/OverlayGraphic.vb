@@ -14,7 +14,7 @@ Public Class OverlayGraphic
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR)
         Me.New()
-        Me.GraphicCoordinates_mm = graphicCoordinates_mm
+        Me._graphicCoordinates_mm = graphicCoordinates_mm
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal graphicPolygon As Polygon2DF)
         Me.New(graphicCoordinates_mm)
@@ -23,7 +23,7 @@ Public Class OverlayGraphic
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal rotation As Single)
         Me.New()
-        Me.GraphicCoordinates_mm = graphicCoordinates_mm
+        Me._graphicCoordinates_mm = graphicCoordinates_mm
         Me.Rotation = rotation
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal graphicPolygon As Polygon2DF, ByVal Rotation As Single)

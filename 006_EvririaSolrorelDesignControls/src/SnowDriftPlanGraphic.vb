@@ -27,7 +27,7 @@ Public Class SnowDriftPlanGraphic
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR)
         Me.New()
-        Me.GraphicCoordinates_mm = graphicCoordinates_mm
+        Me._graphicCoordinates_mm = graphicCoordinates_mm
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal graphicPolygon As Polygon2DF, ByVal driftNumber As Integer)
         Me.New(graphicCoordinates_mm)
@@ -37,7 +37,7 @@ Public Class SnowDriftPlanGraphic
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal rotation As Single)
         Me.New()
-        Me.GraphicCoordinates_mm = graphicCoordinates_mm
+        Me._graphicCoordinates_mm = graphicCoordinates_mm
         Me.Rotation = rotation
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal graphicPolygon As Polygon2DF, ByVal Rotation As Single)

@@ -19,7 +19,7 @@ Public Class UniversalBeamAcrossGraphic
     ''' </summary>
     Public Sub New(ByVal startCoordinates_mm As Point3DR, ByVal endCoordinates_mm As Point3DR)
         Me.New()
-        Me.StartCoordinates_mm = startCoordinates_mm
+        m_startCoordinates_mm = startCoordinates_mm
         Me.EndCoordinates_mm = endCoordinates_mm
     End Sub
 

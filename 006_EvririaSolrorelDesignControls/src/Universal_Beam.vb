@@ -117,6 +117,8 @@ Public MustInherit Class UniversalBeamGraphic
 			' Rotation is recomputed from the 2D projection of start and end every time the
 			' end changes, replacing any rotation set before.
 			Rotation = Line2DF.AngleF(m_startCoordinates_mm.ToPointF(), m_endCoordinates_mm.ToPointF())
+			' The position, which Path builds from and Draw rotates about, is the start point.
+			m_position = Point.Round(m_startCoordinates_mm.ToPointF())
 		End Set
 	End Property
 

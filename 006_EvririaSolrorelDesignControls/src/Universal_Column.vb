@@ -100,6 +100,8 @@ Public MustInherit Class UniversalColumnGraphic
 
 			' Recomputed on every end assignment, replacing any rotation set earlier.
 			Rotation = Line2DF.AngleF(m_startCoordinates_mm.ToPointF(), m_endCoordinates_mm.ToPointF())
+			' The position, which Path builds from and Draw rotates about, is the start point.
+			m_position = Point.Round(m_startCoordinates_mm.ToPointF())
 		End Set
 	End Property
 #End Region
@@ -410,3 +412,65 @@ Public Class UniversalColumnElevationGraphic
 
        End Function
    End Class
+
+''' <summary>
+''' A column seen from above: its I-shaped cross-section centred on the start point, flanges
+''' along X and web along Y at orientation 0, turned by the orientation. The root radius is not
+''' drawn.
+''' </summary>
+Public Class UniversalColumnPlanGraphic
+	Inherits UniversalColumnGraphic
+
+	''' <summary>
+	''' The orientation becomes the rotation, since a column's ends meet in plan and give no
+	''' direction of their own.
+	''' </summary>
+	Public Sub New(startCoordinates_mm As Point3DR, endCoordinates_mm As Point3DR, sectionDepth_mm As Single, flangeWidth_mm As Single, flangeThickness_mm As Single, webThickness_mm As Single, rootRadius_mm As Single, orientation_degrees As Single)
+		m_startCoordinates_mm = startCoordinates_mm
+		Me.EndCoordinates_mm = endCoordinates_mm
+
+		Me.SectionDepth_mm = sectionDepth_mm
+		Me.FlangeWidth_mm = flangeWidth_mm
+		m_flangeThickness_mm = flangeThickness_mm
+		m_webThickness_mm = webThickness_mm
+		m_rootRadius_mm = rootRadius_mm
+		m_orientation_degrees = orientation_degrees
+		Me.Rotation = orientation_degrees
+	End Sub
+
+	''' <summary>
+	''' The same with the end points given coordinate by coordinate.
+	''' </summary>
+	Public Sub New(startX_mm As Single, startY_mm As Single, startZ_mm As Single, endX_mm As Single, endY_mm As Single, endZ_mm As Single, sectionDepth_mm As Single, flangeWidth_mm As Single, flangeThickness_mm As Single, webThickness_mm As Single, rootRadius_mm As Single, orientation_degrees As Single)
+		Me.New(New Point3DR(startX_mm, startY_mm, startZ_mm), New Point3DR(endX_mm, endY_mm, endZ_mm), sectionDepth_mm, flangeWidth_mm, flangeThickness_mm, webThickness_mm, rootRadius_mm, orientation_degrees)
+	End Sub
+
+	Public Overrides Sub Draw(g As System.Drawing.Graphics)
+		Dim container As System.Drawing.Drawing2D.GraphicsContainer = g.BeginContainer()
+		g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
+		Dim matrix As Drawing2D.Matrix = g.Transform
+		If m_rotation <> 0.0F Then
+			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Append)
+			g.Transform = matrix
+		End If
+		Me.FillAndDrawPath(g, Me.Path)
+		g.EndContainer(container)
+	End Sub
+
+	''' <summary>
+	''' Twelve corners clockwise from the top left of the top flange. Example: depth 200, flange
+	''' 100, flange thickness 10, web 6 at (0,0) give flanges from -50 to 50 and a web from -3 to
+	''' 3 between y -90 and 90.
+	''' </summary>
+	Public Overrides Function Path() As System.Drawing.Drawing2D.GraphicsPath
+		Dim x As Single = m_position.X, y As Single = m_position.Y
+		Dim w As Single = m_flangeWidth_mm / 2.0F, d As Single = m_sectionDepth_mm / 2.0F
+		Dim t As Single = m_webThickness_mm / 2.0F, f As Single = m_flangeThickness_mm
+		Dim shapePath As New Drawing2D.GraphicsPath()
+		shapePath.AddPolygon(New PointF() {New PointF(x - w, y - d), New PointF(x + w, y - d), New PointF(x + w, y - d + f), New PointF(x + t, y - d + f), _
+		 New PointF(x + t, y + d - f), New PointF(x + w, y + d - f), New PointF(x + w, y + d), New PointF(x - w, y + d), _
+		 New PointF(x - w, y + d - f), New PointF(x - t, y + d - f), New PointF(x - t, y - d + f), New PointF(x - w, y - d + f)})
+		Return shapePath
+	End Function
+
+End Class

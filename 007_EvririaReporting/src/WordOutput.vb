@@ -218,11 +218,27 @@ Partial Public Class WordOutput
     End Function
 
     ''' <summary>
-    ''' Calls the three-argument overload with Nothing as the third argument.
+    ''' ReportOutput's bookmark methods, working on this class's Word instance.
+    ''' </summary>
+    Private ReadOnly Property Output() As ReportOutput
+        Get
+            Return New ReportOutput With {.WordObject = m_objword}
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Fills a bookmark through ReportOutput.PopulateBookMark.
+    ''' </summary>
+    Function PopulateBookMark(ByVal BookMarkName As String, ByVal BookMarkValue As String, Optional ByVal RemoveBlankBookMarkLines As Boolean = False) As Boolean
+        Return Output.PopulateBookMark(BookMarkName, BookMarkValue, RemoveBlankBookMarkLines)
+    End Function
+
+    ''' <summary>
+    ''' Fills a table through ReportOutput.PopulateBookMarksInTable.
     ''' </summary>
     Function PopulateBookMarksInTable(ByVal BookMarkNames() As String, _
       ByVal BookMarkValues(,) As String) As Boolean
-        Return PopulateBookMarksInTable(BookMarkNames, BookMarkValues, Nothing)
+        Return Output.PopulateBookMarksInTable(BookMarkNames, BookMarkValues)
     End Function
 
     ''' <summary>

@@ -246,7 +246,7 @@ Public Class Bay
             Dim i As Integer
             Dim returnValue As Single
             For i = 0 To _bayNumber - 1
-                returnValue += _parentBays.Item(i).BaySize_mm
+                returnValue += _parentBays.Bay(i).BaySize_mm
             Next
             Return returnValue
         End Get

@@ -230,7 +230,7 @@ Public Class BayPurlinAppliedLoads
   ''' <summary>
   ''' Casts the stored item; an index outside 0 to Count - 1 throws from the underlying list.
   ''' </summary>
-  Public ReadOnly Property Item(ByVal index As Integer) As BayPurlinAppliedLoad
+  Default Public ReadOnly Property Item(ByVal index As Integer) As BayPurlinAppliedLoad
     Get
       Return CType(List.Item(index), BayPurlinAppliedLoad)
     End Get
@@ -240,7 +240,7 @@ Public Class BayPurlinAppliedLoads
   ''' Linear search that returns the first entry whose reference matches, so with duplicate
   ''' references the later ones can't be reached by name; returns Nothing when none matches.
   ''' </summary>
-  Public ReadOnly Property Item(ByVal loadFactorReference As String) As BayPurlinAppliedLoad
+  Default Public ReadOnly Property Item(ByVal loadFactorReference As String) As BayPurlinAppliedLoad
     Get
       For Each fl As BayPurlinAppliedLoad In Me
         If fl.LoadFactorReference = loadFactorReference Then
@@ -341,7 +341,7 @@ Public Class BayPurlins
   ''' <summary>
   ''' Casts the stored item; an out-of-range index throws from the underlying list.
   ''' </summary>
-  Public ReadOnly Property Item(ByVal index As Integer) As BayPurlin
+  Default Public ReadOnly Property Item(ByVal index As Integer) As BayPurlin
     Get
       Return CType(List.Item(index), BayPurlin)
     End Get
@@ -350,7 +350,7 @@ Public Class BayPurlins
   ''' <summary>
   ''' Returns the first purlin with a matching MemberID, or Nothing when there is none.
   ''' </summary>
-  Public ReadOnly Property Item(ByVal memberId As String) As BayPurlin
+  Default Public ReadOnly Property Item(ByVal memberId As String) As BayPurlin
     Get
       For Each m As BayPurlin In Me
         If m.MemberID = memberId Then

@@ -322,7 +322,7 @@ Public Class InternalPressureCoefficientFaces
                 With parentProject.DynamicPressures
                     For Each dynamicPressureWindDirection As DynamicPressureWindDirection In .RoofDynamicPressureWindDirections
                         With dynamicPressureWindDirection
-                            ca = .CalculatedPreFactorCa(calculatedDiagonalDimension_a_m)
+                            ca = .SizeEffectFactor_Ca(calculatedDiagonalDimension_a_m)
                             v0 = .DynamicPressure_q
                             v = v0 * ca
                             If v > worstV Then
@@ -351,7 +351,7 @@ Public Class InternalPressureCoefficientFaces
                 With parentProject.DynamicPressures
                     For angle_degrees As Integer = lowerIntAngle_degrees To higherIntAngle_degrees Step 30
                         With .RoofDynamicPressureWindDirections(AngleToIndex(angle_degrees))
-                            ca = .CalculatedPreFactorCa(calculatedDiagonalDimension_a_m)
+                            ca = .SizeEffectFactor_Ca(calculatedDiagonalDimension_a_m)
                             v0 = .DynamicPressure_q
                             v = v0 * ca
                             If v > worstV Then
@@ -371,8 +371,8 @@ Public Class InternalPressureCoefficientFaces
                                                        .RoofDynamicPressureWindDirections(index).DynamicPressure_q, _
                                                        lowerAngle_degrees)
                         ca = ValueForIntermediateAngle(intermediateAngle_degrees, angle_degrees, _
-                                                       .RoofDynamicPressureWindDirections(intermediateIndex).CalculatedPreFactorCa(calculatedDiagonalDimension_a_m), _
-                                                       .RoofDynamicPressureWindDirections(index).CalculatedPreFactorCa(calculatedDiagonalDimension_a_m), _
+                                                       .RoofDynamicPressureWindDirections(intermediateIndex).SizeEffectFactor_Ca(calculatedDiagonalDimension_a_m), _
+                                                       .RoofDynamicPressureWindDirections(index).SizeEffectFactor_Ca(calculatedDiagonalDimension_a_m), _
                                                        lowerAngle_degrees)
                         v = v0 * ca
                         If v > worstV Then
@@ -391,8 +391,8 @@ Public Class InternalPressureCoefficientFaces
                                                        .RoofDynamicPressureWindDirections(intermediateIndex).DynamicPressure_q, _
                                                        higherAngle_degrees)
                         ca = ValueForIntermediateAngle(angle_degrees, intermediateAngle_degrees, _
-                                                       .RoofDynamicPressureWindDirections(index).CalculatedPreFactorCa(calculatedDiagonalDimension_a_m), _
-                                                       .RoofDynamicPressureWindDirections(intermediateIndex).CalculatedPreFactorCa(calculatedDiagonalDimension_a_m), _
+                                                       .RoofDynamicPressureWindDirections(index).SizeEffectFactor_Ca(calculatedDiagonalDimension_a_m), _
+                                                       .RoofDynamicPressureWindDirections(intermediateIndex).SizeEffectFactor_Ca(calculatedDiagonalDimension_a_m), _
                                                        higherAngle_degrees)
                         v = v0 * ca
                         If v > worstV Then

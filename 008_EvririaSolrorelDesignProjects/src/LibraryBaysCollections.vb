@@ -207,11 +207,11 @@ Public Class Bays
         Dim aSpanType As BayPurlin.SpanTypes
         Dim spanIncrement As Integer
         Select Case systemType
-            Case Projects.BayPurlin.SystemTypes.DoubleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths
+            Case BayPurlin.SystemTypes.DoubleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths
                 aSpanType = BayPurlin.SpanTypes.DoubleSpan
                 spanIncrement = 2
 
-            Case Projects.BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths, BayPurlin.SystemTypes.SingleSpanLengths
+            Case BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths, BayPurlin.SystemTypes.SingleSpanLengths
                 aSpanType = BayPurlin.SpanTypes.SingleSpan
                 spanIncrement = 1
 
@@ -343,11 +343,11 @@ SpanTypeDetermined:             .InitialSpanType = .SpanType
         Dim aSpanType As BayPurlin.SpanTypes
         Dim spanIncrement As Integer
         Select Case systemType
-            Case Projects.BayPurlin.SystemTypes.DoubleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths
+            Case BayPurlin.SystemTypes.DoubleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths
                 aSpanType = BayPurlin.SpanTypes.DoubleSpan
                 spanIncrement = 2
 
-            Case Projects.BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths, BayPurlin.SystemTypes.SingleSpanLengths
+            Case BayPurlin.SystemTypes.SingleSpanSleeved, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths, BayPurlin.SystemTypes.SingleSpanLengths
                 aSpanType = BayPurlin.SpanTypes.SingleSpan
                 spanIncrement = 1
 

@@ -264,7 +264,7 @@ Public Class Site
     ''' control and recalculates. For example, Winter with April sends those enum values unchanged
     ''' and returns the resulting Ss.
     ''' </summary>
-    Public ReadOnly Property SeasonalFactor_Ss(ByVal duration As Projects.Site.Durations, ByVal startMonth As Projects.Site.StartMonths) As Single
+    Public ReadOnly Property SeasonalFactor_Ss(ByVal duration As Site.Durations, ByVal startMonth As Site.StartMonths) As Single
         Get
             With _breApps.BreVeControl
                 .Season = duration

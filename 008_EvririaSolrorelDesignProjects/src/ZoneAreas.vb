@@ -1,6 +1,7 @@
 Imports System.Xml.Serialization
 Imports Evriria.Solrorel.Sections
 Imports Evriria.Drawing
+Imports System.Drawing
 
 ''' <summary>
 ''' Builds and holds the plan-view rectangles of roof wind zones for one zone letter, given a roof

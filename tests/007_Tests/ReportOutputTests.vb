@@ -1,0 +1,134 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' ReportOutput's jobs as ProjectExplorer starts them: print on the default printer (the CUPS PDF printer),
+''' preview, page setup, and a Word document from a template through the Word stand-in. Each modal dialog the
+''' code opens is answered by a timer, as a user would.
+''' </summary>
+Public Class ReportOutputTests
+
+    ''' <summary>A two-page report with a one-header, one-table Word template.</summary>
+    Private Class TestReport
+        Inherits PrintDocument
+        Implements IReport
+
+        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "reporttest" & Guid.NewGuid().ToString("N"))
+        Public PagesPrinted As Integer
+        Public Word As Object
+
+        Private Sub PrintPages(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles Me.PrintPage
+            PagesPrinted += 1
+            e.Graphics.DrawString("Page " & PagesPrinted, SystemFonts.DefaultFont, Brushes.Black, e.MarginBounds.Location)
+            e.HasMorePages = PagesPrinted Mod 2 = 1
+        End Sub
+
+        Public Function GetWordTemplatePath(ByRef cancel As Boolean) As String Implements IReport.GetWordTemplatePath
+            Return Path.Combine(Folder, "Job.dot")
+        End Function
+
+        Public Function GetWordTemplateData(ByRef cancel As Boolean) As Byte() Implements IReport.GetWordTemplateData
+            Return Text.Encoding.UTF8.GetBytes("Job {JobNumber}" & vbLf & "{Name}" & vbTab & "{Value}" & vbLf)
+        End Function
+
+        Public Function GetWordDestinationLocation(ByRef cancel As Boolean) As String Implements IReport.GetWordDestinationLocation
+            Return Nothing
+        End Function
+
+        Public Sub PopulateWordTemplate(ByVal sender As Object) Implements IReport.PopulateWordTemplate
+            Word = sender.WordObject
+            sender.PopulateBookMark("JobNumber", "J-42")
+            sender.PopulateBookMarksInTable({"Name", "Value"}, New String(,) {{"a", "1"}, {"b", "2"}})
+        End Sub
+
+        Public ReadOnly Property ShowReport As Boolean Implements IReport.ShowReport
+            Get
+                Return True
+            End Get
+        End Property
+    End Class
+
+    Private Const Filled As String = "Job J-42" & vbLf & "a" & vbTab & "1" & vbLf & "b" & vbTab & "2" & vbLf
+
+    Private ReadOnly _report As New TestReport
+    Private ReadOnly _output As New ReportOutput With {.Report = _report}
+
+    ''' <summary>Once ready holds (or after 30 s), acts on the dialog that is open.</summary>
+    Private Shared Sub OnDialog(ByVal act As Action(Of Form), Optional ByVal ready As Func(Of Boolean) = Nothing)
+        Dim deadline As Date = Now.AddSeconds(30)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   If Application.OpenForms.Count = 0 OrElse (ready IsNot Nothing AndAlso Not ready() AndAlso Now < deadline) Then Return
+                                   timer.Stop()
+                                   act(Application.OpenForms(Application.OpenForms.Count - 1))
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal match As Func(Of T, Boolean)) As T
+        For Each child As Control In parent.Controls
+            If TypeOf child Is T AndAlso match(DirectCast(child, T)) Then Return DirectCast(child, T)
+            Dim found As T = Find(child, match)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub ToPrinterPrintsThePagesOnTheDefaultPrinter()
+        _report.DocumentName = Path.GetFileName(_report.Folder)
+        Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF", _report.DocumentName & ".pdf")
+        OnDialog(Sub(dialog) dialog.AcceptButton.PerformClick())
+        _output.ToPrinter()
+        Dim content As String = ""
+        For wait As Integer = 1 To 120
+            If File.Exists(pdf) Then content = File.ReadAllText(pdf, Text.Encoding.GetEncoding(28591))
+            If content.TrimEnd().EndsWith("%%EOF") Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Equal(2, Regex.Matches(content, "/Type\s*/Page\b").Count)
+        File.Delete(pdf)
+    End Sub
+
+    <Fact>
+    Public Sub ToPrintPreviewRendersThePages()
+        OnDialog(Sub(dialog) dialog.Close(), Function() _report.PagesPrinted = 2)
+        _output.ToPrintPreview(New PrintPreviewDialog)
+        Assert.Equal(2, _report.PagesPrinted)
+    End Sub
+
+    <Fact>
+    Public Sub SetupCarriesTheChosenPaperSizeToTheReport()
+        OnDialog(Sub(dialog)
+                     Dim size As ComboBox = Find(Of ComboBox)(dialog, Function(c) c.FindStringExact("A5") >= 0)
+                     size.SelectedIndex = size.FindStringExact("A5")
+                     dialog.AcceptButton.PerformClick()
+                 End Sub)
+        _output.Setup()
+        Assert.Equal("A5", _report.PrinterSettings.DefaultPageSettings.PaperSize.PaperName)
+    End Sub
+
+    <Fact>
+    Public Sub ToWordDocumentSavesTheFilledTemplate()
+        Dim saved As String = Path.Combine(_report.Folder, "Saved.doc")
+        OnDialog(Sub(dialog)
+                     Find(Of ComboBox)(dialog, Function(c) c.Text = "Job").Text = saved
+                     dialog.AcceptButton.PerformClick()
+                 End Sub)
+        _output.ToWordDocument()
+        Assert.Equal(Filled, File.ReadAllText(saved))
+    End Sub
+
+    <Fact>
+    Public Sub ToWordLeavesTheFilledDocumentOpenInWord()
+        _output.ToWord()
+        Assert.True(_report.Word.Visible)
+        Assert.Equal(Filled, _report.Word.ActiveDocument.Sections.Item(1).Range.Text)
+    End Sub
+
+    <Fact>
+    Public Sub WordIsAvailable()
+        Assert.True(_output.IsWordAvailable)
+    End Sub
+
+End Class
