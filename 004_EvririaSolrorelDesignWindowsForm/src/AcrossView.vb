@@ -186,7 +186,7 @@ Partial Public Class AcrossView
             ' Supports whose ExcludeFrom value has the 8 bit set are left out of this view.
             If (CInt(support.ExcludeFrom) And 8) <> 8 Then
                 Select Case support.SupportType
-                    Case BaySupport.SupportTypes.Column, BaySupport.SupportTypes.EavesColumn
+                    Case BaySupport.SupportTypes.Column, BaySupport.SupportTypes.GablePost
                         ' Add universal column to designView
                         Dim UBSection As Sections.UniversalSection = Sections.Sections.SharedInstance.UniversalSection(support.SectionName)
 
@@ -203,7 +203,7 @@ Partial Public Class AcrossView
                             End With
                         End If
 
-                    Case BaySupport.SupportTypes.Rafter, BaySupport.SupportTypes.EavesRafter
+                    Case BaySupport.SupportTypes.Rafter, BaySupport.SupportTypes.JackRafter
                         Dim UBSection As Sections.UniversalSection = Sections.Sections.SharedInstance.UniversalSection(support.SectionName)
 
                         If UBSection IsNot Nothing Then
@@ -294,7 +294,7 @@ Partial Public Class AcrossView
 #Region " GetConnectionDetails "
 
     ''' <summary>
-    ''' Scans the bay's supports in order and stops at the first column or eaves rafter that meets
+    ''' Scans the bay's supports in order and stops at the first column or jack rafter that meets
     ''' the given joint. If none matches, both outputs are reset to zero.
     ''' </summary>
     Private Sub GetConnectionDetails(ByVal bay As Projects.Bay, ByVal x_mm As Double, ByVal y_mm As Double, ByVal z_mm As Double, ByVal connectedToGlobalMemberID As String, ByRef connectionCutback_mm As Double, ByRef connectionAngle_degrees As Double)
@@ -307,7 +307,7 @@ Partial Public Class AcrossView
             With support
                 If .GlobalMemberID <> connectedToGlobalMemberID Then
                     Select Case .SupportType
-                        Case Projects.BaySupport.SupportTypes.Column, BaySupport.SupportTypes.EavesColumn
+                        Case Projects.BaySupport.SupportTypes.Column, BaySupport.SupportTypes.GablePost
                             ' A column matches on the X of its start point alone. The vertical
                             ' distance is checked below.
                             If .StartCoordinates_mm.X = x_mm Then
@@ -340,13 +340,13 @@ Partial Public Class AcrossView
                                 End If
                             End If
 
-                        Case BaySupport.SupportTypes.EavesRafter
+                        Case BaySupport.SupportTypes.JackRafter
                             ' And binds tighter than Or, so this matches when either end equals
                             ' the joint exactly in all three coordinates. The comparison is exact
                             ' floating-point equality.
                             If .StartCoordinates_mm.X = x_mm And .StartCoordinates_mm.Y = y_mm And .StartCoordinates_mm.Z = z_mm Or .EndCoordinates_mm.X = x_mm And .EndCoordinates_mm.Y = y_mm And .EndCoordinates_mm.Z = z_mm Then
                                 connectionCutback_mm = 0
-                                ' The angle comes from the eaves rafter's screen-space endpoints,
+                                ' The angle comes from the jack rafter's screen-space endpoints,
                                 ' so it is measured in screen orientation.
                                 connectionAngle_degrees = Line2DF.AngleF(ToPoint3DR_OnScreenAcross(.StartCoordinates_mm).ToPointF, ToPoint3DR_OnScreenAcross(.EndCoordinates_mm).ToPointF)
                                 Exit Sub
@@ -357,7 +357,7 @@ Partial Public Class AcrossView
 
         Next support
 
-        ' With no column or eaves rafter at the joint, the end is drawn square with no cutback.
+        ' With no column or jack rafter at the joint, the end is drawn square with no cutback.
         connectionCutback_mm = 0
         connectionAngle_degrees = 0
     End Sub

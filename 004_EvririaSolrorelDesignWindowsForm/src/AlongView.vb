@@ -147,11 +147,11 @@ Public Class AlongView
                 With support
                     ' The support is skipped when its ExcludeFrom flags include the Along bit,
                     ' even if other bits are also set.
-                    If (.ExcludeFrom And BaySupport.ExcludeFromView.Along) = BaySupport.ExcludeFromView.Along Then
+                    If (.ExcludeFrom And BaySupport.ExcludeFromTypes.AlongView) = BaySupport.ExcludeFromTypes.AlongView Then
                         Continue For
                     End If
                     Select Case .SupportType
-                        Case BaySupport.SupportTypes.UniversalColumn
+                        Case BaySupport.SupportTypes.Column
                             Dim columnSection As UniversalSection = Sections.Sections.SharedInstance.UniversalSection(.SectionName)
                             ' A column whose section name is not in the shared section table is
                             ' not drawn.
@@ -173,9 +173,9 @@ Public Class AlongView
                                 End With
                             End With
 
-                        ' Beams and rails share the same graphic; each end is given its own
+                        ' Rafters and hip rakers share the same graphic; each end is given its own
                         ' cutback and angle from whatever member it meets.
-                        Case BaySupport.SupportTypes.UniversalBeam, BaySupport.SupportTypes.Rail
+                        Case BaySupport.SupportTypes.Rafter, BaySupport.SupportTypes.HipRaker
                             Dim beamSection As UniversalSection = Sections.Sections.SharedInstance.UniversalSection(.SectionName)
                             If beamSection IsNot Nothing Then
                                 Me.GetConnectionDetails(bay, support.StartCoordinates_mm.X, support.StartCoordinates_mm.Y, support.StartCoordinates_mm.Z, support.GlobalMemberID, connectionCutback1_mm, connectionAngle1_Degrees)
@@ -264,7 +264,7 @@ Public Class AlongView
 			With support
 				If .GlobalMemberID <> connectedToGlobalMemberID Then
 					Select Case .SupportType
-						Case BaySupport.SupportTypes.UniversalColumn
+						Case BaySupport.SupportTypes.Column
 							' A column is matched on X alone.
 							If .StartCoordinates_mm.X = x_mm Then
 								columnSection = Sections.Sections.SharedInstance.UniversalSection(.SectionName)
@@ -287,7 +287,7 @@ Public Class AlongView
 									Exit Sub
 								End If
 							End If
-						Case BaySupport.SupportTypes.UniversalBeam
+						Case BaySupport.SupportTypes.Rafter
 							' Needs exact equality of all three coordinates at either end of the
 							' other beam; the angle is then measured between that beam's
 							' screen-space end points.

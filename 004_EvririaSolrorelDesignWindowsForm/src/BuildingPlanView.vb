@@ -252,7 +252,8 @@ Public Class BuildingPlanView
 						 .SectionDepth_mm, .FlangeWidth_mm, _
 						 .MiddleWebHeight_mm, .OverallGaugeThickness_mm, .LipWidth_mm, _
 						 .LipHeight_mm, .WebArcRadiusOuter_mm, .WebArcRadiusInner_mm, .FlangeArcRadiusOuter_mm, .FlangeArcRadiusInner_mm, _
-						 .WebIndent_mm, .OuterWebHeight_mm, p.BackOfWebOnLeft, True, True, String.Format("{0} mm", p.DistanceAlongMember_mm))
+						 .WebIndent_mm, .OuterWebHeight_mm, p.BackOfWebOnLeft, True, True, String.Format("{0} mm", p.DistanceAlongMember_mm), _
+						 False, Nothing, False, False, False, 0, 0, Nothing, 0, p.SectionSize.SectionName, Color.Black, 0, 0, "", 0)
 
 						prc.Tag = p
 						' Purlins are the only graphics in this method marked as movable.

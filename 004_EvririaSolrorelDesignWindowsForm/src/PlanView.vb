@@ -1053,7 +1053,7 @@ Partial Public Class PlanView
 
         tableSize = New Size(20000, designHeight_Mm)
 
-        keyTable = New TableGraphic(location.X, location.Y, tableSize, ds, tableRowHeight_Mm)
+        keyTable = New TableGraphic(location, tableSize) With {.DataSet = ds, .RowHeight = tableRowHeight_Mm}
         ' Shares the BuildingDimensions tag with the overall overlay. The overlay toggle
         ' filters on OverlayGraphic, so it leaves this table alone.
         keyTable.Tag = dimensions
@@ -1103,6 +1103,40 @@ Partial Public Class PlanView
         If bayDimensionRectangle.IsEmpty Then
             AddDimensionGraphics(designView, frame, gfx, bayDimensionRectangle)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Adds one BayDimensionGraphic under each along-the-building bay of the frame: it spans the
+    ''' bay on screen from the bay origin and is captioned with the bay size, measured with gfx
+    ''' in a size 270 font. The graphics start in the current ViewBayDimensions state, which
+    ''' later toggles them. bayDimensionRectangle receives the screen rectangle they fill
+    ''' together, so the key table goes below it.
+    ''' </summary>
+    Public Sub AddDimensionGraphics(ByVal designView As DesignView, _
+                                    ByVal frame As BuildingDimensionsFrame, _
+                                    ByVal gfx As System.Drawing.Graphics, _
+                                    ByRef bayDimensionRectangle As Rectangle)
+        Dim dimensionFont As Font = New Font("Arial", 270)
+        Dim bayOrigin As Point3DR
+        Dim bayDimension As BayDimensionGraphic
+        Dim bayRectangle As Rectangle
+
+        For Each alongTheBuildingBay As Bay In frame.BuildingBays.AlongTheBuildingBays
+            bayOrigin = Me.ToPoint3DR_OnScreenPlan(alongTheBuildingBay.BayOrigin_mm.ToPoint3DR)
+            bayDimension = New BayDimensionGraphic(alongTheBuildingBay.BaySize_mm.ToString, dimensionFont, Color.Black, _
+                                                   gfx.MeasureString(alongTheBuildingBay.BaySize_mm.ToString, dimensionFont), _
+                                                   1000, CInt(alongTheBuildingBay.BaySize_mm), CInt(bayOrigin.X), CInt(bayOrigin.Y), 0)
+            bayDimension.AllowSelection = False
+            bayDimension.Visible = _viewBayDimensions
+            designView.DrawingObjects.Add(bayDimension)
+
+            bayRectangle = New Rectangle(bayDimension.Position, bayDimension.Size)
+            If bayDimensionRectangle.IsEmpty Then
+                bayDimensionRectangle = bayRectangle
+            Else
+                bayDimensionRectangle = Rectangle.Union(bayDimensionRectangle, bayRectangle)
+            End If
+        Next
     End Sub
 
     ''' <summary>
@@ -1228,8 +1262,8 @@ Partial Public Class PlanView
     ''' <summary>
     ''' Draws the supports of both bay lists, skipping any support excluded from the view and
     ''' any whose section name is not found in the shared Sections. Along the building, Column
-    ''' gives a column graphic and UniversalBeamHead or UniversalBeamTail give a beam graphic.
-    ''' Across the building, Column and Haunch give a column graphic and UniversalBeam gives a
+    ''' gives a column graphic and Rafter or HipRaker give a beam graphic.
+    ''' Across the building, Column and GablePost give a column graphic and JackRafter gives a
     ''' beam graphic. Other support types are not drawn.
     ''' </summary>
     Public Sub AddFrameBaySupports(ByVal designView As DesignView, ByVal frame As BuildingDimensionsFrame)
@@ -1241,14 +1275,14 @@ Partial Public Class PlanView
         Dim acrossTheBuildingBay As Bay
 
         For Each alongTheBuildingBay In bays.AlongTheBuildingBays
-            Dim buildingFrameAlongtheBuildingBaySupports As SupportCollection = alongTheBuildingBay.BaySupports
+            Dim buildingFrameAlongtheBuildingBaySupports As BaySupports = alongTheBuildingBay.BaySupports
             Dim buildingFrameAlongtheBuildingBaySupport As BaySupport
 
             For Each buildingFrameAlongtheBuildingBaySupport In buildingFrameAlongtheBuildingBaySupports
                 With buildingFrameAlongtheBuildingBaySupport
                     ' True when the View bit is set, whatever other flags ExcludeFrom holds.
                     ' The empty branch means excluded supports add nothing.
-                    If ((.ExcludeFrom And BaySupport.Exclusion.View) = BaySupport.Exclusion.View) Then
+                    If ((.ExcludeFrom And BaySupport.ExcludeFromTypes.PlanView) = BaySupport.ExcludeFromTypes.PlanView) Then
                     Else
                         Select Case .SupportType
                             Case BaySupport.SupportTypes.Column
@@ -1264,8 +1298,8 @@ Partial Public Class PlanView
                                     universalColumnGraphic.AllowSelection = False
                                     designView.DrawingObjects.Add(universalColumnGraphic)
                                 End If
-                            Case BaySupport.SupportTypes.UniversalBeamHead, _
-                                 BaySupport.SupportTypes.UniversalBeamTail
+                            Case BaySupport.SupportTypes.Rafter, _
+                                 BaySupport.SupportTypes.HipRaker
                                 section = Evriria.Solrorel.Sections.Sections.SharedInstance.UniversalSection(.SectionName)
                                 If section Is Nothing = False Then
                                     With section
@@ -1291,18 +1325,18 @@ Partial Public Class PlanView
         Next
 
         For Each acrossTheBuildingBay In bays.AcrossTheBuildingBays
-            Dim buildingFrameAcrosstheBuildingBaySupports As SupportCollection = acrossTheBuildingBay.BaySupports
+            Dim buildingFrameAcrosstheBuildingBaySupports As BaySupports = acrossTheBuildingBay.BaySupports
             Dim buildingFrameAcrosstheBuildingBaySupport As BaySupport
 
             For Each buildingFrameAcrosstheBuildingBaySupport In buildingFrameAcrosstheBuildingBaySupports
                 With buildingFrameAcrosstheBuildingBaySupport
-                    If ((.ExcludeFrom And BaySupport.Exclusion.View) = BaySupport.Exclusion.View) Then
+                    If ((.ExcludeFrom And BaySupport.ExcludeFromTypes.PlanView) = BaySupport.ExcludeFromTypes.PlanView) Then
                     Else
                         Select Case .SupportType
-                            ' Across-the-building bays also draw Haunch supports as column
+                            ' Across-the-building bays also draw GablePost supports as column
                             ' graphics.
                             Case BaySupport.SupportTypes.Column, _
-                                 BaySupport.SupportTypes.Haunch
+                                 BaySupport.SupportTypes.GablePost
                                 section = Evriria.Solrorel.Sections.Sections.SharedInstance.UniversalSection(.SectionName)
                                 If section Is Nothing = False Then
                                     With section
@@ -1312,7 +1346,7 @@ Partial Public Class PlanView
                                     universalColumnGraphic.AllowSelection = False
                                     designView.DrawingObjects.Add(universalColumnGraphic)
                                 End If
-                            Case BaySupport.SupportTypes.UniversalBeam
+                            Case BaySupport.SupportTypes.JackRafter
                                 section = Evriria.Solrorel.Sections.Sections.SharedInstance.UniversalSection(.SectionName)
                                 If section Is Nothing = False Then
                                     With section
@@ -1395,7 +1429,7 @@ Partial Public Class PlanView
         Dim acrossTheBuildingBay As Bay
 
         For Each alongTheBuildingBay In bays.AlongTheBuildingBays
-            Dim buildingFrameAlongtheBuildingBayPurlins As BayPurlinCollection = alongTheBuildingBay.BayPurlins
+            Dim buildingFrameAlongtheBuildingBayPurlins As BayPurlins = alongTheBuildingBay.BayPurlins
             Dim buildingFrameAlongtheBuildingBayPurlin As BayPurlin
 
             For Each buildingFrameAlongtheBuildingBayPurlin In buildingFrameAlongtheBuildingBayPurlins
@@ -1453,7 +1487,7 @@ Partial Public Class PlanView
         Next
 
         For Each acrossTheBuildingBay In bays.AcrossTheBuildingBays
-            Dim buildingFrameAcrosstheBuildingBayPurlins As BayPurlinCollection = acrossTheBuildingBay.BayPurlins
+            Dim buildingFrameAcrosstheBuildingBayPurlins As BayPurlins = acrossTheBuildingBay.BayPurlins
             Dim buildingFrameAcrosstheBuildingBayPurlin As BayPurlin
 
             For Each buildingFrameAcrosstheBuildingBayPurlin In buildingFrameAcrosstheBuildingBayPurlins

@@ -2032,7 +2032,7 @@ Public Class ProjectExplorer
                If tkOption.AllowPrint Then
                    With _reportOutput
                        .Report = ReportFromTreeViewTag(nodeTag)
-                       If Not .Report Is Nothing Then .ToPrintPreview()
+                       If Not .Report Is Nothing Then .ToPrintPreview(Nothing)
                    End With
                End If
            ' Uses the plan view drawing report rather than the node's own report.
@@ -2052,7 +2052,7 @@ Public Class ProjectExplorer
                    With _reportOutput
                        .Report = _planViewDrawingReport
                        _planViewDrawingReport.Project = Project.SharedInstance
-                       If Not .Report Is Nothing Then .ToPrintPreview()
+                       If Not .Report Is Nothing Then .ToPrintPreview(Nothing)
                    End With
                End If
 
@@ -3541,10 +3541,10 @@ End Function
    ''' </summary>
    Private Function BayPurlinStatusSuffix(ByVal purlinItem As BayPurlin) As String
      Select Case purlinItem.DistanceFromType
-       Case BayPurlin.DistanceFromTypes.Apex
+       Case BayPurlin.DistanceFromTypes.ApexToEavesOnSlope
          Return String.Format(", Bay: {0}, Purlin Run: {1}, Distance from Apex: {2:0} mm, Distance from Eaves: {3:0} mm", _
              purlinItem.SpanABay.BayNumber, purlinItem.PurlinRunNumber, purlinItem.DistanceFrom_mm, purlinItem.DistanceFromEavesOnSlope_mm)
-       Case BayPurlin.DistanceFromTypes.Eaves
+       Case BayPurlin.DistanceFromTypes.EavesToApexOnSlope
          Return String.Format(", Bay: {0}, Purlin Run: {1}, Distance from Eaves: {2:0} mm, Distance from Apex: {3:0} mm", _
              purlinItem.SpanABay.BayNumber, purlinItem.PurlinRunNumber, purlinItem.DistanceFrom_mm, purlinItem.DistanceFromApexOnSlope_mm)
        Case Else

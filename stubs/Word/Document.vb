@@ -9,8 +9,8 @@ Namespace Global.Microsoft.Office.Interop.Word
 
     ''' <summary>
     ''' A document's text and bookmark positions. A bookmark marks a point; text written at that point goes
-    ''' before the bookmark, and deleting text around a bookmark removes it. The same type carries a copied
-    ''' piece of text on the clipboard.
+    ''' after the bookmark (so two bookmarks at one point fill in reverse order), and deleting text around a
+    ''' bookmark removes it. The same type carries a copied piece of text on the clipboard.
     ''' </summary>
     Public Class Document
         Friend Shared Clipboard As Document
@@ -45,7 +45,7 @@ Namespace Global.Microsoft.Office.Interop.Word
             For Each name As String In Marks.Keys.ToList()
                 If Marks(name) > start AndAlso Marks(name) < finish Then
                     Marks.Remove(name)
-                ElseIf Marks(name) >= finish Then
+                ElseIf Marks(name) > start Then
                     Marks(name) += piece.Text.Length - (finish - start)
                 End If
             Next

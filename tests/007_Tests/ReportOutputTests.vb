@@ -76,18 +76,19 @@ Public Class ReportOutputTests
 
     <Fact>
     Public Sub ToPrinterPrintsThePagesOnTheDefaultPrinter()
-        _report.DocumentName = Path.GetFileName(_report.Folder)
-        Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF", _report.DocumentName & ".pdf")
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim started As Date = Now.AddSeconds(-1)
         OnDialog(Sub(dialog) dialog.AcceptButton.PerformClick())
         _output.ToPrinter()
         Dim content As String = ""
         For wait As Integer = 1 To 120
-            If File.Exists(pdf) Then content = File.ReadAllText(pdf, Text.Encoding.GetEncoding(28591))
+            For Each pdf As String In If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
+                If File.GetLastWriteTime(pdf) >= started Then content = File.ReadAllText(pdf, Text.Encoding.GetEncoding(28591))
+            Next
             If content.TrimEnd().EndsWith("%%EOF") Then Exit For
             Threading.Thread.Sleep(500)
         Next
         Assert.Equal(2, Regex.Matches(content, "/Type\s*/Page\b").Count)
-        File.Delete(pdf)
     End Sub
 
     <Fact>
