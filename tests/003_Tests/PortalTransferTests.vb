@@ -54,11 +54,14 @@ Public Class PortalTransferTests
     End Function
 
     ''' <summary>
-    ''' Frames, their along-building bays and each bay's purlins: side, span and position across
+    ''' The roof, frames, their along-building bays and each bay's purlins: side, span and position across
     ''' the building to the nearest millimetre.
     ''' </summary>
     Private Shared Function Layout(ByVal prj As Project) As String
         Dim text As New StringBuilder()
+        With prj.BuildingDimensions
+            text.AppendFormat("{0} apex {1:0} sheeting {2:0}|", .RoofType, .ApexHeight_mm, .RoofSheetingDimension_mm)
+        End With
         For Each frame As BuildingDimensionsFrame In prj.BuildingDimensions.BuildingDimensionsFrames
             text.AppendFormat("frame {0:0} {1:0} {2:0} {3:0}|", frame.Origin_mm.X, frame.Origin_mm.Y, frame.Width_mm, frame.Length_mm)
             For Each bay As Bay In frame.BuildingBays.AlongTheBuildingBays
@@ -84,7 +87,6 @@ Public Class PortalTransferTests
             While reader.Read()
             End While
         End Using
-        File.Copy(exported, "/tmp/h6/exported.xml", True)
         File.Delete(exported)
         Assert.Empty(problems)
     End Sub
@@ -92,7 +94,7 @@ Public Class PortalTransferTests
     <Fact>
     Public Sub ImportOfTheExportGivesBackTheSameProjectAndJoinsTheRecentList()
         Dim original As String = Layout(ImportProject(SourcePath))
-        Assert.Contains("frame 0 0 20000 12000|bay 0 6000|LeftHand SingleSpan 1500 P205/170|", original)
+        Assert.Contains("DuoPitched apex 8261 sheeting 211|frame 0 0 20000 12000|bay 0 6000|LeftHand SingleSpan 1500 P205/170|", original)
         Assert.Contains("RightHand SingleSpan 12500 P205/170|", original)
         Dim exported As String = ExportProject(Project.SharedInstance)
         Dim recent As New PortalTransfers()

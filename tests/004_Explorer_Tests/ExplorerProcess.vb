@@ -1,0 +1,50 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+
+' Each test starts a process of its own; they run one at a time as they share the files beside the executable.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The main window reads and writes its data beside the executable (Application.StartupPath), and
+''' under the test host that is the SDK's folder. So each test runs its body in a process of this
+''' test executable, started from the test folder, where the sections catalogue, the exchange-file
+''' schema and the stand-ins lie: InOwnProcess starts it and checks that the body passed there.
+''' Main runs the named test in that process.
+''' </summary>
+Public Module ExplorerProcess
+
+    Public Function Main(ByVal args() As String) As Integer
+        Dim names() As String = args(0).Split("|"c)
+        Dim testClass As Type = GetType(ExplorerProcess).Assembly.GetType(names(0))
+        Try
+            testClass.GetMethod(names(1)).Invoke(Activator.CreateInstance(testClass), Nothing)
+            Return 0
+        Catch ex As TargetInvocationException
+            Console.WriteLine(ex.InnerException.ToString())
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' True inside the test's own process, where the body goes on. In the test host it runs the
+    ''' calling test in its own process, asserts that it passed and answers False.
+    ''' </summary>
+    Public Function InOwnProcess(ByVal testClass As Type, <CallerMemberName> Optional ByVal testName As String = "") As Boolean
+        If Assembly.GetEntryAssembly() Is GetType(ExplorerProcess).Assembly Then Return True
+
+        Dim testExecutable As String = New Uri(GetType(ExplorerProcess).Assembly.CodeBase).LocalPath
+
+        Dim start As New ProcessStartInfo("mono", "--debug """ & testExecutable & """ """ & testClass.FullName & "|" & testName & """")
+        start.WorkingDirectory = Path.GetDirectoryName(testExecutable)
+        start.UseShellExecute = False
+        start.RedirectStandardOutput = True
+        Using child As Process = Process.Start(start)
+            Dim output As String = child.StandardOutput.ReadToEnd()
+            Assert.True(child.WaitForExit(120000), "The test's process did not end.")
+            Assert.True(child.ExitCode = 0, output)
+        End Using
+        Return False
+    End Function
+
+End Module
