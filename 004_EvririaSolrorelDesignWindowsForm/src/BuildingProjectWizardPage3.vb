@@ -269,6 +269,9 @@ Public Class BuildingProjectWizardPage3
     ''' </summary>
     Private Sub RefreshAcrossWindow()
         If txtBaysAcross.Enabled Then
+            ' Clearing DataSource first, before the model changes, forces the grid to rebind to the
+            ' same collection, so added or removed rows and recomputed running dimensions appear.
+            dgAcross.DataSource = Nothing
             ' The model is touched only when the count changed, so re-entering the same number
             ' keeps the user's edited sizes.
             If CInt(txtBaysAcross.Value) <> prjBB.NumberOfBaysAcrossTheBuilding Then
@@ -278,9 +281,6 @@ Public Class BuildingProjectWizardPage3
                 ' Echoes back the count the model holds after the update.
                 txtBaysAcross.Text = prjBB.NumberOfBaysAcrossTheBuilding.ToString
             End If
-            ' Clearing DataSource first forces the grid to rebind to the same collection, so added
-            ' or removed rows and recomputed running dimensions appear.
-            dgAcross.DataSource = Nothing
             dgAcross.DataSource = prjBB.AcrossTheBuildingBays
             dgAcross.Refresh()
             dgAcross.Invalidate()
@@ -290,13 +290,13 @@ Public Class BuildingProjectWizardPage3
     Private Sub RefreshAlongWindow()
         ' Same pattern as RefreshAcrossWindow, but always runs because the along inputs are used
         ' for every roof type.
+        dgAlong.DataSource = Nothing
         If CInt(txtBaysAlong.Value) <> prjBB.NumberOfBaysAlongTheBuilding Then
             prjBB.NumberOfBaysAlongTheBuilding = CInt(txtBaysAlong.Value)
             ' Update the along the building bay dimensions
             prjBB.UpdateBaysAlongTheBuilding()
             txtBaysAlong.Text = prjBB.NumberOfBaysAlongTheBuilding.ToString
         End If
-        dgAlong.DataSource = Nothing
         dgAlong.DataSource = prjBB.AlongTheBuildingBays
         dgAlong.Refresh()
         dgAlong.Invalidate()

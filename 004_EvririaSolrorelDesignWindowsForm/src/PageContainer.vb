@@ -80,8 +80,10 @@ Public Class PageContainer
         footer.Dock = DockStyle.Bottom
         footer.Height = 32
 
+        btnOK.Name = "btnOK"
         btnOK.Text = "&OK"
         btnOK.SetBounds(776, 8, 100, 24)
+        btnCancel.Name = "btnCancel"
         btnCancel.Text = "&Cancel"
         btnCancel.SetBounds(880, 8, 100, 24)
         buttons.Controls.AddRange(New Control() {btnOK, btnCancel})

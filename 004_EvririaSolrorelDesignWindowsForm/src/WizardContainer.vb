@@ -142,9 +142,12 @@ Public Class WizardContainer
         footer.Dock = DockStyle.Bottom
         footer.Height = 32
 
+        btnBack.Name = "btnBack"
         btnBack.Text = "< &Back"
         btnBack.SetBounds(656, 8, 100, 24)
+        btnNext.Name = "btnNext"
         btnNext.SetBounds(760, 8, 100, 24)
+        btnCancel.Name = "btnCancel"
         btnCancel.Text = "&Cancel"
         btnCancel.SetBounds(880, 8, 100, 24)
         buttons.Controls.AddRange(New Control() {btnBack, btnNext, btnCancel})

@@ -166,7 +166,9 @@ Public Class WizardPageFormBase
     End Sub
 
     ''' <summary>
-    ''' Called by the containers: fills the panel with the page, shows it and raises ShowWindow.
+    ''' Called by the containers: fills the panel with the page, raises ShowWindow and shows it.
+    ''' The page loads itself before it is shown, so its grids are bound before they can take the
+    ''' focus.
     ''' </summary>
     Friend Sub ShowInPanel(ByVal panel As Panel)
         _pageParent = panel
@@ -174,8 +176,8 @@ Public Class WizardPageFormBase
         FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Dock = DockStyle.Fill
         panel.Controls.Add(Me)
-        Show()
         RaiseEvent ShowWindow(Me, EventArgs.Empty)
+        Show()
     End Sub
 
     ''' <summary>

@@ -89,12 +89,12 @@ Public Class PlanViewDrawingReport
             ' For a printable area of 800 by 1050, the rectangle is 1050 wide and 800 tall.
             rectArea = New RectangleF(e.PageSettings.HardMarginX _
                     , e.PageSettings.HardMarginY _
-                    , e.PageSettings.PrintableArea.Height _
-                    , e.PageSettings.PrintableArea.Width)
+                    , PrintableArea(e).Height _
+                    , PrintableArea(e).Width)
         Else
             rectArea = New RectangleF(0, 0 _
-                    , e.PageSettings.PrintableArea.Height _
-                    , e.PageSettings.PrintableArea.Width)
+                    , PrintableArea(e).Height _
+                    , PrintableArea(e).Width)
         End If
 
 
@@ -190,8 +190,8 @@ Public Class PlanViewDrawingReport
         CallByName(PlanView, "SupportsColor", CallType.Set, e.PageSettings.PrinterSettings.SupportsColor)
         ' The printer's colour support was applied just above. Clearing the highlights keeps the
         ' on-screen selection off the paper.
-        CallByName(PlanView, "HighlightedFrame", CallType.Set, Nothing)
-        CallByName(PlanView, "HighlightedBay", CallType.Set, Nothing)
+        CallByName(PlanView, "HighlightedFrame", CallType.Set, New Object() {Nothing})
+        CallByName(PlanView, "HighlightedBay", CallType.Set, New Object() {Nothing})
         CallByName(PlanView, "ViewOverallBuildingDimensionsOverlay", CallType.Set, False)
         CallByName(PlanView, "ViewFrameOverlay", CallType.Set, False)
         CallByName(PlanView, "ViewWindZonesForFace1", CallType.Set, False)

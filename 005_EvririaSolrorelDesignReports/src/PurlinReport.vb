@@ -582,12 +582,12 @@ Public Class PurlinReport
         ' Preview draws against the full printable area. For a real printer the margins are
         ' subtracted; for example, X 20, HardMarginX 20 and Width 1060 give X 0 and Width 1020.
         If CType(sender, System.Drawing.Printing.PrintDocument).PrintController.IsPreview Then
-            PrintablePageArea = e.PageSettings.PrintableArea
+            PrintablePageArea = PrintableArea(e)
         Else
-            PrintablePageArea.X = e.PageSettings.PrintableArea.X - e.PageSettings.HardMarginX
-            PrintablePageArea.Y = e.PageSettings.PrintableArea.Y - e.PageSettings.HardMarginY
-            PrintablePageArea.Width = e.PageSettings.PrintableArea.Width - e.PageSettings.HardMarginX - e.PageSettings.PrintableArea.X
-            PrintablePageArea.Height = e.PageSettings.PrintableArea.Height - e.PageSettings.HardMarginY - e.PageSettings.PrintableArea.Y
+            PrintablePageArea.X = PrintableArea(e).X - e.PageSettings.HardMarginX
+            PrintablePageArea.Y = PrintableArea(e).Y - e.PageSettings.HardMarginY
+            PrintablePageArea.Width = PrintableArea(e).Width - e.PageSettings.HardMarginX - PrintableArea(e).X
+            PrintablePageArea.Height = PrintableArea(e).Height - e.PageSettings.HardMarginY - PrintableArea(e).Y
         End If
 
         ' Counted before the project check, so a call without a project still advances the page

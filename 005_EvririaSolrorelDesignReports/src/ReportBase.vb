@@ -718,6 +718,15 @@ Public MustInherit Class ReportBase
 		End Get
 	End Property
 
+	''' <summary>
+	''' The page's printable area, in the portrait shape PageSettings gives it. Mono leaves
+	''' PageSettings.PrintableArea empty, and there the whole paper stands for it.
+	''' </summary>
+	Protected Shared Function PrintableArea(ByVal e As System.Drawing.Printing.PrintPageEventArgs) As RectangleF
+		If Not e.PageSettings.PrintableArea.IsEmpty Then Return e.PageSettings.PrintableArea
+		Return New RectangleF(0, 0, e.PageSettings.PaperSize.Width, e.PageSettings.PaperSize.Height)
+	End Function
+
 #Region "Footer Report Information"
 	''' <summary>
 	''' Draws the project details as a footer in the bottom-left corner of the area and returns,

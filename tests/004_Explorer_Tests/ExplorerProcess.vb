@@ -40,9 +40,9 @@ Public Module ExplorerProcess
         start.UseShellExecute = False
         start.RedirectStandardOutput = True
         Using child As Process = Process.Start(start)
-            Dim output As String = child.StandardOutput.ReadToEnd()
-            Assert.True(child.WaitForExit(120000), "The test's process did not end.")
-            Assert.True(child.ExitCode = 0, output)
+            Dim output As Threading.Tasks.Task(Of String) = child.StandardOutput.ReadToEndAsync()
+            If Not child.WaitForExit(120000) Then child.Kill()
+            Assert.True(child.HasExited AndAlso child.ExitCode = 0, output.Result)
         End Using
         Return False
     End Function
