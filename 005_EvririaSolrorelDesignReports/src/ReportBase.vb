@@ -42,10 +42,10 @@ Public MustInherit Class ReportBase
 	''' <summary>
 	''' Path formats for templates and images: {0} is the startup folder and {1} the file name. The
 	''' first is used when the folder already ends in a backslash and the second inserts one, so
-	''' exactly one separator appears.
+	''' exactly one separator appears. The separator is the platform's: a backslash on Windows.
 	''' </summary>
-	Const DOCUMENT_PATH As String = "{0}Word Templates\{1}"
-	Const DOCUMENT_PATH_1 As String = "{0}\Word Templates\{1}"
+	Shared ReadOnly DOCUMENT_PATH As String = IO.Path.Combine("{0}Word Templates", "{1}")
+	Shared ReadOnly DOCUMENT_PATH_1 As String = IO.Path.Combine("{0}", "Word Templates", "{1}")
 
 	Dim _reportTitle As String
 	Dim _PageTitle As String

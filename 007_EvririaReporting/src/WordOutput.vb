@@ -218,11 +218,14 @@ Partial Public Class WordOutput
     End Function
 
     ''' <summary>
-    ''' ReportOutput's bookmark methods, working on this class's Word instance.
+    ''' ReportOutput's bookmark methods, pointed at this class's Word instance on each use.
     ''' </summary>
+    Private ReadOnly _output As New ReportOutput
+
     Private ReadOnly Property Output() As ReportOutput
         Get
-            Return New ReportOutput With {.WordObject = m_objword}
+            _output.WordObject = m_objword
+            Return _output
         End Get
     End Property
 

@@ -65,8 +65,8 @@ Namespace Global.Microsoft.Office.Interop.Word
             End Get
         End Property
 
+        ''' <summary>The one window is always the active one.</summary>
         Public Sub Activate()
-            Visible = True
         End Sub
 
         ''' <summary>Closes every document unsaved and hides the instance.</summary>

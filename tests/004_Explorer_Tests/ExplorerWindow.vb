@@ -15,16 +15,35 @@ Friend Module ExplorerWindow
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
     Friend Function Open() As ProjectExplorer
+        File.Delete(SettingsPath)
         Dim explorer As New ProjectExplorer()
-        For Each view As Integer In {1, 2, 3}
-            Dim form As String = {"_planViewForm", "_alongViewForm", "_acrossViewForm"}(view - 1)
-            CType(Field(explorer, form), Evriria.Windows.Forms.ChildFormBase).Show(CType(Field(explorer, "_tabPage" & view), Control))
+        ' The window, its controls and its grids get their handles as when shown, though the window
+        ' stays hidden and so is never activated: the tree then raises its selection events, the
+        ' grids take a current row and Close raises the window's closing events.
+        For Each part As Control In {explorer, CType(Field(explorer, "_bayPurlinsGridForm"), Control), CType(Field(explorer, "_snowLoadCasesGridForm"), Control)}
+            CreateHandles(part)
+        Next
+        Dim views() As String = {"_planViewForm", "_alongViewForm", "_acrossViewForm"}
+        For index As Integer = 0 To 2
+            CType(Field(explorer, views(index)), Evriria.Windows.Forms.ChildFormBase).Show(CType(Field(explorer, "_tabPage" & (index + 1)), Control))
         Next
         For Each page As FieldInfo In GetType(ProjectExplorer).GetFields(Hidden)
             If GetType(WizardPageFormBase).IsAssignableFrom(page.FieldType) Then page.SetValue(explorer, Activator.CreateInstance(page.FieldType))
         Next
         Return explorer
     End Function
+
+    Private Sub CreateHandles(ByVal part As Control)
+        Dim partHandle As IntPtr = part.Handle
+        For Each child As Control In part.Controls
+            CreateHandles(child)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The user settings file beside the executable; each test begins without one.
+    ''' </summary>
+    Friend ReadOnly Property SettingsPath As String = Path.Combine(Application.StartupPath, Process.GetCurrentProcess().ProcessName & ".exe.config." & Environment.UserName)
 
     ''' <summary>
     ''' One of the window's own fields; a WithEvents field is read through its property.
@@ -98,12 +117,24 @@ Friend Module ExplorerWindow
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                                        If TypeOf open Is T AndAlso open.Visible AndAlso (typeName Is Nothing OrElse open.GetType().Name = typeName) Then
                                            timer.Stop()
-                                           open.BeginInvoke(answer, open)
+                                           open.BeginInvoke(New Action(Sub() Answered(answer, CType(open, T))))
                                            Return
                                        End If
                                    Next
                                End Sub
         timer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' An answer that fails is reported in the test's output, and the dialog stays open until the
+    ''' test's process is ended.
+    ''' </summary>
+    Private Sub Answered(Of T As Form)(ByVal answer As Action(Of T), ByVal dialog As T)
+        Try
+            answer(dialog)
+        Catch ex As Exception
+            Console.WriteLine("The answer to " & dialog.GetType().Name & " failed: " & ex.ToString())
+        End Try
     End Sub
 
     ''' <summary>

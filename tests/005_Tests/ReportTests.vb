@@ -95,16 +95,12 @@ Public Class ReportTests
     <InlineData("PurlinReport", 8)>
     <InlineData("PlanViewDrawingReport", 1)>
     Public Sub PrintsItsPagesWithTheProjectValues(ByVal name As String, ByVal pages As Integer)
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
         Dim report As ReportBase = NewReport(name)
         Dim postScriptFile As String = Path.Combine(Path.GetTempPath(), name & Guid.NewGuid().ToString("N") & ".ps")
         report.PrintController = New StandardPrintController
         report.PrinterSettings.PrintToFile = True
         report.PrinterSettings.PrintFileName = postScriptFile
-        Dim worker As New Threading.Thread(AddressOf report.Print)
-        worker.Start()
-        worker.Join()
+        report.Print()
 
         Dim postScript As String = File.ReadAllText(postScriptFile)
         Dim gs As Process = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=txtwrite -sOutputFile=- """ & postScriptFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -118,17 +114,17 @@ Public Class ReportTests
     End Sub
 
     <Theory>
-    <InlineData("BuildingReport")>
-    <InlineData("LoadReport")>
-    <InlineData("SiteReport")>
-    <InlineData("SnowReport")>
-    <InlineData("DynamicWindPressuresReport")>
-    <InlineData("ExternalWindPressureCoEfficientsReport")>
-    <InlineData("InternalWindPressureCoEfficientsReport")>
-    <InlineData("OverallAppliedWindLoadsReport")>
-    <InlineData("WindLoadReports")>
-    <InlineData("PurlinReport")>
-    Public Sub FillsItsWordTemplateWithTheProjectValues(ByVal name As String)
+    <InlineData("BuildingReport", "DuoPitched.png")>
+    <InlineData("LoadReport", "")>
+    <InlineData("SiteReport", "")>
+    <InlineData("SnowReport", "SnowInAreaOfAbruptChangeOfHeightFlatOrMonopitchRoof.png")>
+    <InlineData("DynamicWindPressuresReport", "")>
+    <InlineData("ExternalWindPressureCoEfficientsReport", "DuoPlusFace1EndBay.png")>
+    <InlineData("InternalWindPressureCoEfficientsReport", "")>
+    <InlineData("OverallAppliedWindLoadsReport", "DuoPlusFace1EndBay.png")>
+    <InlineData("WindLoadReports", "")>
+    <InlineData("PurlinReport", "Frame.bmp")>
+    Public Sub FillsItsWordTemplateWithTheProjectValues(ByVal name As String, ByVal picture As String)
         Dim report As ReportBase = NewReport(name)
         Dim template As String = report.GetWordTemplatePath(False)
         Dim saved As String = Path.Combine(Path.GetTempPath(), name & Guid.NewGuid().ToString("N") & ".doc")
@@ -142,10 +138,11 @@ Public Class ReportTests
         output.ToWordDocument()
 
         Dim text As String = File.ReadAllText(saved)
-        File.Copy(saved, "/tmp/pt/" & name & ".doc", True) : File.Delete(saved)
+        File.Delete(saved)
         Assert.Contains(JobNumber, text)
         Assert.Contains(Title, text)
         Assert.Contains(Shown(name), text)
+        If picture <> "" Then Assert.Contains("[" & picture & "]", text)
     End Sub
 
     <Fact>

@@ -24,7 +24,7 @@ Friend Module TestProject
     End Function
 
     Private Function NewProject() As Project
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim folder As String = Path.GetDirectoryName(GetType(TestView).Assembly.Location)
         Evriria.Solrorel.Sections.Sections.SharedInstance.Import(Path.Combine(folder, "Sections.xml"), "", Path.Combine(folder, "WindUpliftLookUp.xml"), "")
         Project.SharedInstance = New Project()
         Dim prj As Project = Project.SharedInstance

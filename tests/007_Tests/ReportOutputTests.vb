@@ -53,14 +53,22 @@ Public Class ReportOutputTests
     Private ReadOnly _report As New TestReport
     Private ReadOnly _output As New ReportOutput With {.Report = _report}
 
-    ''' <summary>Once ready holds (or after 30 s), acts on the dialog that is open.</summary>
+    ''' <summary>
+    ''' Once ready holds (or after 30 s), acts on the modal dialog shown; if that fails, closes it, so the test
+    ''' fails instead of hanging. Mono leaves its hidden page-rendering progress form among the open forms.
+    ''' </summary>
     Private Shared Sub OnDialog(ByVal act As Action(Of Form), Optional ByVal ready As Func(Of Boolean) = Nothing)
         Dim deadline As Date = Now.AddSeconds(30)
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
-                                   If Application.OpenForms.Count = 0 OrElse (ready IsNot Nothing AndAlso Not ready() AndAlso Now < deadline) Then Return
+                                   Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                   If dialog Is Nothing OrElse ready IsNot Nothing AndAlso Not ready() AndAlso Now < deadline Then Return
                                    timer.Stop()
-                                   act(Application.OpenForms(Application.OpenForms.Count - 1))
+                                   Try
+                                       act(dialog)
+                                   Catch
+                                       dialog.Close()
+                                   End Try
                                End Sub
         timer.Start()
     End Sub
@@ -76,19 +84,24 @@ Public Class ReportOutputTests
 
     <Fact>
     Public Sub ToPrinterPrintsThePagesOnTheDefaultPrinter()
+        ' A paper size of its own tells this job's PDF from others' (cups-pdf names every Mono job alike).
+        _report.PrinterSettings.DefaultPageSettings.PaperSize = New PaperSize("Test", 500, 700)
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim started As Date = Now.AddSeconds(-1)
         OnDialog(Sub(dialog) dialog.AcceptButton.PerformClick())
         _output.ToPrinter()
-        Dim content As String = ""
         For wait As Integer = 1 To 120
             For Each pdf As String In If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf"), {})
-                If File.GetLastWriteTime(pdf) >= started Then content = File.ReadAllText(pdf, Text.Encoding.GetEncoding(28591))
+                Dim content As String = If(File.GetLastWriteTime(pdf) >= started, File.ReadAllText(pdf, Text.Encoding.GetEncoding(28591)), "")
+                If content.Contains("/MediaBox [0 0 360 504]") AndAlso content.TrimEnd().EndsWith("%%EOF") Then
+                    File.Delete(pdf)
+                    Assert.Equal(2, Regex.Matches(content, "/Type\s*/Page\b").Count)
+                    Return
+                End If
             Next
-            If content.TrimEnd().EndsWith("%%EOF") Then Exit For
             Threading.Thread.Sleep(500)
         Next
-        Assert.Equal(2, Regex.Matches(content, "/Type\s*/Page\b").Count)
+        Assert.Fail("No PDF came from the default printer.")
     End Sub
 
     <Fact>
