@@ -34,6 +34,9 @@ Public Class BuildingProjectWizardPage5
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        ' The start months in the order of Site.StartMonths, which the show handler selects by index.
+        cmbStartMonth.Items.AddRange([Enum].GetNames(GetType(Site.StartMonths)))
+
     End Sub
 
 #Region " Private Method "
