@@ -51,53 +51,15 @@ Public Class PageContainer
     ''' Laid out as the wizard, with OK and Cancel in place of its buttons.
     ''' </summary>
     Private Sub InitializeComponent()
-        Dim header As New Panel()
-        Dim footer As New Panel()
-        Dim footerLabel As New Label()
-        Dim buttons As New Panel()
-        lblPageName = New Label()
-        lblPageDescription = New Label()
-        pnlPage = New Panel()
         btnOK = New Button()
         btnCancel = New Button()
-
-        lblPageName.Font = New Font("Tahoma", 9.75!, FontStyle.Bold)
-        lblPageName.SetBounds(8, 6, 960, 20)
-        lblPageDescription.SetBounds(24, 28, 944, 20)
-        header.Controls.AddRange(New Control() {lblPageName, lblPageDescription})
-        header.Dock = DockStyle.Top
-        header.Height = 56
-        header.BackColor = SystemColors.Window
-
-        pnlPage.Name = "pnlPage"
-        pnlPage.Dock = DockStyle.Fill
-
-        footerLabel.Name = "FooterLabel"
-        footerLabel.Dock = DockStyle.Fill
-        footerLabel.ForeColor = Color.DarkRed
-        footer.Name = "Footer"
-        footer.Controls.Add(footerLabel)
-        footer.Dock = DockStyle.Bottom
-        footer.Height = 32
-
         btnOK.Name = "btnOK"
         btnOK.Text = "&OK"
         btnOK.SetBounds(776, 8, 100, 24)
         btnCancel.Name = "btnCancel"
         btnCancel.Text = "&Cancel"
         btnCancel.SetBounds(880, 8, 100, 24)
-        buttons.Controls.AddRange(New Control() {btnOK, btnCancel})
-        buttons.Dock = DockStyle.Bottom
-        buttons.Height = 40
-
-        Controls.AddRange(New Control() {pnlPage, header, footer, buttons})
-        ClientSize = New Size(988, 588)
-        Font = New Font("Tahoma", 8.25!)
-        FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        ShowInTaskbar = False
-        StartPosition = FormStartPosition.CenterParent
+        WizardContainer.LayOut(Me, lblPageName, lblPageDescription, pnlPage, btnOK, btnCancel)
     End Sub
 
 End Class

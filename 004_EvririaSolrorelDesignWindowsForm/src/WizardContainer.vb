@@ -106,12 +106,27 @@ Public Class WizardContainer
         If _page.CancelValidation() Then DialogResult = DialogResult.Cancel
     End Sub
 
+    Private Sub InitializeComponent()
+        btnBack = New Button()
+        btnNext = New Button()
+        btnCancel = New Button()
+        btnBack.Name = "btnBack"
+        btnBack.Text = "< &Back"
+        btnBack.SetBounds(656, 8, 100, 24)
+        btnNext.Name = "btnNext"
+        btnNext.SetBounds(760, 8, 100, 24)
+        btnCancel.Name = "btnCancel"
+        btnCancel.Text = "&Cancel"
+        btnCancel.SetBounds(880, 8, 100, 24)
+        LayOut(Me, lblPageName, lblPageDescription, pnlPage, btnBack, btnNext, btnCancel)
+    End Sub
+
     ''' <summary>
     ''' Heading on top, the page panel filling the middle, then the footer line and the buttons.
     ''' The page panel and the control named "Footer" are direct children of the form, where the
-    ''' pages look for them.
+    ''' pages look for them. The page container is laid out the same way with its own buttons.
     ''' </summary>
-    Private Sub InitializeComponent()
+    Friend Shared Sub LayOut(ByVal form As Form, ByRef lblPageName As Label, ByRef lblPageDescription As Label, ByRef pnlPage As Panel, ByVal ParamArray buttonsInRow() As Button)
         Dim header As New Panel()
         Dim footer As New Panel()
         Dim footerLabel As New Label()
@@ -119,9 +134,6 @@ Public Class WizardContainer
         lblPageName = New Label()
         lblPageDescription = New Label()
         pnlPage = New Panel()
-        btnBack = New Button()
-        btnNext = New Button()
-        btnCancel = New Button()
 
         lblPageName.Font = New Font("Tahoma", 9.75!, FontStyle.Bold)
         lblPageName.SetBounds(8, 6, 960, 20)
@@ -142,26 +154,20 @@ Public Class WizardContainer
         footer.Dock = DockStyle.Bottom
         footer.Height = 32
 
-        btnBack.Name = "btnBack"
-        btnBack.Text = "< &Back"
-        btnBack.SetBounds(656, 8, 100, 24)
-        btnNext.Name = "btnNext"
-        btnNext.SetBounds(760, 8, 100, 24)
-        btnCancel.Name = "btnCancel"
-        btnCancel.Text = "&Cancel"
-        btnCancel.SetBounds(880, 8, 100, 24)
-        buttons.Controls.AddRange(New Control() {btnBack, btnNext, btnCancel})
+        buttons.Controls.AddRange(buttonsInRow)
         buttons.Dock = DockStyle.Bottom
         buttons.Height = 40
 
-        Controls.AddRange(New Control() {pnlPage, header, footer, buttons})
-        ClientSize = New Size(988, 588)
-        Font = New Font("Tahoma", 8.25!)
-        FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        ShowInTaskbar = False
-        StartPosition = FormStartPosition.CenterParent
+        With form
+            .Controls.AddRange(New Control() {pnlPage, header, footer, buttons})
+            .ClientSize = New Size(988, 588)
+            .Font = New Font("Tahoma", 8.25!)
+            .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+            .MaximizeBox = False
+            .MinimizeBox = False
+            .ShowInTaskbar = False
+            .StartPosition = FormStartPosition.CenterParent
+        End With
     End Sub
 
 End Class
