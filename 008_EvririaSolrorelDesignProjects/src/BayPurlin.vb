@@ -3420,10 +3420,10 @@ Public Class BayPurlin
 			If startSection IsNot Nothing Then restrictToDepth = startSection.SectionDepth_mm
 		Else
 			' External bays look for this run's purlin in the bay at nextBayIndex, then in the
-			' one after it. Only the heavy end bay systems use the purlin found, designing it
-			' as internal before checking this one.
+			' one after it; a bay the building hasn't got holds none. Only the heavy end bay
+			' systems use the purlin found, designing it as internal before checking this one.
 			nextBayIndex += 1
-			Dim bayPurlins As BayPurlins = _parentBays(nextBayIndex).BayPurlins
+			Dim bayPurlins As BayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
 
 			For Each bayPurlin As BayPurlin In bayPurlins
 				If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
@@ -3434,7 +3434,7 @@ Public Class BayPurlin
 
 			If nextBayPurlin Is Nothing Then
 				nextBayIndex += 1
-				bayPurlins = _parentBays(nextBayIndex).BayPurlins
+				bayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
 
 				For Each bayPurlin As BayPurlin In bayPurlins
 					If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
@@ -3545,7 +3545,7 @@ Public Class BayPurlin
 			startSection = StartPurlin.SelectedSection
 		Else
 			nextBayIndex += 1
-			Dim bayPurlins As BayPurlins = _parentBays(nextBayIndex).BayPurlins
+			Dim bayPurlins As BayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
 
 			For Each bayPurlin As BayPurlin In bayPurlins
 				If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
@@ -3556,7 +3556,7 @@ Public Class BayPurlin
 
 			If nextBayPurlin Is Nothing Then
 				nextBayIndex += 1
-				bayPurlins = _parentBays(nextBayIndex).BayPurlins
+				bayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
 
 				For Each bayPurlin As BayPurlin In bayPurlins
 					If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then

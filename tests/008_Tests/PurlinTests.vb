@@ -62,4 +62,13 @@ Public Class PurlinTests
             Assert.True(purlin.SectionFailed)
         Next
     End Sub
+
+    <Fact>
+    Public Sub DesignOfARunInABuildingOfOneBayGivesItASection()
+        Dim prj As Project = NewProject(BuildingDimensions.RoofTypes.DuoPitched, 1, 1)
+        Dim bays As Bays = prj.BuildingDimensions.BuildingBays.AlongTheBuildingBays
+        Dim purlin As BayPurlin = AddRun(bays, 0, BayPurlin.SystemTypes.SingleSpanLengths, 1, 2000)
+        prj.UpdateBayPurlins(True)
+        Assert.NotNull(Evriria.Solrorel.Sections.Sections.SharedInstance.MultibeamSections(purlin.SelectedSectionName))
+    End Sub
 End Class
