@@ -69,7 +69,8 @@ Public Class BayPurlinPropertiesForm
     ''' <summary>
     ''' Uses reflection to reach the PropertyGrid's non-public "gridView" field; this relies on
     ''' Windows Forms internals, and a missing member yields Nothing and then a null reference.
-    ''' Reading returns the label column width; setting calls MoveSplitterTo.
+    ''' Reading returns the label column width; setting calls MoveSplitterTo, and does nothing
+    ''' where the grid has no such field (Mono's PropertyGrid).
     ''' </summary>
     Private Property InternalLabelWidth() As Integer
         Get
@@ -92,6 +93,7 @@ Public Class BayPurlinPropertiesForm
             Dim iBindingFlags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
             Dim iPropertyGridMemberInfo As System.Reflection.FieldInfo = iPropertyGridType.GetField("gridView", iBindingFlags)
+            If iPropertyGridMemberInfo Is Nothing Then Exit Property
             Dim iPropertyGridView As Object = iPropertyGridMemberInfo.GetValue(Me.BayPurlinPropertyGrid)
 
             Dim iGridViewType As System.Type = iPropertyGridView.GetType()

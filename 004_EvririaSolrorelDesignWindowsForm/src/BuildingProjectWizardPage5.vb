@@ -578,7 +578,8 @@ Public Class BuildingProjectWizardPage5
     End Sub
 
     Private Sub btnEditSite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEditSite.Click
-        prjSite.EditSite()
+        ' An edit of the same site raises no grid reference events, so the boxes are refreshed here.
+        If prjSite.EditSite() Then prjSite_AfterGridReferenceChanged(Me, Nothing)
     End Sub
 
     ''' <summary>

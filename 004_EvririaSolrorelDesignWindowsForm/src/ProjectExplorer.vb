@@ -2139,6 +2139,9 @@ Public Class ProjectExplorer
            Case "View Purlin Stays"
                _planViewForm.ViewPurlinStays = Not _planViewForm.ViewPurlinStays
 
+           Case "View Snow Load Zones"
+               _planViewForm.ViewSnowLoadZones = Not _planViewForm.ViewSnowLoadZones
+
            Case "Purlin Properties"
                If tkOption.AllowEdit Then
                    Dim collectionObject As Object = tkOption.CollectionObject

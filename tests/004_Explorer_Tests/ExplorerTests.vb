@@ -248,4 +248,20 @@ Public Class ExplorerTests
         Assert.Equal("Snow Loads", Tree(explorer).SelectedNode.Text)
     End Sub
 
+    ''' <summary>
+    ''' View Snow Load Zones, from the tree's menu while the plan view shows, hides the snow drifts
+    ''' in the plan and shows them again.
+    ''' </summary>
+    <Fact>
+    Public Sub ViewSnowLoadZonesTogglesTheDriftsInThePlan()
+        If Not InOwnProcess(GetType(ExplorerTests)) Then Return
+        Dim explorer As ProjectExplorer = OpenWithProject()
+        Dim drift As GraphicObject = View(explorer, "_planViewForm").FindAnyObjectWithTag(Project.SharedInstance.SnowLoadCases(0))
+        Assert.True(drift.Visible)
+        MenuCommand(explorer, "View Snow Load Zones", "Snow Loads")
+        Assert.False(drift.Visible)
+        MenuCommand(explorer, "View Snow Load Zones", "Snow Loads")
+        Assert.True(drift.Visible)
+    End Sub
+
 End Class

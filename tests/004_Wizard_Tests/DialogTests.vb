@@ -52,6 +52,10 @@ Public Class DialogTests
         form.SelectedBayPurlin = other
         Assert.Same(other, CType(grid.SelectedObject, BayPurlinUIAdaptor).BayPurlin)
         Assert.StartsWith("Purlin Properties [Bay 3,", form.Text)
+
+        ' Its first activation moves the grid's splitter where the grid lets it (not under Mono).
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(form, New Object() {EventArgs.Empty})
+        Assert.True(form.Visible)
         owner.Close()
     End Sub
 

@@ -97,4 +97,48 @@ Public Class PageTests
         Assert.Equal(3000, snowCase.ObstructionVerticalHeights_ho1_mm)
     End Sub
 
+    ''' <summary>
+    ''' Answers the wind component's site form (the stand-in's) with a site, its altitude and its
+    ''' basic wind speed.
+    ''' </summary>
+    Private Sub WhenSiteAsked(ByVal altitude_m As Single, ByVal windSpeed_ms As Single)
+        Dim answer As New Timer With {.Interval = 30}
+        AddHandler answer.Tick,
+            Sub()
+                Dim siteForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Controls.OfType(Of PropertyGrid)().Any())
+                If siteForm Is Nothing Then Return
+                answer.Dispose()
+                Dim site As Object = siteForm.Controls.OfType(Of PropertyGrid)().First().SelectedObject
+                site.SiteID = "SU 123 456"
+                site.SiteAltitude = altitude_m
+                site.BSVb = windSpeed_ms
+                siteForm.AcceptButton.PerformClick()
+            End Sub
+        answer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub EditSiteShowsTheEditedSiteAndOkKeepsIt()
+        If Not Started() Then Return
+        NewBuilding()
+        Dim sitePage As New BuildingProjectWizardPage5()
+        Dim shownAltitude, shownWindSpeed As Double
+        Dim ok As DialogResult = Drive(Function() New PageContainer().ShowDialog(_explorer, sitePage),
+            Sub()
+                WhenSiteAsked(60, 22)
+                Click(sitePage, "btnEnterSite")
+                WhenSiteAsked(175, 26)
+                Click(sitePage, "btnEditSite")
+                shownAltitude = Find(Of Evriria.Windows.Forms.NumericTextBox)(sitePage, "txtSiteAlt").Value
+                shownWindSpeed = Find(Of Evriria.Windows.Forms.NumericTextBox)(sitePage, "txtBasicWindSpeed").Value
+                Click(sitePage.ParentForm, "btnOK")
+            End Sub)
+
+        Assert.Equal(DialogResult.OK, ok)
+        Assert.Equal(175, shownAltitude)
+        Assert.Equal(26, shownWindSpeed)
+        Assert.Equal(175, Project.SharedInstance.Site.SiteAltitude_m)
+        Assert.Equal(26, Project.SharedInstance.Site.BasicWindSpeed_Vb_ms)
+    End Sub
+
 End Class
