@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 ''' Prints the bay dimensions as the Bay Dimensions page shows them: the bays along and then
 ''' across the building of the first frame, one row per bay with its number, size and running
 ''' dimension. Rows that do not fit on a page continue on the next one under a repeated title.
-''' The report has no Word template, so Word output leaves nothing to fill.
+''' In Word the same tables fill the BayReport.dot template.
 ''' </summary>
 Public Class BayReport
     Inherits ReportBase
@@ -28,12 +28,33 @@ Public Class BayReport
     End Sub
 
     Public Sub New(ByVal prj As Projects.Project)
-        MyBase.New(prj, "Multibeam Design Software - Bay Dimensions Report", "Multibeam Design Software - Whole Roof Design")
+        MyBase.New(prj, "Multibeam Design Software - Bay Dimensions Report", "Multibeam Design Software - Whole Roof Design", "BayReport.dot")
     End Sub
 
+    ''' <summary>
+    ''' Fills the header, then one table row per bay along and across the building of the first
+    ''' frame, with the columns of the printed tables.
+    ''' </summary>
     Public Overrides Sub PopulateWordTemplate(ByVal sender As Object)
-
+        If TypeOf sender Is Reporting.ReportOutput Then
+            Dim output As Reporting.ReportOutput = DirectCast(sender, Reporting.ReportOutput)
+            PopulateWordTemplateHeader(output)
+            With Project.BuildingDimensions.BuildingDimensionsFrames(0).BuildingBays
+                output.PopulateBookMarksInTable({"AlongBayNumber", "AlongBaySize", "AlongRunning"}, BayRows(.AlongTheBuildingBays))
+                output.PopulateBookMarksInTable({"AcrossBayNumber", "AcrossBaySize", "AcrossRunning"}, BayRows(.AcrossTheBuildingBays))
+            End With
+        End If
     End Sub
+
+    Private Shared Function BayRows(ByVal bays As Projects.Bays) As String(,)
+        Dim rows(bays.Count - 1, 2) As String
+        For index As Integer = 0 To bays.Count - 1
+            rows(index, 0) = bays(index).BayNumber.ToString
+            rows(index, 1) = String.Format("{0}", bays(index).BaySize_mm)
+            rows(index, 2) = bays(index).RunningDimensionFormattedText
+        Next
+        Return rows
+    End Function
 
     Private Sub BayReport_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles Me.BeginPrint
         CreateFonts()

@@ -175,8 +175,14 @@ Public NotInheritable Class ReportOutput
 
             DirectCast(printPreviewDialog, PrintPreviewDialog).WindowState = _previewDialogWindowState
 
+            ' Mono's preview replaces the report's PrintController and leaves it replaced, so it is
+            ' put back for the next print or preview.
+            Dim printController As PrintController = DirectCast(_report, PrintDocument).PrintController
+
             'Only show the report if the ShowReport property is true on IReport
             If _report.ShowReport Then DirectCast(printPreviewDialog, PrintPreviewDialog).ShowDialog()
+
+            DirectCast(_report, PrintDocument).PrintController = printController
 
         End If
 

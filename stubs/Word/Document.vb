@@ -40,7 +40,11 @@ Namespace Global.Microsoft.Office.Interop.Word
             Return doc
         End Function
 
-        ''' <summary>Replaces the text from start to finish with a piece, bringing in its bookmarks whose names are free.</summary>
+        ''' <summary>
+        ''' Replaces the text from start to finish with a piece, bringing in its bookmarks. A bookmark whose name
+        ''' is taken comes in as a linked copy (named Name|n), which fills with it, as a header linked to the
+        ''' previous section's does.
+        ''' </summary>
         Friend Sub Replace(ByVal start As Integer, ByVal finish As Integer, ByVal piece As Document)
             For Each name As String In Marks.Keys.ToList()
                 If Marks(name) > start AndAlso Marks(name) < finish Then
@@ -51,7 +55,7 @@ Namespace Global.Microsoft.Office.Interop.Word
             Next
             Text = Text.Remove(start, finish - start).Insert(start, piece.Text)
             For Each mark As KeyValuePair(Of String, Integer) In piece.Marks
-                If Not Marks.ContainsKey(mark.Key) Then Marks.Add(mark.Key, start + mark.Value)
+                Marks.Add(If(Marks.ContainsKey(mark.Key), mark.Key & "|" & Guid.NewGuid().ToString("N"), mark.Key), start + mark.Value)
             Next
         End Sub
 
@@ -199,16 +203,24 @@ Namespace Global.Microsoft.Office.Interop.Word
 
         Public ReadOnly Property Range As Range
             Get
-                Return New Range(_document, _document.Marks(_name), _document.Marks(_name))
+                Return New Range(_document, _document.Marks(_name), _document.Marks(_name)) With {.Mark = _name}
             End Get
         End Property
+
+        ''' <summary>The positions of the bookmark's linked copies.</summary>
+        Friend Shared Function Links(ByVal document As Document, ByVal name As String) As List(Of String)
+            Return document.Marks.Keys.Where(Function(key) key.StartsWith(name & "|", StringComparison.OrdinalIgnoreCase)).ToList()
+        End Function
 
         Public Sub [Select]()
             Range.Select()
         End Sub
 
-        ''' <summary>Removes the bookmark; the text stays.</summary>
+        ''' <summary>Removes the bookmark and its linked copies; the text stays.</summary>
         Public Sub Delete()
+            For Each link As String In Links(_document, _name)
+                _document.Marks.Remove(link)
+            Next
             _document.Marks.Remove(_name)
         End Sub
     End Class

@@ -9,6 +9,8 @@ Namespace Global.Microsoft.Office.Interop.Word
         Friend ReadOnly Document As Document
         Friend Start As Integer
         Friend [End] As Integer
+        ''' <summary>The bookmark the range was taken from, whose linked copies take the text written to it.</summary>
+        Friend Mark As String
 
         Friend Sub New(ByVal document As Document, ByVal start As Integer, ByVal finish As Integer)
             Me.Document = document
@@ -23,6 +25,10 @@ Namespace Global.Microsoft.Office.Interop.Word
             Set(ByVal value As String)
                 Document.Replace(Start, [End], New Document(value))
                 [End] = Start + value.Length
+                If Mark Is Nothing Then Return
+                For Each link As String In Bookmark.Links(Document, Mark)
+                    Document.Replace(Document.Marks(link), Document.Marks(link), New Document(value))
+                Next
             End Set
         End Property
 

@@ -131,6 +131,7 @@ Public Class ExplorerTests
     ''' <summary>
     ''' Output to Word (Ctrl+W) and to a Word document (Ctrl+D) fill the report of the selected node
     ''' into its template in Word (here the stand-in); the document is saved under the name given.
+    ''' The bay dimensions go to Word as their table.
     ''' </summary>
     <Fact>
     Public Sub OutputsTheSelectedNodesReportToWord()
@@ -144,6 +145,14 @@ Public Class ExplorerTests
         WhenAskedForAFile(documentPath)
         Shortcut(explorer, Keys.Control Or Keys.D)
         Assert.Contains("J-4711", File.ReadAllText(documentPath))
+
+        Tree(explorer).SelectedNode = Node(explorer, "Bay Dimensions")
+        Dim bays As Bays = Project.SharedInstance.BuildingDimensions.BuildingDimensionsFrames(0).BuildingBays.AlongTheBuildingBays
+        Dim bayDocumentPath As String = Path.Combine(Application.StartupPath, "Bays.doc")
+        File.Delete(bayDocumentPath)
+        WhenAskedForAFile(bayDocumentPath)
+        Shortcut(explorer, Keys.Control Or Keys.D)
+        Assert.Contains("2" & vbTab & bays(1).BaySize_mm & vbTab & bays(1).RunningDimensionFormattedText, File.ReadAllText(bayDocumentPath))
     End Sub
 
     ''' <summary>

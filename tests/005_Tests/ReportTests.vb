@@ -139,7 +139,8 @@ Public Class ReportTests
 
         Dim text As String = File.ReadAllText(saved)
         File.Delete(saved)
-        Assert.Contains(JobNumber, text)
+        ' The header shows on the last page too, as Word's linked headers show it on every page.
+        Assert.Contains(JobNumber, text.Substring(text.LastIndexOf(vbVerticalTab) + 1))
         Assert.Contains(Title, text)
         Assert.Contains(Shown(name), text)
         If picture <> "" Then Assert.Contains("[" & picture & "]", text)

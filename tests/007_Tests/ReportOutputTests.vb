@@ -111,6 +111,25 @@ Public Class ReportOutputTests
         Assert.Equal(2, _report.PagesPrinted)
     End Sub
 
+    ''' <summary>
+    ''' A preview leaves the report as it was: printed after it, its pages go to the printer, not to
+    ''' another preview, and a second preview renders them again.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintAndPreviewAgainAfterAPreview()
+        OnDialog(Sub(dialog) dialog.Close(), Function() _report.PagesPrinted = 2)
+        _output.ToPrintPreview(Nothing)
+        Dim controller As PrintController = Nothing
+        AddHandler _report.BeginPrint, Sub() controller = _report.PrintController
+        OnDialog(Sub(dialog) dialog.AcceptButton.PerformClick())
+        _output.ToPrinter()
+        Assert.Equal(4, _report.PagesPrinted)
+        Assert.False(controller.IsPreview)
+        OnDialog(Sub(dialog) dialog.Close(), Function() _report.PagesPrinted = 6)
+        _output.ToPrintPreview(Nothing)
+        Assert.Equal(6, _report.PagesPrinted)
+    End Sub
+
     <Fact>
     Public Sub SetupCarriesTheChosenPaperSizeToTheReport()
         OnDialog(Sub(dialog)
