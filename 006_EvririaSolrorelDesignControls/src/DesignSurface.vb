@@ -1003,6 +1003,9 @@ Public Class DesignSurface
                 ' Converts the band from pixels to drawing units and fits that area to the
                 ' control with ZoomIt.
                 Dim selectionRectangle As Rectangle = DeZoomRectangle(selectionRect)
+                ' DrawGrid scrolls once to the band's corner, in drawing units as the rubber
+                ' band takes them.
+                m_nonAutoScrollPoint = DeZoomRectangle(New Rectangle(selectionRect.X - AutoScrollPosition.X, selectionRect.Y - AutoScrollPosition.Y, 0, 0)).Location
                 ZoomIt(selectionRectangle)
                 ' A rectangle with area triggers a one-shot scroll recomputation in DrawGrid.
                 ' A zero-size one keeps the current scroll.

@@ -10,10 +10,12 @@ Public Class GraphicObjects
 
     ''' <summary>
     ''' Draws the visible graphics in order on g, scaled by zoom; g's own transform, such as the
-    ''' scroll offset, stays under the scale.
+    ''' scroll offset, stays under the scale. The clip is lifted while they draw: Mono shrinks a
+    ''' clip by the zoom inside the container each graphic draws in.
     ''' </summary>
     Public Sub DrawObjects(ByVal g As Graphics, ByVal zoom As Single)
         Dim state As Drawing2D.GraphicsState = g.Save()
+        g.ResetClip()
         g.ScaleTransform(zoom, zoom, Drawing2D.MatrixOrder.Prepend)
         For Each go As GraphicObject In Me
             If go.Visible Then go.Draw(g)
@@ -42,6 +44,20 @@ Public Class GraphicObjects
     Public Function FindVisibleObjectWithTag(ByVal tag As Object) As GraphicObject
         Return FirstOf(FindObjectsWithTags(New Object() {tag}, True, True))
     End Function
+
+    ''' <summary>
+    ''' The graphic at index; past the end, Nothing, as the surface's event handlers take item 0
+    ''' of an empty selection to be.
+    ''' </summary>
+    Default Public Shadows Property Item(ByVal index As Integer) As GraphicObject
+        Get
+            If index >= Count Then Return Nothing
+            Return MyBase.Item(index)
+        End Get
+        Set(ByVal value As GraphicObject)
+            MyBase.Item(index) = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Every graphic, in drawing order, whose Tag equals one of tags.

@@ -149,6 +149,35 @@ Public Class DesignSurfaceTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Painted as on screen, under the paint's clip, a purlin of the plan at a zoom shows where
+    ''' it lies.
+    ''' </summary>
+    <Fact>
+    Public Sub PaintsThePlanAtAZoomUnderThePaintsClip()
+        Using surface As New TestSurface, image As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(image)
+            surface.SurfaceBounds = New Rectangle(0, 0, 8000, 6000)
+            surface.Zoom = 0.05F
+            surface.DrawingObjects.Add(New PurlinPlanGraphic(New Point3DR(1000, 3000, 0), New Point3DR(7000, 3000, 0)) With {.FlangeWidth_mm = 65})
+            g.SetClip(surface.ClientRectangle)
+            GetType(Control).GetMethod("OnPaint", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(surface, New Object() {New PaintEventArgs(g, surface.ClientRectangle)})
+            Assert.True(Enumerable.Range(148, 5).Any(Function(y) image.GetPixel(200, y).GetBrightness() < 0.5F))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A zoom window zooms to the rectangle dragged and scrolls to it.
+    ''' </summary>
+    <Fact>
+    Public Sub ZoomWindowZoomsAndScrollsToTheRectangle()
+        Using surface As New TestSurface
+            surface.Mode = DesignSurface.SelectionMode.Zoom
+            surface.Drag(New Point(200, 150), New Point(250, 180), New Point(300, 225))
+            Assert.True(surface.Zoom > 3)
+            Assert.Equal(New Point(-CInt(200 * surface.Zoom), -CInt(150 * surface.Zoom)), surface.AutoScrollPosition)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub WritesTheGraphicsAsADxfDrawing()
         Using surface As New TestSurface
