@@ -25,9 +25,13 @@ Public Class SnowDriftPlanGraphic
     Public Sub New()
         MyBase.New()
     End Sub
+    ''' <summary>
+    ''' The drift's origin on screen is its Position, so that a drag moves the origin.
+    ''' </summary>
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR)
         Me.New()
         Me._graphicCoordinates_mm = graphicCoordinates_mm
+        m_position = Point.Round(graphicCoordinates_mm.ToPointF())
     End Sub
     Public Sub New(ByVal graphicCoordinates_mm As Point3DR, ByVal graphicPolygon As Polygon2DF, ByVal driftNumber As Integer)
         Me.New(graphicCoordinates_mm)

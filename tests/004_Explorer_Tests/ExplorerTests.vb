@@ -273,4 +273,29 @@ Public Class ExplorerTests
         Assert.True(drift.Visible)
     End Sub
 
+    ''' <summary>
+    ''' The plan view's mouse: a click on empty plan area clears the other views' selection; with
+    ''' Snow Loads selected, a drift dragged where it is drawn moves its case's drift with it.
+    ''' </summary>
+    <Fact>
+    Public Sub ClicksOnEmptyPlanAndDragsASnowDrift()
+        If Not InOwnProcess(GetType(ExplorerTests)) Then Return
+        Dim explorer As ProjectExplorer = OpenWithProject()
+        Dim plan As ViewFormBase = View(explorer, "_planViewForm")
+        Dim surface As DesignSurface = CType(Field(plan.DesignView, "dsu"), DesignSurface)
+        Tree(explorer).SelectedNode = Node(explorer, "Purlins", "Frame 1", "Bays Along the Building", "Bay 1").Nodes(1)
+        Assert.NotNull(View(explorer, "_alongViewForm").SelectedObject)
+        Mouse(surface, New PointF(1, 1))
+        Assert.Null(View(explorer, "_alongViewForm").SelectedObject)
+
+        Tree(explorer).SelectedNode = Node(explorer, "Snow Loads")
+        Dim snowCase As SnowLoadCase = Project.SharedInstance.SnowLoadCases(0)
+        Dim origin As Evriria.Drawing.Point3D = snowCase.Drift1_Origin_mm
+        Dim drift As RectangleF = plan.FindAnyObjectWithTag(snowCase).ObjectBounds()
+        Dim press As New PointF(drift.X + drift.Width / 2, drift.Y + drift.Height / 2)
+        Mouse(surface, press, New PointF(press.X + 500, press.Y), New PointF(press.X + 1000, press.Y))
+        Assert.Equal(origin.X + 1000, snowCase.Drift1_Origin_mm.X, 2 / surface.Zoom)
+        Assert.Equal(origin.Y, snowCase.Drift1_Origin_mm.Y, 2 / surface.Zoom)
+    End Sub
+
 End Class

@@ -85,6 +85,21 @@ Friend Module ExplorerWindow
         GetType(ProjectExplorer).GetMethod("TreeViewContextMenu_Click", Hidden).Invoke(explorer, New Object() {New MenuItem(caption), EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' The mouse on a view's surface at points in drawing units: over the first, pressed, moved
+    ''' with the button down through the others and released at the last.
+    ''' </summary>
+    Friend Sub Mouse(ByVal surface As Evriria.Solrorel.Design.Controls.DesignSurface, ParamArray drawingPoints() As PointF)
+        Dim client() As Point = Array.ConvertAll(drawingPoints, Function(p) Point.Round(New PointF(p.X * surface.Zoom + surface.AutoScrollPosition.X, p.Y * surface.Zoom + surface.AutoScrollPosition.Y)))
+        Dim raise As Action(Of String, MouseButtons, Point) = Sub(name, button, at) GetType(Control).GetMethod(name, Hidden).Invoke(surface, New Object() {New MouseEventArgs(button, 1, at.X, at.Y, 0)})
+        raise("OnMouseMove", MouseButtons.None, client(0))
+        raise("OnMouseDown", MouseButtons.Left, client(0))
+        For Each moved As Point In client.Skip(1)
+            raise("OnMouseMove", MouseButtons.Left, moved)
+        Next
+        raise("OnMouseUp", MouseButtons.Left, client.Last())
+    End Sub
+
     Friend Function Node(ByVal explorer As ProjectExplorer, ParamArray nodePath() As String) As TreeNode
         Dim nodes As TreeNodeCollection = Tree(explorer).Nodes
         Dim found As TreeNode = Nothing
