@@ -38,11 +38,11 @@ Public Class GraphicObjects
     ''' The first graphic, visible or not, whose Tag equals tag, or Nothing.
     ''' </summary>
     Public Function FindAnyObjectWithTag(ByVal tag As Object) As GraphicObject
-        Return FirstOf(FindObjectsWithTags(New Object() {tag}, False, True))
+        Return FindObjectsWithTags(New Object() {tag}, False, True)(0)
     End Function
 
     Public Function FindVisibleObjectWithTag(ByVal tag As Object) As GraphicObject
-        Return FirstOf(FindObjectsWithTags(New Object() {tag}, True, True))
+        Return FindObjectsWithTags(New Object() {tag}, True, True)(0)
     End Function
 
     ''' <summary>
@@ -68,11 +68,6 @@ Public Class GraphicObjects
 
     Public Function FindVisibleObjectsWithTags(ByVal tags As Object()) As GraphicObjects
         Return FindObjectsWithTags(tags, True, False)
-    End Function
-
-    Private Shared Function FirstOf(ByVal found As GraphicObjects) As GraphicObject
-        If found.Count = 0 Then Return Nothing
-        Return found(0)
     End Function
 
     Private Function FindObjectsWithTags(ByVal tags As Object(), ByVal visibleOnly As Boolean, ByVal firstOnly As Boolean) As GraphicObjects

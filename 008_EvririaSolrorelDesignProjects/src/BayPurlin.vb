@@ -3373,6 +3373,15 @@ Public Class BayPurlin
 	End Sub
 
 	''' <summary>
+	''' The purlins of the bay at bayIndex among this purlin's bays; none for a bay the building
+	''' hasn't got.
+	''' </summary>
+	Private Function BayPurlinsAt(ByVal bayIndex As Integer) As BayPurlins
+		If bayIndex >= _parentBays.Count Then Return New BayPurlins()
+		Return _parentBays(bayIndex).BayPurlins
+	End Function
+
+	''' <summary>
 	''' Designs this purlin. It recomputes the loads, then tries catalogue sections lightest
 	''' first and keeps the first one whose capacity routine leaves the condition Passed. If
 	''' none passes, SectionFailed stays True and the last, heaviest eligible candidate remains
@@ -3420,10 +3429,10 @@ Public Class BayPurlin
 			If startSection IsNot Nothing Then restrictToDepth = startSection.SectionDepth_mm
 		Else
 			' External bays look for this run's purlin in the bay at nextBayIndex, then in the
-			' one after it; a bay the building hasn't got holds none. Only the heavy end bay
-			' systems use the purlin found, designing it as internal before checking this one.
+			' one after it. Only the heavy end bay systems use the purlin found, designing it
+			' as internal before checking this one.
 			nextBayIndex += 1
-			Dim bayPurlins As BayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
+			Dim bayPurlins As BayPurlins = BayPurlinsAt(nextBayIndex)
 
 			For Each bayPurlin As BayPurlin In bayPurlins
 				If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
@@ -3434,7 +3443,7 @@ Public Class BayPurlin
 
 			If nextBayPurlin Is Nothing Then
 				nextBayIndex += 1
-				bayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
+				bayPurlins = BayPurlinsAt(nextBayIndex)
 
 				For Each bayPurlin As BayPurlin In bayPurlins
 					If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
@@ -3545,7 +3554,7 @@ Public Class BayPurlin
 			startSection = StartPurlin.SelectedSection
 		Else
 			nextBayIndex += 1
-			Dim bayPurlins As BayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
+			Dim bayPurlins As BayPurlins = BayPurlinsAt(nextBayIndex)
 
 			For Each bayPurlin As BayPurlin In bayPurlins
 				If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
@@ -3556,7 +3565,7 @@ Public Class BayPurlin
 
 			If nextBayPurlin Is Nothing Then
 				nextBayIndex += 1
-				bayPurlins = If(nextBayIndex < _parentBays.Count, _parentBays(nextBayIndex).BayPurlins, New BayPurlins())
+				bayPurlins = BayPurlinsAt(nextBayIndex)
 
 				For Each bayPurlin As BayPurlin In bayPurlins
 					If bayPurlin.StartBayIndex = _startBayIndex AndAlso bayPurlin.StartPurlinID = _startPurlinID Then
