@@ -3388,7 +3388,7 @@ Public Class BayPurlin
 	''' selected.
 	''' </summary>
 	Public Sub SelectSection()
-		Dim nextBayIndex As Integer
+		Dim nextBayIndex As Integer = _startBayIndex
 
 		UpdateAppliedLoads()
 
@@ -3533,7 +3533,7 @@ Public Class BayPurlin
 	''' to be selected.
 	''' </summary>
 	Public Sub UpdateSection()
-		Dim nextBayIndex As Integer
+		Dim nextBayIndex As Integer = _startBayIndex
 
 		Dim thisSpanA_mm As Double = SpanA_mm
 		Dim thisSpanA_m As Double = thisSpanA_mm / 1000
@@ -3695,7 +3695,12 @@ Public Class BayPurlin
 		End If
 
 		_ultimateCapacity_UpwardA_kNm2 = externalMultibeamSection.DoubleSpanContinuousExternal_UltimateCapacity_Upward_kNm2(maxSpan_mm, maxSpan_m, centres_mm, centres_m, windUpliftModificationFactorApplicable, _selectedNumberOfRestraintsA, considerSleeves)
-		_ultimateCapacity_UpwardB_kNm2 = externalMultibeamSection.DoubleSpanContinuousExternal_UltimateCapacity_Upward_kNm2(maxSpan_mm, maxSpan_m, centres_mm, centres_m, windUpliftModificationFactorApplicable, _selectedNumberOfRestraintsB, considerSleeves)
+
+		If _spanType = SpanTypes.DoubleSpan Then
+			_ultimateCapacity_UpwardB_kNm2 = externalMultibeamSection.DoubleSpanContinuousExternal_UltimateCapacity_Upward_kNm2(maxSpan_mm, maxSpan_m, centres_mm, centres_m, windUpliftModificationFactorApplicable, _selectedNumberOfRestraintsB, considerSleeves)
+		Else
+			_ultimateCapacity_UpwardB_kNm2 = 0
+		End If
 
 		If _worstCaseAppliedLoadCombination_Factored_Upward_kNm2 > UltimateCapacity_Upward_kNm2 Then
 			_sectionCondition = _sectionCondition Or SectionConditions.UpwardCapacityFailure

@@ -1,8 +1,8 @@
 Imports Evriria.Solrorel.Design.Projects
 
 Public Class PurlinTests
-    Private Shared Function AddRun(ByVal bays As Bays, ByVal startBay As Integer, ByVal systemType As BayPurlin.SystemTypes, ByVal spans As Integer, ByVal distance_mm As Double) As BayPurlin
-        Return bays.AddPurlinRun(bays(startBay).BayPurlins, systemType, spans, BayPurlin.SpanTypes.SingleSpan, BayPurlin.BayPositions.LeftHand, _
+    Private Shared Function AddRun(ByVal bays As Bays, ByVal startBay As Integer, ByVal systemType As BayPurlin.SystemTypes, ByVal spans As Integer, ByVal distance_mm As Double, Optional ByVal spanType As BayPurlin.SpanTypes = BayPurlin.SpanTypes.SingleSpan) As BayPurlin
+        Return bays.AddPurlinRun(bays(startBay).BayPurlins, systemType, spans, spanType, BayPurlin.BayPositions.LeftHand, _
                                  BayPurlin.DistanceFromTypes.EavesToApexOnSlope, distance_mm, False, 0, 180, 150, False)
     End Function
 
@@ -70,5 +70,30 @@ Public Class PurlinTests
         Dim purlin As BayPurlin = AddRun(bays, 0, BayPurlin.SystemTypes.SingleSpanLengths, 1, 2000)
         prj.UpdateBayPurlins(True)
         Assert.NotNull(Evriria.Solrorel.Sections.Sections.SharedInstance.MultibeamSections(purlin.SelectedSectionName))
+    End Sub
+
+    <Fact>
+    Public Sub DesignOfAHeavyEndBayRunStartingPastTheFirstBayGivesItsPurlinsSections()
+        Dim prj As Project = NewProject(BuildingDimensions.RoofTypes.DuoPitched, 1, 5)
+        Dim bays As Bays = prj.BuildingDimensions.BuildingBays.AlongTheBuildingBays
+        AddRun(bays, 2, BayPurlin.SystemTypes.HeavyEndBaySingleSpanLengths, 3, 2000)
+        prj.UpdateBayPurlins(True)
+        For bayIndex As Integer = 2 To 4
+            Assert.NotNull(Evriria.Solrorel.Sections.Sections.SharedInstance.MultibeamSections(bays(bayIndex).BayPurlins(0).SelectedSectionName))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DesignOfAHeavyEndBayDoubleSpanRunEndingInASingleSpanGivesItsPurlinsSections()
+        Dim prj As Project = NewProject(BuildingDimensions.RoofTypes.DuoPitched, 1, 5)
+        Dim bays As Bays = prj.BuildingDimensions.BuildingBays.AlongTheBuildingBays
+        AddRun(bays, 0, BayPurlin.SystemTypes.HeavyEndBayDoubleSpanLengths, 5, 2000, BayPurlin.SpanTypes.DoubleSpan)
+        prj.UpdateBayPurlins(True)
+        For Each bay As Bay In bays
+            For Each purlin As BayPurlin In bay.BayPurlins
+                Assert.NotNull(Evriria.Solrorel.Sections.Sections.SharedInstance.MultibeamSections(purlin.SelectedSectionName))
+            Next
+        Next
+        Assert.Equal(BayPurlin.SpanTypes.SingleSpan, bays(4).BayPurlins(0).SpanType)
     End Sub
 End Class
