@@ -1156,7 +1156,7 @@ Public Class DesignSurface
     ''' from its Container.
     ''' </summary>
     Public Sub DeleteSelectedObject()
-        Dim go As GraphicObject = m_SelectedObject
+        Dim go As GraphicObject = SelectedObject
         If Not (go Is Nothing) Then
 
             ' Remove from collection and unselect
@@ -1225,7 +1225,7 @@ Public Class DesignSurface
         Select Case e.KeyData
             Case Keys.Delete
                 ' Deletion happens only when the object allows it.
-                If Not m_SelectedObject Is Nothing AndAlso m_SelectedObject.AllowDelete Then
+                If Not SelectedObject Is Nothing AndAlso SelectedObject.AllowDelete Then
                     DeleteSelectedObject()
                 End If
                 Exit Sub

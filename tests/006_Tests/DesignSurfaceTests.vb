@@ -40,6 +40,10 @@ Public Class DesignSurfaceTests
             Dim last As Point = points(points.Length - 1)
             OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, last.X, last.Y, 0))
         End Sub
+
+        Public Sub PressKey(ByVal keyData As Keys)
+            OnKeyDown(New KeyEventArgs(keyData))
+        End Sub
     End Class
 
     ''' <summary>
@@ -146,6 +150,27 @@ Public Class DesignSurfaceTests
             _refuseMoves = True
             surface.Drag(New Point(60, 40), New Point(90, 90))
             Assert.Equal(New Point(40, 20), a.Position)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletesTheSelectedObjectAndOnTheDeleteKeyOnlyOneThatAllowsIt()
+        Using surface As New TestSurface
+            Dim a As New RectangleGraphic(New Point(10, 10), New Size(50, 50))
+            Dim b As New RectangleGraphic(New Point(200, 100), New Size(50, 50)) With {.AllowDelete = True}
+            surface.DrawingObjects.Add(a)
+            surface.DrawingObjects.Add(b)
+
+            surface.SelectedObject = a
+            surface.PressKey(Keys.Delete)
+            Assert.True(surface.DrawingObjects.Contains(a))
+            surface.DeleteSelectedObject()
+            Assert.False(surface.DrawingObjects.Contains(a))
+            Assert.Null(surface.SelectedObject)
+
+            surface.SelectedObject = b
+            surface.PressKey(Keys.Delete)
+            Assert.Equal(0, surface.DrawingObjects.Count)
         End Using
     End Sub
 
