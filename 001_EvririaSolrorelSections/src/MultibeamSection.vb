@@ -454,7 +454,7 @@ Public Class MultibeamSection
 					Case "SectionModulus_Zxx_cm3" : _sectionModulus_Zxx_cm3 = CSingle(.InnerText)
 					Case "YieldStress_Y_Nmm2" : _yieldStress_Y_Nmm2 = CInt(.InnerText)
 					Case "Download_AdjustmentFactor" : _download_AdjustmentFactor = CSingle(.InnerText)
-					Case "Download_SleeveFactor" : _download_SleeveFactor = CInt(.InnerText)
+					Case "Download_SleeveFactor" : _download_SleeveFactor = CSingle(.InnerText)
 					Case "SingleSpanUplift_AdjustmentFactor" : _singleSpanUplift_AdjustmentFactor = CSingle(.InnerText)
 					Case "Uplift_AdjustmentFactor" : _uplift_AdjustmentFactor = CSingle(.InnerText)
 					Case "Uplift_SleeveFactor" : _uplift_SleeveFactor = CSingle(.InnerText)
@@ -2710,7 +2710,7 @@ Public Class MultibeamSection
 		spanYDrift_kN = snowDriftLoadFactor * msdd_kN * centres_m * baySlope_cos
 		' The span X uniform load excludes drift, which enters through driftIntensity_kNm
 		' instead.
-		uniformLoad_kNm = deadLoadFactor * unfactoredDeadLoad_kNm2 * centres_m + deadLoadFactor * internalMultibeamSection.TotalWeight_kgm + serviceLoadFactor * unfactoredServiceLoad_kNm2 * centres_m * baySlope_cos
+		uniformLoad_kNm = deadLoadFactor * unfactoredDeadLoad_kNm2 * centres_m + deadLoadFactor * externalMultibeamSection.TotalWeight_kgm + serviceLoadFactor * unfactoredServiceLoad_kNm2 * centres_m * baySlope_cos
 		msdd_kN = msd_kNm2 * ls_m / 2
 		driftLoad_kN = snowDriftLoadFactor * msdd_kN * centres_m * baySlope_cos
 		msdd_kN = msd_kNm2
