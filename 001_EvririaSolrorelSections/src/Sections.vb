@@ -162,7 +162,13 @@ Public NotInheritable Class Sections
 				' loads.
 				AddHandler .ValidationEventHandler, AddressOf ImportValidationHandler
 			End With
-			_document.Load(validator)
+			Try
+				_document.Load(validator)
+			Finally
+				validator.Close()
+				reader.Close()
+				myschema.Close()
+			End Try
 		Else
 			_document.Load(sectionsDocument)
 		End If
@@ -209,7 +215,13 @@ Public NotInheritable Class Sections
 			End With
 			' Loading again replaces the sections content that the XmlDocument held, which has
 			' already been copied into the collections.
-			_document.Load(validatorWindUplift)
+			Try
+				_document.Load(validatorWindUplift)
+			Finally
+				validatorWindUplift.Close()
+				readerWindUplift.Close()
+				myschemaWindUplift.Close()
+			End Try
 		Else
 			_document.Load(windUpliftLookUpDocument)
 		End If
