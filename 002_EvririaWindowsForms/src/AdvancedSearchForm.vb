@@ -212,10 +212,10 @@ Partial Public Class AdvancedSearchForm
                 startDate = selectedDates(0)
                 endDate = selectedDates(lastIndex)
 
-                ' These dd/MM/yyyy strings are used as keys into _filterList further down. When no
+                ' These culture-formatted short date strings are used as keys into _filterList further down. When no
                 ' key matches in that exact form, the formatted string itself becomes the bound.
-                fromRangeValue = startDate.ToString("dd/MM/yyyy")
-                toRangeValue = endDate.ToString("dd/MM/yyyy")
+                fromRangeValue = startDate.ToShortDateString
+                toRangeValue = endDate.ToShortDateString
 
                 ' Counts the filter values that parse as dates and fall within the selected span,
                 ' inclusive. Example: values 1, 2, 3 and 4 Jan with 1 and 3 Jan selected give a
