@@ -5,7 +5,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' Grid column style whose cells are edited through one shared numeric text box: Edit places it
 ''' over the cell and records the starting value, and Commit converts its text through the column's
-''' converter and writes it back. Abort only clears the editing state. Paint draws the value itself,
+''' converter and writes it back. Abort clears the editing state and collapses the editor. Paint draws the value itself,
 ''' using the editor's format string and the column's alignment.
 ''' </summary>
 Public Class DataGridNumericTextBoxColumn
@@ -113,6 +113,7 @@ Public Class DataGridNumericTextBoxColumn
         ' RemoveHandler with a new delegate still detaches the one added in Edit, because
         ' delegates are compared by target and method.
         RemoveHandler _numerictextbox.TextChanged, New EventHandler(AddressOf TextChanged)
+        _numerictextbox.Bounds = Rectangle.Empty
         Me.Invalidate()
     End Sub
 
@@ -258,8 +259,11 @@ Public Class DataGridNumericTextBoxColumn
         Dim textBrush As Brush
         Dim cellValue As Object
 
-        If (_numerictextbox.Numeric) Then
-            cellValue = CDbl(GetColumnValueAtRow(source, rowNum))
+        Dim rawValue As Object = GetColumnValueAtRow(source, rowNum)
+        If rawValue Is DBNull.Value Then
+            cellValue = String.Empty
+        ElseIf (_numerictextbox.Numeric) Then
+            cellValue = CDbl(rawValue)
         Else
             cellValue = CStr(GetColumnValueAtRow(source, rowNum))
         End If
@@ -292,9 +296,9 @@ Public Class DataGridNumericTextBoxColumn
             g.FillRectangle(backBrush, rect)
         End If
 
-        ' The width is measured on the unformatted value, though the formatted string is what gets
+        ' The width is measured on the formatted string, which is what gets
         ' drawn.
-        textSize = g.MeasureString(cellValue.ToString(), Me.DataGridTableStyle.DataGrid.Font)
+        textSize = g.MeasureString(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font)
         If Me.Alignment = HorizontalAlignment.Right Then
             Dim regions() As Region
             ' The text rectangle sits flush against the cell's right edge: a cell from X 0 to 100
@@ -302,7 +306,7 @@ Public Class DataGridNumericTextBoxColumn
             ' would start left of X, so the whole cell is used instead.
             Dim textRect As RectangleF = RectangleF.FromLTRB((rect.X + rect.Width) - textSize.Width, rect.Y, rect.Right, rect.Bottom)
             Dim cellRect As RectangleF = RectangleF.FromLTRB(rect.X, rect.Y, rect.Right, rect.Bottom)
-            regions = g.MeasureCharacterRanges(cellValue.ToString(), Me.DataGridTableStyle.DataGrid.Font, textRect, New StringFormat(StringFormatFlags.NoWrap))
+            regions = g.MeasureCharacterRanges(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font, textRect, New StringFormat(StringFormatFlags.NoWrap))
             If textRect.X < cellRect.X Then
                 g.DrawString(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font, textBrush, cellRect, New StringFormat(StringFormatFlags.FitBlackBox Or StringFormatFlags.NoWrap))
             Else
