@@ -231,7 +231,7 @@ Public Class DataGridViewHelper
 
 				' frozen
 				Dim att4 = pd.Attributes(GetType(FrozenAttribute))
-				If att4 IsNot Nothing Then
+				If att4 IsNot Nothing AndAlso dgvcc.Contains(propertyName) Then
 					dgvcc(propertyName).Frozen = (CType(att4, FrozenAttribute)).Frozen
 				End If
 			End If
@@ -348,7 +348,7 @@ Public Class DataGridViewHelper
 					Dim visible As Boolean = CBool(s(1))
 
 					' if set visible, ensure it's visible on the grid
-					If visible = True Then
+					If visible = True AndAlso properties(column.Name) IsNot Nothing Then
 						Dim pd = properties(column.Name)
 						' First do this. The user may have forcibly set this column visible, but if it cannot be shown on the grid, it should remain hidden
 						If pd.IsBrowsable = False Then
