@@ -133,10 +133,10 @@ Public Class NumericTextBox
             ' Val reads the leading number and ignores the rest, so Val("12kg") is 12 and
             ' Val("kg") is 0. Non-numeric text therefore blanks out when FormatZeroASBlank is set.
             ' Assigning Text here also runs the formatting in the Text setter.
-            If Val(Text) = 0.0 AndAlso _formatZeroAsBlank Then
+            If ParseNumber(Text) = 0.0 AndAlso _formatZeroAsBlank Then
                 Text = ""
             Else
-                Text = Format(Val(Text), FormatString)
+                Text = Format(ParseNumber(Text), FormatString)
             End If
 
         End If
@@ -145,12 +145,12 @@ Public Class NumericTextBox
     End Sub
 
     ''' <summary>
-    ''' Re-reads the displayed text through Val on every call, and gives 0 whenever Numeric is off.
+    ''' Re-reads the displayed text on every call, and gives 0 whenever Numeric is off.
     ''' </summary>
     Public ReadOnly Property Value() As Double
         Get
             If _numeric Then
-                Return Val(MyBase.Text)
+                Return ParseNumber(MyBase.Text)
             Else
                 Return 0.0
             End If
@@ -174,14 +174,21 @@ Public Class NumericTextBox
     Public Function FormattedText(ByVal unformatedText As String) As String
         If _numeric Then
 
-            If Val(unformatedText) = 0.0 AndAlso _formatZeroAsBlank Then
+            If ParseNumber(unformatedText) = 0.0 AndAlso _formatZeroAsBlank Then
                 Return ""
             Else
-                Return Format(Val(unformatedText), _formatString)
+                Return Format(ParseNumber(unformatedText), _formatString)
             End If
         Else
             Return unformatedText
         End If
+    End Function
+
+    Private Shared Function ParseNumber(ByVal s As String) As Double
+        Dim d As Double
+        If Double.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, d) Then Return d
+        If Double.TryParse(s, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, d) Then Return d
+        Return Val(s)
     End Function
 
     ''' <summary>
