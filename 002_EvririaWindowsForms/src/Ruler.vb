@@ -757,8 +757,8 @@ Public Class Ruler
 
     ''' <summary>
     ''' Searches for the offset that puts a given ruler value at the control's leading edge. It
-    ''' steps downward 0.1 drawing units at a time until offset ÷ (ZoomLevel × scale size), rounded
-    ''' to two places, equals −value. Example: value 2 at 38 per unit stops near −76, so unit 2
+    ''' steps 0.1 drawing units at a time towards −value until offset ÷ (ZoomLevel × scale size),
+    ''' rounded to two places, equals −value rounded to two places. Example: value 2 at 38 per unit stops near −76, so unit 2
     ''' lands at 0. The loop ends only when such a match is found.
     ''' </summary>
     Public Sub ScrolToValue(ByVal value As Single)
@@ -767,14 +767,15 @@ Public Class Ruler
         ' value − value × 2 is simply −value, the sign an offset needs to bring that value back to
         ' zero.
         value = value - value * 2
+        Dim targetValue As Double = Math.Round(CDbl(value), 2)
         Do
-            incValue = incValue - 0.1
+            If value > 0 Then incValue = incValue + 0.1 Else incValue = incValue - 0.1
             Dim valueLength As Single = _zoomLevel * _scaleSize
             If _rulerOrientation = RulerOrientation.RulerOrientationHorizontal Then
                 ' Rounding to two decimals is what lets the 0.1 steps match despite float drift:
                 ' about −76.0 ÷ 38 rounds to −2.00. For value 0 the first step, −0.1, already
                 ' rounds to 0, leaving an offset of −0.1.
-                If Math.Round(CDbl(incValue / valueLength), 2) = value Then
+                If Math.Round(CDbl(incValue / valueLength), 2) = targetValue Then
                     _x = incValue
                     canExit = True
                     If _autoRedraw Then
@@ -782,7 +783,7 @@ Public Class Ruler
                     End If
                 End If
             ElseIf _rulerOrientation = RulerOrientation.RulerOrientationVertical Then
-                If Math.Round(CDbl(incValue / valueLength), 2) = value Then
+                If Math.Round(CDbl(incValue / valueLength), 2) = targetValue Then
                     _y = incValue
                     canExit = True
                     If _autoRedraw Then
@@ -835,6 +836,7 @@ Public Class Ruler
         Dim g As Graphics = Nothing
 
         'create the "drawing board"
+        If _bitmap IsNot Nothing Then _bitmap.Dispose()
         _bitmap = New Bitmap(Me.Width, Me.Height)
         ' A new bitmap is created on every paint so its size always matches the current Width and
         ' Height.
@@ -984,8 +986,13 @@ Public Class Ruler
 
             numberBrush.Dispose()
             majorPen.Dispose()
+        Else
+            nonPaintingAreaBrush1.Dispose()
+            nonPaintingAreaBrush2.Dispose()
+            majorPen.Dispose()
         End If
         upperLinearGradientBackColorBrush.Dispose()
+        g.Dispose()
 
         g = targetGraphics ' ' draw onto the control (=pe.Graphics)
         ' Draws the bitmap into ClientRectangle; both come from the control's size, so the copy is
@@ -1023,7 +1030,9 @@ Public Class Ruler
 
             ' DirectionVertical rotates the text so its measured width runs along the Y axis. That
             ' is why the rectangle and point helpers swap width and height for this orientation.
-            g.DrawString(numero, _numberFont, numberBrush, numberPoint, New StringFormat(StringFormatFlags.DirectionVertical))
+            Using verticalFormat As New StringFormat(StringFormatFlags.DirectionVertical)
+                g.DrawString(numero, _numberFont, numberBrush, numberPoint, verticalFormat)
+            End Using
         End If
     End Sub
 
@@ -1136,10 +1145,14 @@ Public Class Ruler
                     ' rounds to 2.5. The text is drawn at the tracker's start point.
                     mouseLocation = Math.Round(CDbl((-Me._x + mousePoint.X) / currentScaleSize), 2).ToString
 
-                    g.DrawString(mouseLocation, _numberFont, New SolidBrush(_trackerColor), trackerMiddlePoint.X, trackerMiddlePoint.Y)
+                    Using trackerBrush As New SolidBrush(_trackerColor)
+                        g.DrawString(mouseLocation, _numberFont, trackerBrush, trackerMiddlePoint.X, trackerMiddlePoint.Y)
+                    End Using
                 End If
 
-                g.DrawLine(New Pen(_trackerColor), trackerMiddlePoint, trackerEndPoint)
+                Using trackerPen As New Pen(_trackerColor)
+                    g.DrawLine(trackerPen, trackerMiddlePoint, trackerEndPoint)
+                End Using
             End If
         ElseIf _rulerOrientation = RulerOrientation.RulerOrientationVertical Then
             Dim maxPosition As Single = Me._y + currentScaleSize * Me._maxValue
@@ -1151,10 +1164,14 @@ Public Class Ruler
                 If Me._trackerNumbers Then
                     mouseLocation = Math.Round(CDbl((-Me._y + mousePoint.Y) / currentScaleSize), 2).ToString
 
-                    g.DrawString(mouseLocation.Trim, _numberFont, New SolidBrush(_trackerColor), trackerMiddlePoint.X, trackerMiddlePoint.Y)
+                    Using trackerBrush As New SolidBrush(_trackerColor)
+                        g.DrawString(mouseLocation.Trim, _numberFont, trackerBrush, trackerMiddlePoint.X, trackerMiddlePoint.Y)
+                    End Using
                 End If
 
-                g.DrawLine(New Pen(_trackerColor), trackerMiddlePoint, trackerEndPoint)
+                Using trackerPen As New Pen(_trackerColor)
+                    g.DrawLine(trackerPen, trackerMiddlePoint, trackerEndPoint)
+                End Using
             End If
         End If
 
