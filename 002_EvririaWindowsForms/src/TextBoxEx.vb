@@ -144,8 +144,8 @@ Public Class TextBoxEx
         End Get
         Set(ByVal Value As String)
             _validString = Value
+            _validExpression = Nothing
             If Not Value Is Nothing AndAlso Value.Length > 0 Then
-                _validExpression = Nothing
                 _validExpression = New Regex(Value)
             End If
         End Set
@@ -219,7 +219,7 @@ Public Class TextBoxEx
             End If
         Next
         Dim j As Integer
-        For j = 0 To iPos
+        For j = 0 To Math.Min(iPos, _inputChars.Count - 1)
             currentchar = _inputChars(j)
             Select Case currentchar.type
                 Case System.Globalization.UnicodeCategory.DecimalDigitNumber
@@ -232,7 +232,7 @@ Public Class TextBoxEx
                     End If
             End Select
         Next
-        Me.SelectionLength = iCurrentPos + 1
+        Me.SelectionLength = 0
         Return False
     End Function
     ''' <summary>
