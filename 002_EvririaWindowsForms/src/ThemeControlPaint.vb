@@ -10,7 +10,7 @@ Public Module ThemeControlPaint
     Public Const S_OK As Integer = 0
     Public Const HWND_DESKTOP As Integer = 0
     Public Const BKMODE_TRANSPARENT As Integer = 1
-    Public Const BKMODE_OPAQUE As Integer = 1
+    Public Const BKMODE_OPAQUE As Integer = 2
 
     ''' <summary>
     ''' THEMESIZE values for the iSize argument of GetThemePartSize: the smallest, true and drawn
@@ -198,7 +198,7 @@ Public Module ThemeControlPaint
             ByRef pBoundingRect As RECT, ByRef pExtentRect As RECT) As Integer
     End Function
     <DllImport("uxtheme.dll", _
-             CharSet:=CharSet.Unicode)> _
+             CharSet:=CharSet.Unicode, EntryPoint:="DrawThemeEdge")> _
     Public Function DrawThemeBackground(ByVal hTheme As IntPtr, ByVal hDC As IntPtr, _
             ByVal iPartId As Integer, ByVal iStateId As Integer, _
             ByRef pDestRect As RECT, ByVal uEdge As Integer, _
@@ -254,7 +254,7 @@ Public Module ThemeControlPaint
     Public Sub DrawButton(ByVal parentControl As Control, ByVal gfx As Graphics, ByVal rect As Rectangle, ByVal state As ThemeButtonState, ByVal contentRect As Rectangle)
         Dim result As Boolean
         Dim result2 As ButtonState
-        result = DrawTheme(parentControl, gfx, rect, UXTHEMEBUTTONCLASS, TP_BUTTON, state, True, "Fred", contentRect)
+        result = DrawTheme(parentControl, gfx, rect, UXTHEMEBUTTONCLASS, TP_BUTTON, state, False, "", contentRect)
         If result = False Then
             Select Case state
                 Case ThemeButtonState.PBS_DEFAULTED
@@ -322,7 +322,7 @@ Public Module ThemeControlPaint
         Dim res As Integer
         Dim hTheme As IntPtr
         hTheme = OpenThemeData(parentControl.Handle, ThemeClass)
-        If hTheme.ToInt32() <> 0 Then
+        If hTheme <> IntPtr.Zero Then
             Dim hDC As IntPtr
             ' GetHdc locks the Graphics for native drawing. It must be handed back with ReleaseHdc
             ' before the Graphics is used again, so all native drawing stays between the two
@@ -347,12 +347,13 @@ Public Module ThemeControlPaint
             If bDrawText Then
                 ' Selecting the control's font into the DC makes DrawText and DrawThemeText use
                 ' it. ToHfont creates a new GDI font handle on each call.
-                Dim oldFont As IntPtr = SelectObject(hDC, parentControl.Font.ToHfont)
+                Dim hFont As IntPtr = parentControl.Font.ToHfont
+                Dim oldFont As IntPtr = SelectObject(hDC, hFont)
                 ' The highlight fill uses a 2-pixel inset and the text a 3-pixel inset, so the
                 ' text sits one pixel inside the highlighted band.
                 RectNeeded.left = contentRect.Left + 2
                 RectNeeded.top = contentRect.Top + 2
-                RectNeeded.right = contentRect.Width - 2
+                RectNeeded.right = contentRect.Right - 2
                 RectNeeded.bottom = contentRect.Bottom - 2
 
                 ' Only the focused edit-text state gets the highlight band. Other states and
@@ -365,7 +366,7 @@ Public Module ThemeControlPaint
 
                 RectNeeded.left = contentRect.Left + 3
                 RectNeeded.top = contentRect.Top + 3
-                RectNeeded.right = contentRect.Width - 3
+                RectNeeded.right = contentRect.Right - 3
                 RectNeeded.bottom = contentRect.Bottom - 3
 
                 If ((stateid = ThemeEditState.ETS_FOCUSED) And (partid = EP_EDITTEXT) And (ThemeClass = UXTHEMEEDITCLASS)) Then
@@ -381,7 +382,8 @@ Public Module ThemeControlPaint
                     text, -1, DT_LEFT Or DT_VCENTER Or DT_WORDBREAK Or DT_SINGLELINE, 0, RectNeeded)
                 End If
 
-                DeleteObject(oldFont)
+                SelectObject(hDC, oldFont)
+                DeleteObject(hFont)
             End If
             gfx.ReleaseHdc(hDC)
             res = CloseThemeData(hTheme)
