@@ -30,7 +30,10 @@ Public Class TypeTypeConverter
     ''' </summary>
     Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object) As Object
         If TypeOf value Is String Then
-            Dim ts As ITypeResolutionService = CType(context.GetService(GetType(ITypeResolutionService)), ITypeResolutionService)
+            Dim ts As ITypeResolutionService = Nothing
+            If context IsNot Nothing Then
+                ts = CType(context.GetService(GetType(ITypeResolutionService)), ITypeResolutionService)
+            End If
             Dim t As Type = Nothing
             Dim s As String = CStr(value)
 
@@ -49,12 +52,15 @@ Public Class TypeTypeConverter
         ' Type.ToString gives the namespace-qualified name without the assembly, such as
         ' System.Int32, and ConvertFrom can read that name back.
         If destinationType Is GetType(String) Then
+            If value Is Nothing Then
+                Return String.Empty
+            End If
             Return value.ToString()
         End If
 
         If destinationType Is GetType(InstanceDescriptor) Then
-            Dim ci As ConstructorInfo = GetType(Type).GetConstructor(New Type() {GetType(String)})
-            Return New InstanceDescriptor(ci, New Object() {value.ToString()})
+            Dim mi As MethodInfo = GetType(Type).GetMethod("GetType", New Type() {GetType(String)})
+            Return New InstanceDescriptor(mi, New Object() {DirectCast(value, Type).AssemblyQualifiedName})
         End If
         ' Any destination type other than String or InstanceDescriptor gives Nothing.
         Return Nothing
