@@ -118,10 +118,12 @@ Public Class BuildingGaps
         ' yields the tokens "50.0" and "100.0".
         For Each buildingGaps_mm In _
                 (Split(innerText.Trim, " "))
-            db = New BuildingGap
-            ' CInt accepts the "0.0" text that Export writes, so "100.0" is read back as 100.
-            db.BuildingGap_mm = CInt(buildingGaps_mm)
-            Me.Add(db)
+            If buildingGaps_mm.Length <> 0 Then
+                db = New BuildingGap
+                ' CInt accepts the "0.0" text that Export writes, so "100.0" is read back as 100.
+                db.BuildingGap_mm = CInt(buildingGaps_mm)
+                Me.Add(db)
+            End If
         Next
     End Sub
 
@@ -810,6 +812,9 @@ Friend Class DirectionUISort
         Me.SortOrder = New String() {"WindDirection_Degree", _
             "GroundRoughness", _
             "ObstructionHeight_Ho_m", _
+            "ObstructionSpacing_Xo_m", _
+            "DistanceToSea_km", _
+            "DistanceToTown_km", _
             "AltitudeFactor_Sa", _
             "SeasonalFactor_Ss", _
             "ProbabilityFactor_Sp", _
