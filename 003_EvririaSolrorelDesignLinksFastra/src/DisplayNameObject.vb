@@ -46,8 +46,8 @@ Public Class DisplayNameObject
     Implements System.ComponentModel.ICustomTypeDescriptor
 
     ''' <summary>
-    ''' The wrapped set is built on the first GetProperties call and reused after that, so it stays
-    ''' fixed for the object's lifetime.
+    ''' The wrapped set is built on the first unfiltered GetProperties call and reused after that, so
+    ''' it stays fixed for the object's lifetime.
     ''' </summary>
     Private displayNameProperties As System.ComponentModel.PropertyDescriptorCollection
 
@@ -137,26 +137,21 @@ Public Class DisplayNameObject
     End Function
 
     ''' <summary>
-    ''' This overload shares the cache with the one above, so the attribute filter only takes effect
-    ''' if this overload runs first. After that, the cached set is returned whatever attributes are
-    ''' passed.
+    ''' This overload builds a fresh wrapped set on every call and leaves the cache above untouched,
+    ''' so the attribute filter always takes effect.
     ''' </summary>
     Public Function GetProperties(attributes() As System.Attribute) As System.ComponentModel.PropertyDescriptorCollection Implements System.ComponentModel.ICustomTypeDescriptor.GetProperties
 
 
-        If displayNameProperties Is Nothing Then
+        Dim properties As System.ComponentModel.PropertyDescriptorCollection = System.ComponentModel.TypeDescriptor.GetProperties(Me, attributes, True)
 
-            Dim properties As System.ComponentModel.PropertyDescriptorCollection = System.ComponentModel.TypeDescriptor.GetProperties(Me, attributes, True)
+        Dim filteredProperties As New System.ComponentModel.PropertyDescriptorCollection(Nothing)
 
-            displayNameProperties = New System.ComponentModel.PropertyDescriptorCollection(Nothing)
+        For Each prop As System.ComponentModel.PropertyDescriptor In properties
+            filteredProperties.Add(New DisplayNamePropertyDescriptor(prop))
+        Next
 
-            For Each prop As System.ComponentModel.PropertyDescriptor In properties
-                displayNameProperties.Add(New DisplayNamePropertyDescriptor(prop))
-            Next
-
-        End If
-
-        Return displayNameProperties
+        Return filteredProperties
 
     End Function
 
