@@ -201,8 +201,8 @@ Public Class HipRaker
     '*  Hit testing
     '* ------------------------------------------------------------------------------
     Public Function HitTest(ByVal point As PointF) As Boolean
-        Dim gps As New GraphicsPath()
-        Dim X As New Drawing2D.Matrix()
+        Using gps As New GraphicsPath()
+        Using X As New Drawing2D.Matrix()
 
         'Transform the co-ordinates from 3d to 2d.
 
@@ -238,6 +238,8 @@ Public Class HipRaker
         ' The point has to be in the same 2D coordinates that ToPointF produces; points inside the
         ' turned rectangle count as hits.
         Return gps.IsVisible(point)
+        End Using
+        End Using
     End Function
 
     '* -----------------------------------------------------------------------------
