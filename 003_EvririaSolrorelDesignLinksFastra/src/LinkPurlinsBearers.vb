@@ -161,8 +161,8 @@ Public Class JackRafter
     ''' long, lays it along the line from p1 to p2, and reports whether the point falls inside it.
     ''' </summary>
     Public Function HitTest(ByVal point As PointF) As Boolean
-        Dim graphicsPath As New Drawing2D.GraphicsPath
-        Dim matrix As New Drawing2D.Matrix
+        Using graphicsPath As New Drawing2D.GraphicsPath
+        Using matrix As New Drawing2D.Matrix
 
         Dim p1 As PointF
         p1 = _startCoordinates_mm.ToPoint3DR.ToPointF
@@ -199,6 +199,8 @@ Public Class JackRafter
 
             Return .IsVisible(point)
         End With
+        End Using
+        End Using
     End Function
 
     ''' <summary>
