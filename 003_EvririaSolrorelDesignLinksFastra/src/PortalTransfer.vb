@@ -320,6 +320,8 @@ Public Class PortalTransfer
         'create reader for .xsd schema file
         Dim schemaReader As XmlTextReader = New XmlTextReader(transferSchema)
 
+        Try
+
         'add .xsd file to validating reader and define type of validation
         With validatingReader
             ' The validating reader also gets no resolver. Adding the schema with a Nothing
@@ -375,9 +377,11 @@ Public Class PortalTransfer
             End Select
         Next
 
-        ' The document is fully in memory by now, so the file reader can be closed before the
-        ' sections are used.
-        reader.Close()
+        Finally
+            ' The document is fully in memory by now, so the file readers can be closed.
+            schemaReader.Close()
+            reader.Close()
+        End Try
 
         ' Sent even when no section was recognised, so reaching the maximum only means the
         ' load finished.
@@ -2727,6 +2731,7 @@ errorExit:
                     mp1 = _purlinList(id11)
                     If mp1 IsNot Nothing Then
                         mp1.Purlins.Clear()
+                        mp1.Sleeves.Clear()
                     End If
                 End If
 
@@ -2749,6 +2754,7 @@ errorExit:
                     mp2 = _purlinList(id21)
                     If mp2 IsNot Nothing Then
                         mp2.Purlins.Clear()
+                        mp2.Sleeves.Clear()
                     End If
                 End If
 
