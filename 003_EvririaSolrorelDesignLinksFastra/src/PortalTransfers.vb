@@ -130,9 +130,12 @@ Public Class PortalTransfers
 
             ' XmlSerializer fills a collection by calling Add for each element. File entries
             ' A, B, C therefore arrive here as C, B, A, with duplicate paths already removed.
-            Dim loadedTransfers As PortalTransfers = CType(serializer.Deserialize(XmlReader.Create(stream, readerSettings)), PortalTransfers)
-
-            stream.Close()
+            Dim loadedTransfers As PortalTransfers = Nothing
+            Try
+                loadedTransfers = CType(serializer.Deserialize(XmlReader.Create(stream, readerSettings)), PortalTransfers)
+            Finally
+                stream.Close()
+            End Try
 
             ' Adding them again at the front reverses them back, so A, B, C end up in file
             ' order. They sit ahead of any entries already present and replace entries that
@@ -164,9 +167,11 @@ Public Class PortalTransfers
 
         Dim serializer As XmlSerializer = New XmlSerializer(GetType(PortalTransfers))
 
-        serializer.Serialize(stream, Me)
-
-        stream.Close()
+        Try
+            serializer.Serialize(stream, Me)
+        Finally
+            stream.Close()
+        End Try
 
     End Sub
 
