@@ -605,7 +605,7 @@ Public Class Purlin
         temp = distanceVertical
         ' Plan length along the angled support: the Y run divided by the sine of its plan
         ' angle.
-        height = temp / Math.Sin(startSupportCoordinates_mm.AbsXYSlope_radiansR)
+        height = If(startSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(startSupportCoordinates_mm.AbsXYSlope_radiansR))
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -649,7 +649,7 @@ Public Class Purlin
         purlinEndCoordinates_mm.Z = endSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        height = temp / Math.Sin(endSupportCoordinates_mm.AbsXYSlope_radiansR)
+        height = If(endSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(endSupportCoordinates_mm.AbsXYSlope_radiansR))
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -812,7 +812,7 @@ Public Class Purlin
         purlinStartCoordinates_mm.Z = startSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        height = temp / Math.Sin(startSupportCoordinates_mm.AbsYXSlope_radiansR)
+        height = If(startSupportCoordinates_mm.AbsYXSlope_radiansR = 0, temp, temp / Math.Sin(startSupportCoordinates_mm.AbsYXSlope_radiansR))
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -851,7 +851,7 @@ Public Class Purlin
         purlinEndCoordinates_mm.Z = endSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        height = temp / Math.Sin(endSupportCoordinates_mm.AbsYXSlope_radiansR)
+        height = If(endSupportCoordinates_mm.AbsYXSlope_radiansR = 0, temp, temp / Math.Sin(endSupportCoordinates_mm.AbsYXSlope_radiansR))
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -1012,7 +1012,7 @@ Public Class Purlin
         temp = distanceVertical
         ' The plan length along the angled support is the Y run divided by the sine of its
         ' plan angle.
-        distanceSlope = temp / Math.Sin(startSupportCoordinates_mm.AbsXYSlope_radiansR)
+        distanceSlope = If(startSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(startSupportCoordinates_mm.AbsXYSlope_radiansR))
         distanceHorizontal = distanceSlope
 
         temp = sin * normalDistanceAlongSupportOnSlope_mm
@@ -1055,7 +1055,7 @@ Public Class Purlin
         purlinEndCoordinates_mm.Z = endSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        distanceSlope = temp / Math.Sin(endSupportCoordinates_mm.AbsXYSlope_radiansR)
+        distanceSlope = If(endSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(endSupportCoordinates_mm.AbsXYSlope_radiansR))
         distanceHorizontal = distanceSlope
 
         temp = sin * normalDistanceAlongSupportOnSlope_mm
