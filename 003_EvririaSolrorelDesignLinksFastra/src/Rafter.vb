@@ -292,6 +292,8 @@ Public Class Rafter
 
     ' IsVisible tests the filled interior, so any point inside the band counts as a hit.
     HitTest = hitPath.IsVisible(point)
+    hitPath.Dispose()
+    transformMatrix.Dispose()
   End Function
 
   ''' <summary>
