@@ -99,7 +99,7 @@ Partial Public Class AcrossView
                 .SurfaceVisible = True
 
                 ' Zoom in so that view fills space in window
-                If wasVisible AndAlso wasVisible Then
+                If wasVisible AndAlso Not isNewDesign Then
                     .InvalidateDesignSurface()
                 Else
                     Dim surfaceSize As Rectangle = .SurfaceBounds
@@ -324,6 +324,8 @@ Partial Public Class AcrossView
                                     Else
                                         connectionCutback_mm = UBSection.SectionDepth_mm / 2
                                     End If
+                                Else
+                                    connectionCutback_mm = 0
                                 End If
 
                                 ' Adjust cutback
