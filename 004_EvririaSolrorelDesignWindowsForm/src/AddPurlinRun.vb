@@ -103,6 +103,7 @@ Public Class AddPurlinRun
         ' cboBaySpans_SelectedIndexChanged rely on. Example: bay number 3 with 3 spans remaining
         ' gives "1 Bay (Bay 3)", "2 Bays (Bay 3 to Bay 4)" and "3 Bays (Bay 3 to Bay 5)".
         Last = _bayPurlins.RemainingNumberOfBaySpans
+        cboBaySpans.Items.Clear()
         For i = 1 To Last
             nextValue = CType(i + initialValue, Integer) - 1
             If i = 1 Then
@@ -245,6 +246,15 @@ Public Class AddPurlinRun
         Dim bayPosition As BayPurlin.BayPositions
         Dim bays As Bays = bay.Parent
 
+        Dim deflectionLimitDownward, deflectionLimitUpward As Integer
+        Try
+            deflectionLimitDownward = CType(txtDeflectionLimit_Downward.Text, Integer)
+            deflectionLimitUpward = CType(txtDeflectionLimit_Upward.Text, Integer)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            Return
+        End Try
+
         ' The old run is removed before AddPurlinRun runs. If no replacement is produced, the old
         ' run is already gone.
         If _editDialog Then
@@ -292,7 +302,7 @@ Public Class AddPurlinRun
 
         'AddPurlinRun may return Nothing.
         _startBayPurlin = bays.AddPurlinRun(_bayPurlins, systemType, numberOfBaySpans, startBaySpanType, bayPosition, _
-            distanceFromType, txtDistance_mm.Value, chkRestrictSectionSelection.Checked, CType(cboSectionDepth.Text, Integer), CType(txtDeflectionLimit_Downward.Text, Integer), CType(txtDeflectionLimit_Upward.Text, Integer), chkRafterStays.Checked)
+            distanceFromType, txtDistance_mm.Value, chkRestrictSectionSelection.Checked, CType(cboSectionDepth.Text, Integer), deflectionLimitDownward, deflectionLimitUpward, chkRafterStays.Checked)
 
         ' In edit mode UpdatePurlins runs even when no run came back, so the explorer reflects the
         ' deletion. Abort tells the caller the replacement failed.
