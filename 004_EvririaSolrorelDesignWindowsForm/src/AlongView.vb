@@ -276,6 +276,8 @@ Public Class AlongView
 									Else
 										connectionCutback_mm = columnSection.FlangeWidth_mm / 2
 									End If
+								Else
+									connectionCutback_mm = 0
 								End If
 								connectionCutback2_mm = Math.Abs(.StartCoordinates_mm.Y - y_mm)
 								' This holds only when the end's Y offset from the column lies
