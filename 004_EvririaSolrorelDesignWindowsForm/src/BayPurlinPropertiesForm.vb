@@ -24,7 +24,9 @@ Public Class BayPurlinPropertiesForm
             ' Escape closes the dialog.
             Case Keys.Escape
                 Me.Close()
+                Return True
         End Select
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
 	Public Overloads Sub Show(ByVal owner As Form, ByVal selectedBayPurlin As Evriria.Solrorel.Design.Projects.BayPurlin)
