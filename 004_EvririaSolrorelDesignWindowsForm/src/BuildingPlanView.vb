@@ -86,6 +86,7 @@ Public Class BuildingPlanView
 
 				If sect Is Nothing Then
 					Dim beamSect As Sections.UniversalBeamSection = _sections.UniversalBeamSections(column.SectionName)
+					If beamSect Is Nothing Then Continue For
 					With beamSect
 						g = New UniversalColumnPlanGraphic(column.StartCoordinates_mm.ToPoint3DR_OnScreenPlan(surfaceHeight, leftMargin, topMargin), _
 						 column.EndCoordinates_mm.ToPoint3DR_OnScreenPlan(surfaceHeight, leftMargin, topMargin), .SectionDepth_mm, .FlangeWidth_mm, _
@@ -244,6 +245,7 @@ Public Class BuildingPlanView
 				Dim p As Purlin
 				For Each p In l.Purlins
 					Dim multiBeam As MultibeamSection = _sections.MultibeamSections(p.SectionSize.SectionName)
+					If multiBeam Is Nothing Then Continue For
 					With multiBeam
 						' The label shows the purlin's distance along its member, so a
 						' distance of 1500 gives "1500 mm".
