@@ -122,7 +122,7 @@ Partial Public Class BuildingProjectWizardPage1
     ''' <summary>
     ''' Moves focus out of the page to the buttons of the hosting container, so Tab from the
     ''' last box and Shift+Tab from the mode buttons leave the page instead of cycling inside
-    ''' it. Returning True marks the key as handled, and False leaves it to normal processing.
+    ''' it. Returning True marks the key as handled, and any other key goes to the base processing.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
 
@@ -167,7 +167,7 @@ Partial Public Class BuildingProjectWizardPage1
 
         End Select
 
-        Return False
+        Return MyBase.ProcessCmdKey(msg, keyData)
 
     End Function
 
@@ -221,6 +221,8 @@ Partial Public Class BuildingProjectWizardPage1
                 Project.SharedInstance = New Project
 
                 'Set up project by hooking into status update,is design dirty event and setting defaults
+                RemoveHandler Project.StatusUpdate, New Project.StatusUpdateEventHandler(AddressOf Project_StatusUpdate)
+                RemoveHandler Project.IsDesignDirtyChanged, New Project.IsDesignDirtyChangedEventHandler(AddressOf Project_IsDesignDirtyChanged)
                 AddHandler Project.StatusUpdate, New Project.StatusUpdateEventHandler(AddressOf Project_StatusUpdate)
                 AddHandler Project.IsDesignDirtyChanged, New Project.IsDesignDirtyChangedEventHandler(AddressOf Project_IsDesignDirtyChanged)
 
@@ -247,6 +249,8 @@ Partial Public Class BuildingProjectWizardPage1
                 ' Unlike the existing-file path, the import path keeps this new instance. It
                 ' sets default load factors and combinations first, then copies the transfer
                 ' data in over those defaults.
+                RemoveHandler Project.StatusUpdate, New Project.StatusUpdateEventHandler(AddressOf Project_StatusUpdate)
+                RemoveHandler Project.IsDesignDirtyChanged, New Project.IsDesignDirtyChangedEventHandler(AddressOf Project_IsDesignDirtyChanged)
                 AddHandler Project.StatusUpdate, New Project.StatusUpdateEventHandler(AddressOf Project_StatusUpdate)
                 AddHandler Project.IsDesignDirtyChanged, New Project.IsDesignDirtyChangedEventHandler(AddressOf Project_IsDesignDirtyChanged)
                 Project.SharedInstance.LoadFactors.SetDefaults()
@@ -341,10 +345,10 @@ Partial Public Class BuildingProjectWizardPage1
                 .Add(header.Title)
                 .Add(header.Structure)
                 .Add(header.Engineer)
-                ' A date column is added only when its value, shown through ToShortDateString,
-                ' is not the default DateTime of year 1. An unset date therefore adds no cell.
-                If header.Created.ToShortDateString <> "01/01/0001" Then .Add(header.Created.ToString("dd/MM/yyyy hh:mm:ss"))
-                If header.LastModified.ToShortDateString <> "01/01/0001" Then .Add(header.LastModified.ToString("dd/MM/yyyy hh:mm:ss"))
+                ' A date cell shows its value only when it is not the default DateTime of
+                ' year 1. An unset date adds an empty cell.
+                .Add(If(header.Created <> DateTime.MinValue, header.Created.ToString("dd/MM/yyyy HH:mm:ss"), ""))
+                .Add(If(header.LastModified <> DateTime.MinValue, header.LastModified.ToString("dd/MM/yyyy HH:mm:ss"), ""))
             End With
 
             ' Tag keeps the header so that DisplayProjectInformation and HasProjectChanged can
@@ -376,8 +380,8 @@ Partial Public Class BuildingProjectWizardPage1
                 .Add(header.Title)
                 .Add(header.Structure)
                 .Add(header.Engineer)
-                If header.Created.ToShortDateString <> "01/01/0001" Then .Add(header.Created.ToString("dd/MM/yyyy hh:mm:ss"))
-                If header.LastModified.ToShortDateString <> "01/01/0001" Then .Add(header.LastModified.ToString("dd/MM/yyyy hh:mm:ss"))
+                .Add(If(header.Created <> DateTime.MinValue, header.Created.ToString("dd/MM/yyyy HH:mm:ss"), ""))
+                .Add(If(header.LastModified <> DateTime.MinValue, header.LastModified.ToString("dd/MM/yyyy HH:mm:ss"), ""))
             End With
 
             item.Tag = header
@@ -434,6 +438,10 @@ Partial Public Class BuildingProjectWizardPage1
                 ' The new list entry's header is built from the loaded project's own fields,
                 ' so the row reflects the file's contents.
                 Dim proj As Project = Project.Load(.FileName)
+                If proj Is Nothing Then
+                    MessageBox.Show("Cannot proceed - the selected project file is missing")
+                    Exit Sub
+                End If
 
                 'Set up the header for the project selected
                 Dim ph As ProjectHeader = New ProjectHeader
@@ -538,11 +546,11 @@ Partial Public Class BuildingProjectWizardPage1
             txtNotes.Text = .Notes
             ' Uses the same default-date test as the list rows, so an unset date is not
             ' written to the box.
-            If .Created.ToShortDateString <> "01/01/0001" Then
-                txtCreated.Text = .Created.ToString("dd/MM/yyyy hh:mm:ss")
+            If .Created <> DateTime.MinValue Then
+                txtCreated.Text = .Created.ToString("dd/MM/yyyy HH:mm:ss")
             End If
-            If .LastModified.ToShortDateString <> "01/01/0001" Then
-                txtModified.Text = .LastModified.ToString("dd/MM/yyyy hh:mm:ss")
+            If .LastModified <> DateTime.MinValue Then
+                txtModified.Text = .LastModified.ToString("dd/MM/yyyy HH:mm:ss")
             End If
 
         End With
@@ -635,6 +643,8 @@ Partial Public Class BuildingProjectWizardPage1
 
             ' The subscriptions are on the Project type's events, so the project's status and
             ' dirty changes reach this page's listeners through the relay methods.
+            RemoveHandler Project.StatusUpdate, New Project.StatusUpdateEventHandler(AddressOf Project_StatusUpdate)
+            RemoveHandler Project.IsDesignDirtyChanged, New Project.IsDesignDirtyChangedEventHandler(AddressOf Project_IsDesignDirtyChanged)
             AddHandler Project.StatusUpdate, New Project.StatusUpdateEventHandler(AddressOf Project_StatusUpdate)
             AddHandler Project.IsDesignDirtyChanged, New Project.IsDesignDirtyChangedEventHandler(AddressOf Project_IsDesignDirtyChanged)
 
