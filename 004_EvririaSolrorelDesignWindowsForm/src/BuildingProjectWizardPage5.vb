@@ -234,7 +234,7 @@ Public Class BuildingProjectWizardPage5
         grid(0, 200) = "L"
         grid(100, 200) = "M"
         grid(200, 200) = "N"
-        grid(300, 200) = "0"
+        grid(300, 200) = "O"
         grid(400, 200) = "P"
 
         grid(0, 300) = "F"
@@ -470,7 +470,7 @@ Public Class BuildingProjectWizardPage5
         DesignView1.Visible = False
         WebBrowser2.Visible = True
         WebBrowser2.BringToFront()
-        If prjSite Is Nothing = False Then
+        If prjSite Is Nothing = False AndAlso txtAngle.TextLength > 0 Then
             prjSite.OrientationAngle_degrees = CType(txtAngle.Text, Double)
         End If
     End Sub
@@ -851,19 +851,30 @@ Public Class BuildingProjectWizardPage5
             Dim strResult1 As String = WebBrowser2.Document.Body.InnerText
 
             Dim Index As Integer
-            Dim strXValue As String
+            Dim strXValue As String = ""
             Index = InStr(1, strResult1, "is at ")
-            Index = Index + Len("is at ")
-            Dim ixValue As Integer = InStr(Index, strResult1, ",")
-            strXValue = Mid(strResult1, Index, ixValue - Index)
-            strXValue = strXValue.PadLeft(6).Substring(0, 4)
+            Dim ixValue As Integer = 0
+            If Index > 0 Then
+                Index = Index + Len("is at ")
+                ixValue = InStr(Index, strResult1, ",")
+            End If
+            If ixValue > 0 Then
+                strXValue = Mid(strResult1, Index, ixValue - Index)
+                strXValue = strXValue.PadLeft(6).Substring(0, 4)
+            End If
 
-            Dim strYValue As String
-            Dim iyValue As Integer = InStr(Index, strResult1, ",")
-            iyValue = iyValue + Len(",")
-            Dim lArrayPointer As Integer = InStr(iyValue, strResult1, " ")
-            strYValue = Mid(strResult1, iyValue, lArrayPointer - iyValue)
-            strYValue = strYValue.PadLeft(6).Substring(0, 4)
+            Dim strYValue As String = ""
+            Dim iyValue As Integer = 0
+            Dim lArrayPointer As Integer = 0
+            If ixValue > 0 Then
+                iyValue = InStr(Index, strResult1, ",")
+                iyValue = iyValue + Len(",")
+                lArrayPointer = InStr(iyValue, strResult1, " ")
+            End If
+            If lArrayPointer > 0 Then
+                strYValue = Mid(strResult1, iyValue, lArrayPointer - iyValue)
+                strYValue = strYValue.PadLeft(6).Substring(0, 4)
+            End If
 
             bSiteResult = False
 
