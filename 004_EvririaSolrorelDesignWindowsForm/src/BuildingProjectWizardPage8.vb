@@ -103,7 +103,7 @@ Public Class BuildingProjectWizardPage8
 
         End Select
         ' Keys that no branch above handled go on to normal processing.
-        Return False
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
 
@@ -118,6 +118,12 @@ Public Class BuildingProjectWizardPage8
 
         If prjIPCO.InternalPressureCoefficientFrames.Count > 0 Then
             cmbFrame.Items.Clear()
+            txtInternalVolume.Enabled = True
+            dgFace1.Enabled = True
+            dgFace2.Enabled = True
+            dgFace3.Enabled = True
+            dgFace4.Enabled = True
+            Panel1.Enabled = True
             ' Open (canopy) structures get no wall-permeability options, so the whole option panel is
             ' hidden.
             If Project.SharedInstance.BuildingDimensions.TypeOfStructure = BuildingDimensions.StructureTypes.OpenBuilding Then
@@ -417,7 +423,13 @@ Public Class BuildingProjectWizardPage8
             Return True
         ElseIf CType(dgGrid.TableStyles(0).GridColumnStyles(4), Evriria.Windows.Forms.DataGridNumericTextBoxColumn).NumericTextBox.Focused Then
             dgGrid.CurrentCell = New DataGridCell(0, 4)
-            lblplus02.Focus()
+            If Panel1.Visible Then
+                lblplus02.Focus()
+            ElseIf TypeOf Me.Parent.Parent Is WizardContainer Then
+                CType(Me.Parent.Parent, WizardContainer).btnNext.Focus()
+            Else
+                CType(Me.Parent.Parent, PageContainer).btnOK.Focus()
+            End If
             Return True
         End If
     End Function
