@@ -27,7 +27,7 @@ Public Class BuildingProjectWizardPage9
 
     ''' <summary>
     ''' Keeps Tab and Shift+Tab moving between this page and the host's buttons; in every other case
-    ''' the function ends without a Return, so it yields False and the key is left unhandled here.
+    ''' the key is passed on to the base class for normal processing.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Select Case keyData
@@ -63,6 +63,7 @@ Public Class BuildingProjectWizardPage9
                     Return True
                 End If
         End Select
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
     ''' <summary>
