@@ -147,7 +147,9 @@ Public Class DataGridDoubleLabelColumn
 
         ' Passes Brushes.Red as the back brush and a BackColor brush as the fore brush. With both
         ' Use flags False, the cell is filled red and its text is drawn in BackColor.
-        Paint(g, bounds, source, rowNum, Brushes.Red, New System.Drawing.SolidBrush(_BackColor), alignToRight)
+        Using foreBrushNew As New System.Drawing.SolidBrush(_BackColor)
+            Paint(g, bounds, source, rowNum, Brushes.Red, foreBrushNew, alignToRight)
+        End Using
 
     End Sub
 
@@ -165,8 +167,8 @@ Public Class DataGridDoubleLabelColumn
 
         ' The value is converted to text first. Only text that IsNumeric accepts is reformatted;
         ' anything else is drawn as it stands.
-        Dim cellValue As String = CType( _
-            Me.GetColumnValueAtRow(source, rowNum), String)
+        Dim cellValue As String = Convert.ToString( _
+            Me.GetColumnValueAtRow(source, rowNum))
 
         If IsNumeric(cellValue) Then
             ' Builds a custom format with one 0 per rounding place. RoundingPlaces 2 gives
@@ -240,12 +242,14 @@ Public Class DataGridDoubleLabelColumn
             If clipRect.X < fullRect.X Then
                 ' It has to be truncated.  For a right aligned cell, truncate it from the beginning of the string
                 ' in a case where there isn't enough room to display the entire string.
-                g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, fullRect, New _
-                    StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox))
+                Using sf As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox)
+                    g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, fullRect, sf)
+                End Using
             Else
                 ' It fits, so draw it normally.  Use the clip rect so it's aligned in the standard way.
-                g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, clipRect, New _
-                    StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox))
+                Using sf As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox)
+                    g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, clipRect, sf)
+                End Using
             End If
         Else
             ' draw the string rendered left to right using the clipping rectangle.
