@@ -133,7 +133,9 @@ Public Class DataGridPressureLabelColumn
 
         ' Passes Brushes.Red as the back brush and a BackColor brush as the fore brush. With both
         ' Use flags False, the cell is filled red and its text is drawn in BackColor.
-        Paint(g, bounds, source, rowNum, Brushes.Red, New System.Drawing.SolidBrush(_BackColor), alignToRight)
+        Using foreBrushNew As New System.Drawing.SolidBrush(_BackColor)
+            Paint(g, bounds, source, rowNum, Brushes.Red, foreBrushNew, alignToRight)
+        End Using
 
     End Sub
 
@@ -151,8 +153,8 @@ Public Class DataGridPressureLabelColumn
 
         ' The value is converted to text first. The unit is added only to text IsNumeric accepts,
         ' so non-numeric entries are drawn unchanged and without kN/m².
-        Dim cellValue As String = CType( _
-            Me.GetColumnValueAtRow(source, rowNum), String)
+        Dim cellValue As String = Convert.ToString( _
+            Me.GetColumnValueAtRow(source, rowNum))
 
         If IsNumeric(cellValue) Then
             ' Rounds half-to-even to three places, then pads to three. For example, 12.3456
@@ -213,16 +215,16 @@ Public Class DataGridPressureLabelColumn
             ' A clip rectangle starting left of the cell means the text is wider than the cell. At
             ' X 10 with width 100, text 120 wide starts at -10 and is drawn in the full cell from
             ' its left edge. Text 80 wide starts at 30 and sits flush right.
+            Using drawFormat As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox)
             If clipRect.X < fullRect.X Then
                 ' It has to be truncated.  For a right aligned cell, truncate it from the beginning of the string
                 ' in a case where there isn't enough room to display the entire string.
-                g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, fullRect, New _
-                    StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox))
+                g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, fullRect, drawFormat)
             Else
                 ' It fits, so draw it normally.  Use the clip rect so it's aligned in the standard way.
-                g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, clipRect, New _
-                    StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox))
+                g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, clipRect, drawFormat)
             End If
+            End Using
         Else
             ' draw the string rendered left to right using the clipping rectangle.
             g.DrawString(cellValue, DataGridTableStyle.DataGrid.Font, obrush, _
