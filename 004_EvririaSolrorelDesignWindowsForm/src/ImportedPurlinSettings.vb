@@ -214,6 +214,12 @@ Public Class ImportedPurlinSettings
 	''' DialogResult in the designer, so setting it here is what closes the modal form with OK.
 	''' </summary>
 	Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+		Dim deflectionDownward As Integer
+		Dim deflectionUpward As Integer
+		If Not Integer.TryParse(Me.txtDeflectionLimit_Downward.Text, deflectionDownward) OrElse _
+		   Not Integer.TryParse(Me.txtDeflectionLimit_Upward.Text, deflectionUpward) Then
+			Return
+		End If
 		Dim sysTypeConverter As SystemTypeConverter
 
 		sysTypeConverter = New SystemTypeConverter()
@@ -223,9 +229,9 @@ Public Class ImportedPurlinSettings
 
 		distFromConverter = New DistanceFromConverter()
 		_importedPurlinsPositionFrom = CType(distFromConverter.ConvertFrom(Me.cboPurlinDistanceFrom.Text), DistanceFromTypes)
-		' CInt needs numeric text. The box limits input to seven digits with no sign.
-		_importedPurlinsDeflectionLimit_Downward = CInt(Me.txtDeflectionLimit_Downward.Text)
-		_importedPurlinsDeflectionLimit_Upward = CInt(Me.txtDeflectionLimit_Upward.Text)
+		' Empty or non-numeric text keeps the dialog open. The box limits input to seven digits with no sign.
+		_importedPurlinsDeflectionLimit_Downward = deflectionDownward
+		_importedPurlinsDeflectionLimit_Upward = deflectionUpward
 		_overrideImportedPurlinSections = Me.chkOverrideImportedSections.Checked
 		_restrictSectionSelection = Me.chkRestrictSectionSelection.Checked
 		_restrictToSectionDepth = CInt(Me.cboSectionDepth.Text)
