@@ -378,18 +378,20 @@ Partial Public Class PlanView
                 _viewWindZonesForFace1 = value
                 face = Project.Faces.Face1
                 For Each frame In Project.SharedInstance.BuildingDimensions.BuildingDimensionsFrames
-                    For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
-                        For Each area In zone.ZoneDimensions.ZoneAreas
-                            ' FindAnyObjectWithTag is used here, where the highlight setters
-                            ' use FindVisibleObjectWithTag, because these overlays are hidden
-                            ' whenever the flag is off and still have to be found.
-                            graphic = FindAnyObjectWithTag(area)
-                            If (graphic Is Nothing = False) Then
-                                overlay = CType(graphic, OverlayGraphic)
-                                overlay.Visible = value
-                            End If
+                    If HasWindZoneFace(frame, face) Then
+                        For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
+                            For Each area In zone.ZoneDimensions.ZoneAreas
+                                ' FindAnyObjectWithTag is used here, where the highlight setters
+                                ' use FindVisibleObjectWithTag, because these overlays are hidden
+                                ' whenever the flag is off and still have to be found.
+                                graphic = FindAnyObjectWithTag(area)
+                                If (graphic Is Nothing = False) Then
+                                    overlay = CType(graphic, OverlayGraphic)
+                                    overlay.Visible = value
+                                End If
+                            Next
                         Next
-                    Next
+                    End If
                 Next
                 UpdateView()
             End If
@@ -415,15 +417,17 @@ Partial Public Class PlanView
                 _viewWindZonesForFace2 = value
                 face = Project.Faces.Face2
                 For Each frame In Project.SharedInstance.BuildingDimensions.BuildingDimensionsFrames
-                    For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
-                        For Each area In zone.ZoneDimensions.ZoneAreas
-                            graphic = FindAnyObjectWithTag(area)
-                            If (graphic Is Nothing = False) Then
-                                overlay = CType(graphic, OverlayGraphic)
-                                overlay.Visible = value
-                            End If
+                    If HasWindZoneFace(frame, face) Then
+                        For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
+                            For Each area In zone.ZoneDimensions.ZoneAreas
+                                graphic = FindAnyObjectWithTag(area)
+                                If (graphic Is Nothing = False) Then
+                                    overlay = CType(graphic, OverlayGraphic)
+                                    overlay.Visible = value
+                                End If
+                            Next
                         Next
-                    Next
+                    End If
                 Next
                 UpdateView()
             End If
@@ -449,15 +453,17 @@ Partial Public Class PlanView
                 _viewWindZonesForFace3 = value
                 face = Project.Faces.Face3
                 For Each frame In Project.SharedInstance.BuildingDimensions.BuildingDimensionsFrames
-                    For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
-                        For Each area In zone.ZoneDimensions.ZoneAreas
-                            graphic = FindAnyObjectWithTag(area)
-                            If (graphic Is Nothing = False) Then
-                                overlay = CType(graphic, OverlayGraphic)
-                                overlay.Visible = value
-                            End If
+                    If HasWindZoneFace(frame, face) Then
+                        For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
+                            For Each area In zone.ZoneDimensions.ZoneAreas
+                                graphic = FindAnyObjectWithTag(area)
+                                If (graphic Is Nothing = False) Then
+                                    overlay = CType(graphic, OverlayGraphic)
+                                    overlay.Visible = value
+                                End If
+                            Next
                         Next
-                    Next
+                    End If
                 Next
                 UpdateView()
             End If
@@ -483,15 +489,17 @@ Partial Public Class PlanView
                 _viewWindZonesForFace4 = value
                 face = Project.Faces.Face4
                 For Each frame In Project.SharedInstance.BuildingDimensions.BuildingDimensionsFrames
-                    For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
-                        For Each area In zone.ZoneDimensions.ZoneAreas
-                            graphic = FindAnyObjectWithTag(area)
-                            If (graphic Is Nothing = False) Then
-                                overlay = CType(graphic, OverlayGraphic)
-                                overlay.Visible = value
-                            End If
+                    If HasWindZoneFace(frame, face) Then
+                        For Each zone In Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Item(face).ExternalPressureCoefficientZones
+                            For Each area In zone.ZoneDimensions.ZoneAreas
+                                graphic = FindAnyObjectWithTag(area)
+                                If (graphic Is Nothing = False) Then
+                                    overlay = CType(graphic, OverlayGraphic)
+                                    overlay.Visible = value
+                                End If
+                            Next
                         Next
-                    Next
+                    End If
                 Next
                 UpdateView()
             End If
@@ -605,6 +613,15 @@ Partial Public Class PlanView
                 End With
         End Select
     End Sub
+
+    ''' <summary>
+    ''' True when the pressure coefficient data reaches this frame's Index and the given face,
+    ''' the same counts AddFrameOverlay checks before creating wind zone overlays.
+    ''' </summary>
+    Private Function HasWindZoneFace(ByVal frame As BuildingDimensionsFrame, ByVal face As Project.Faces) As Boolean
+        Dim pressureFrames As ExternalPressureCoefficientFrames = Project.SharedInstance.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames
+        Return (pressureFrames.Count > frame.Index) AndAlso (pressureFrames.Item(frame.Index).ExternalPressureCoefficientFaces.Count > face)
+    End Function
 
     Public Property ViewPurlinFailureHighlights() As Boolean
         Get
