@@ -257,6 +257,8 @@ Public Class ProjectExplorer
      ' installed in Project.SharedInstance before the wizard is shown.
      Dim previousProject As Project = Project.SharedInstance
      Project.SharedInstance = New Project()
+     RemoveHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
+     RemoveHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
      AddHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
      AddHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
 
@@ -282,6 +284,8 @@ Public Class ProjectExplorer
      ' after every change of shared instance in this class.
      If wizard.ShowDialog(Me, pages) = DialogResult.Cancel Then
        Project.SharedInstance = previousProject
+       RemoveHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
+       RemoveHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
        AddHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
        AddHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
 
@@ -335,6 +339,8 @@ Public Class ProjectExplorer
      ' Project.Load supplies the new shared project; the Project event handlers are attached
      ' straight after, as in NewProject and ImportProject.
      Project.SharedInstance = Project.Load(projectPath)
+     RemoveHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
+     RemoveHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
      AddHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
      AddHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
 
@@ -517,7 +523,10 @@ Public Class ProjectExplorer
        _portalTransfers.Add(header)
        _portalTransfers.Save(_portalTransfersPath)
 
+       Dim previousProject As Project = Project.SharedInstance
        Project.SharedInstance = New Project()
+       RemoveHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
+       RemoveHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
        AddHandler Project.StatusUpdate, AddressOf Project_StatusUpdate
        AddHandler Project.IsDesignDirtyChanged, AddressOf Project_IsDesignDirtyChanged
 
@@ -526,6 +535,7 @@ Public Class ProjectExplorer
 
        message = _portalTransfer.CopyToProject(Project.SharedInstance)
        If message.Length <> 0 Then
+         Project.SharedInstance = previousProject
          If message <> "Import Cancelled" Then
            MessageBox.Show(message)
          End If
@@ -690,6 +700,7 @@ Public Class ProjectExplorer
              _portalTransfer.Export(portalTransferPath)
            Catch ex As Exception
              MessageBox.Show(ex.Message)
+             Exit Sub
            End Try
            
            Dim header As ProjectHeader = New ProjectHeader()
