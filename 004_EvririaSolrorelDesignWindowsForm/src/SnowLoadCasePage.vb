@@ -725,6 +725,7 @@ Public Class SnowLoadCasePage : Inherits WizardPageFormBase
                 End If
         End Select
 
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
     ''' <summary>
