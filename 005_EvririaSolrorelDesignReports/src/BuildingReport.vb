@@ -354,11 +354,14 @@ Public Class BuildingReport
         Dim strRoofTypeImage As String = String.Format("{0}.png", Me.Project.BuildingDimensions.RoofType.ToString())
 
         ' Create image.
-        bitRoofTypeImage = Bitmap.FromStream(Me.GetResource(strRoofTypeImage))
+        Dim stmRoofTypeImage As System.IO.Stream = Me.GetResource(strRoofTypeImage)
+        Dim imgLoaded As Image = Bitmap.FromStream(stmRoofTypeImage)
 
         ' Rescales the picture to a fixed 369 by 298 pixels so every roof type picture has the
         ' same size.
-        bitRoofTypeImage = New Bitmap(bitRoofTypeImage, 369, 298)
+        bitRoofTypeImage = New Bitmap(imgLoaded, 369, 298)
+        imgLoaded.Dispose()
+        stmRoofTypeImage.Dispose()
 
         ' Draw image to screen.
         e.Graphics.DrawImage(bitRoofTypeImage, PointOfOrigin.X, PointOfOrigin.Y)
@@ -366,6 +369,7 @@ Public Class BuildingReport
         ' Moves the origin below the picture with a 20-unit gap, 298 + 20 = 318 in total, so the
         ' detail rows start under it.
         PointOfOrigin.Y += bitRoofTypeImage.Height + 20
+        bitRoofTypeImage.Dispose()
 
         ' Always returns True; PrintPage stores this in bImagePrinted so the picture is not drawn
         ' again on later pages.
@@ -528,10 +532,11 @@ Public Class BuildingReport
 
             Else
                 ' Row already printed on an earlier page: nothing is drawn, but the same column
-                ' flip runs and LineNumber moves on after a right-column item, so it catches up
+                ' flip runs and LineNumber moves on after any row-ending item, so it catches up
                 ' with iLineCounter. For example, if page 1 ended after row 5, page 2 skips items
                 ' until LineNumber reaches 6.
                 If alignment = HorizontalAlignment.Left Then
+                    If NextLine Then LineNumber += 1
                     alignment = HorizontalAlignment.Center
                     NextLine = True
                 ElseIf alignment = HorizontalAlignment.Center Then
