@@ -378,13 +378,20 @@ Public Class OverallAppliedWindLoadsReport
         resName = Me.GetResourceName
 
         'this has to be a bitmap !
-        I = Image.FromStream(Me.GetResource(resName))
+        Using S As System.IO.Stream = Me.GetResource(resName)
+            I = Image.FromStream(S)
+            Try
+                If Not e.PageSettings.Landscape Then
+                    Dim scaled As Bitmap = New Bitmap(I, e.PageBounds.Width - 100, I.Height)
+                    I.Dispose()
+                    I = scaled
+                End If
 
-        If Not e.PageSettings.Landscape Then
-            I = New Bitmap(I, e.PageBounds.Width - 100, I.Height)
-        End If
-
-        e.Graphics.DrawImage(I, PointOfOrigin.X, PointOfOrigin.Y)
+                e.Graphics.DrawImage(I, PointOfOrigin.X, PointOfOrigin.Y)
+            Finally
+                I.Dispose()
+            End Try
+        End Using
 
     End Sub
 
