@@ -251,6 +251,7 @@ Public Class PlanViewDrawingReport
         dv.DrawToGraphics(g)
         'remove the transform
         g.EndContainer(gcontainer)
+        dv.Dispose()
 
         ' Restoring these last leaves them on for the whole draw and returns them to the user's
         ' values.
