@@ -630,8 +630,9 @@ Public Class PurlinReport
                 ' if there are more pages then exit the function 
                 If e.HasMorePages Then
                     ' If the heading of a last bay with no purlins overflows in the last frame,
-                    ' nothing is left to print, so no new page is requested.
-                    If ReportBay.BayPurlins.Count = 0 AndAlso ReportBay.IsLastBay AndAlso ReportFrame.IsLastFrame Then
+                    ' with no across bays to follow, nothing is left to print, so no new page is
+                    ' requested.
+                    If ReportBay.BayPurlins.Count = 0 AndAlso ReportBay.IsLastBay AndAlso ReportFrame.BaysAcross.Count = 0 AndAlso ReportFrame.IsLastFrame Then
                         e.HasMorePages = False
                         Exit Sub
                     Else
