@@ -324,6 +324,7 @@ Public MustInherit Class ReportBase
 			Dim resource As IO.Stream = GetResource(ImageName)
 			Dim buff As Byte() = Array.CreateInstance(GetType(Byte), resource.Length)
 			resource.Read(buff, 0, CInt(resource.Length))
+			resource.Close()
 
 			' Creates the Word Templates folder on first use so that the FileStream below can be
 			' opened.
@@ -514,9 +515,9 @@ Public MustInherit Class ReportBase
 		With e.Graphics
 
 			y = PointOfOrigin.Y
-			' The value column starts at the larger of the origin X and the widest label, plus 5.
-			' With origin 10 and a widest label of 80, values start at 85.
-			Dim maxWidth As Single = PointOfOrigin.X
+			' The value column starts at the origin X plus the widest label, plus 5.
+			' With origin 10 and a widest label of 80, values start at 95.
+			Dim maxWidth As Single = 0
 			Dim x As Single = e.PageBounds.Width / 2
 			Dim MaxWidth_Temp As Single
 
@@ -533,7 +534,7 @@ Public MustInherit Class ReportBase
 			MaxWidth_Temp = .MeasureString(PROJECT_LINE_6, _F10).Width
 			If MaxWidth_Temp > maxWidth Then maxWidth = MaxWidth_Temp
 
-			maxWidth = maxWidth + 5
+			maxWidth = maxWidth + PointOfOrigin.X + 5
 
 			.DrawString(PROJECT_LINE_1, _F10, Brushes.Black, PointOfOrigin.X, y)
 			.DrawString(Application.ProductVersion, _F10, Brushes.Black, maxWidth, y)
@@ -615,7 +616,11 @@ Public MustInherit Class ReportBase
 	''' </summary>
 	Private Function GetResourceAsImage(ByVal ResourceName As String) As Image
 
-		If ResourceName Is Nothing = False Then Return New Bitmap(GetResource(ResourceName))
+		If ResourceName Is Nothing = False Then
+			Using resource As IO.Stream = GetResource(ResourceName), source As New Bitmap(resource)
+				Return New Bitmap(source)
+			End Using
+		End If
 
 	End Function
 
