@@ -279,6 +279,8 @@ Public Class ReportFrame
         planView.DrawToGraphics(g)
 
         g.EndContainer(gContainer)
+
+        planView.Dispose()
     End Sub
 
     ''' <summary>
@@ -555,6 +557,8 @@ Public Class ReportBay
 
         ' restore the matrix
         g.EndContainer(gContainer)
+
+        CurrentView.Dispose()
 
     End Sub
 
