@@ -52,16 +52,20 @@ Public Class BayDimensionGraphic
 
             ' The caption runs vertically, starting 10 units below the dimension line at the
             ' horizontal middle.
-            g.DrawString(_text, _font, New SolidBrush(_textColor), x, (y + 10), New StringFormat(StringFormatFlags.DirectionVertical))
+            Using textBrush As New SolidBrush(_textColor), textFormat As New StringFormat(StringFormatFlags.DirectionVertical)
+                g.DrawString(_text, _font, textBrush, x, (y + 10), textFormat)
+            End Using
 
-            g.DrawLine(New Pen(Color.Black, 6), Me.Position.X, Me.Position.Y, Me.Position.X, Me.Position.Y + _dimensionHeight)
-            g.DrawLine(New Pen(Color.Black, 6), Me.Position.X + Me.Width, Me.Position.Y, Me.Position.X + Me.Width, Me.Position.Y + _dimensionHeight)
+            Using linePen As New Pen(Color.Black, 6)
+            g.DrawLine(linePen, Me.Position.X, Me.Position.Y, Me.Position.X, Me.Position.Y + _dimensionHeight)
+            g.DrawLine(linePen, Me.Position.X + Me.Width, Me.Position.Y, Me.Position.X + Me.Width, Me.Position.Y + _dimensionHeight)
 
             ' The arrowheads are a fixed 200 long and 150 wide and do not scale with Width; their
             ' tips sit on the extension lines and point outwards.
             g.FillPolygon(Brushes.Black, New Point() {New Point(Me.Position.X, y), New Point(Me.Position.X + 200, y + 75), New Point(Me.Position.X + 200, y - 75)})
 
-            g.DrawLine(New Pen(Color.Black, 6), Me.Position.X, y, Me.Position.X + Me.Width, y)
+            g.DrawLine(linePen, Me.Position.X, y, Me.Position.X + Me.Width, y)
+            End Using
 
             g.FillPolygon(Brushes.Black, New Point() {New Point(Me.Position.X + Me.Width, y), New Point(Me.Position.X + Me.Width - 200, y + 75), New Point(Me.Position.X + Me.Width - 200, y - 75)})
 
