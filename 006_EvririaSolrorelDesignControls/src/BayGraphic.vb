@@ -108,6 +108,8 @@ Public Class BayGraphic : Inherits ShapeGraphic
         _f1 = New Font("Tahoma", CType(_scalingFactor, Single), FontStyle.Regular, GraphicsUnit.Pixel)
         _stringheightf1 = ig.MeasureString("1", _f1).Height
         _stringwidthf1 = ig.MeasureString("00000000", _f1).Width
+        ig.Dispose()
+        img.Dispose()
         Intscalingfactor = _scalingFactor / 2
         RunningBayTotal = 0
         ' Both totals arrays get one slot per along-the-building bay, so an empty bay array
