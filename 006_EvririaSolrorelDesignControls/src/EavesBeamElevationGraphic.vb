@@ -87,7 +87,6 @@ Public Class EavesBeamElevationGraphic
             g.Transform = t
         End If
 
-        EavesBeamPath = New GraphicsPath
         EavesBeamPath = Me.Path
 
         Dim bfill As Brush = Me.CurrentFillBrush
@@ -104,6 +103,8 @@ Public Class EavesBeamElevationGraphic
         End If
 
         g.EndContainer(origin)
+        EavesBeamPath.Dispose()
+        t.Dispose()
     End Sub
 
     Public Overrides Function Path() As System.Drawing.Drawing2D.GraphicsPath
@@ -252,6 +253,7 @@ Public Class EavesBeamElevationGraphic
             .RotateAt(a, New PointF(Me.X, Me.Y + Me.m_arcRadiusOuter_mm))
         End With
         f.Transform(m)
+        m.Dispose()
 
 
         ' open a new section
@@ -296,6 +298,7 @@ Public Class EavesBeamElevationGraphic
             .CloseFigure()
         End With
 
+        f.Dispose()
         Return EavesBeamPath
     End Function
 
