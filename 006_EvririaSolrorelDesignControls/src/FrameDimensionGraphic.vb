@@ -24,17 +24,21 @@ Public Class FrameDimensionGraphic
             ' mid-height.
             Dim y As Integer = CInt(Me.Position.Y + (Me.Height / 2))
 
-            g.DrawString(_text, _font, New SolidBrush(_textColor), CInt((Me.Position.X + (Me.Width / 2)) + 10), y)
+            Using textBrush As New SolidBrush(_textColor)
+                g.DrawString(_text, _font, textBrush, CInt((Me.Position.X + (Me.Width / 2)) + 10), y)
+            End Using
 
-            g.DrawLine(New Pen(Color.Black, 6), Me.Position.X, Me.Position.Y, (Me.Position.X + Me.Width), Me.Position.Y)
-            g.DrawLine(New Pen(Color.Black, 6), Me.Position.X, (Me.Position.Y + Me.Height), (Me.Position.X + Me.Width), (Me.Position.Y + Me.Height))
+            Using linePen As New Pen(Color.Black, 6)
+            g.DrawLine(linePen, Me.Position.X, Me.Position.Y, (Me.Position.X + Me.Width), Me.Position.Y)
+            g.DrawLine(linePen, Me.Position.X, (Me.Position.Y + Me.Height), (Me.Position.X + Me.Width), (Me.Position.Y + Me.Height))
 
             ' The top arrowhead's tip touches the top extension line and spreads 150 down and 75
             ' to each side, and the bottom arrowhead mirrors it; these vertical positions use
             ' Size.Height, while the extension lines use Height.
             g.FillPolygon(Brushes.Black, New Point() {New Point(CInt((Me.Width / 2) + Me.Position.X), Me.Position.Y), New Point(CInt((Me.Width / 2) + Me.Position.X) + 75, Me.Position.Y + 150), New Point(CInt((Me.Width / 2) + Me.Position.X) - 75, Me.Position.Y + 150)})
 
-            g.DrawLine(New Pen(Color.Black, 6), CInt((Me.Width / 2) + Me.Position.X), Me.Position.Y, CInt((Me.Width / 2) + Me.Position.X), (Me.Position.Y + Me.Size.Height))
+            g.DrawLine(linePen, CInt((Me.Width / 2) + Me.Position.X), Me.Position.Y, CInt((Me.Width / 2) + Me.Position.X), (Me.Position.Y + Me.Size.Height))
+            End Using
 
             g.FillPolygon(Brushes.Black, New Point() {New Point(CInt((Me.Width / 2) + Me.Position.X), Me.Position.Y + Me.Size.Height), New Point(CInt((Me.Width / 2) + Me.Position.X) + 75, (Me.Position.Y + Me.Size.Height) - 150), New Point(CInt((Me.Width / 2) + Me.Position.X) - 75, (Me.Position.Y + Me.Size.Height) - 150)})
 
