@@ -106,7 +106,7 @@ Public Class PolygonGraphic
         End If
 
 
-        Dim shape As GraphicsPath = New GraphicsPath
+        Dim shape As GraphicsPath
         ' Path builds a new GraphicsPath on every call, so this method owns the result and
         ' must dispose it.
         shape = Path()
@@ -275,13 +275,14 @@ Public Class ImageGraphic
     End Sub
 
     ''' <summary>
-    ''' Stores the file name, position and size without loading any image.
+    ''' Stores the file name, position and size and loads the image from the file.
     ''' </summary>
     Public Sub New(ByVal graphicPosition As Point, ByVal size As Size, ByVal filename As String)
         Me.New()
         Me.Position = graphicPosition
         Me.Size = size
         _filename = filename
+        _image = Image.FromFile(filename)
     End Sub
 
     ''' <summary>
@@ -433,8 +434,10 @@ Public Class LineGraphic
         Dim matrix As New Drawing2D.Matrix()
         ' When no outline pen is set, a black pen is built for the test.
         Dim p As Pen = CurrentDrawPen()
+        Dim ownPen As Pen = Nothing
         If p Is Nothing Then
             p = New Pen(Color.Black, -1)
+            ownPen = p
         End If
 
         path.AddLine(m_position.X, m_position.Y, m_position.X + m_size.Width, m_position.Y + m_size.Height)
@@ -442,8 +445,12 @@ Public Class LineGraphic
         ' unchanged.
         matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), Drawing2D.MatrixOrder.Append)
         path.Transform(matrix)
+        matrix.Dispose()
 
-        Return path.IsOutlineVisible(pt, p)
+        Dim hit As Boolean = path.IsOutlineVisible(pt, p)
+        path.Dispose()
+        If ownPen IsNot Nothing Then ownPen.Dispose()
+        Return hit
     End Function
 
     ''' <summary>
@@ -636,12 +643,16 @@ Public Class TextGraphic
             Me.m_size.Width = sizetext.Width
             Me.m_size.Height = sizetext.Height
 
-            g.DrawString(m_Text, m_Font, New SolidBrush(m_Color), m_position.X, m_position.Y)
+            Using textBrush As New SolidBrush(m_Color)
+                g.DrawString(m_Text, m_Font, textBrush, m_position.X, m_position.Y)
+            End Using
         Else
             ' With AutoSize off, the text is laid out inside this rectangle, wrapping at its
             ' width.
             rect = New RectangleF(m_position.X, m_position.Y, m_size.Width, m_size.Height)
-            g.DrawString(m_Text, m_Font, New SolidBrush(m_Color), rect)
+            Using textBrush As New SolidBrush(m_Color)
+                g.DrawString(m_Text, m_Font, textBrush, rect)
+            End Using
         End If
 
         ' End the new graphics state
@@ -960,7 +971,7 @@ Public Class TableGraphic
                 ' Double with three decimals, both right-aligned; any other type is converted
                 ' to a string and left-aligned.
                 If _dataSet.Tables(0).Columns(tablecolumnsep).DataType Is GetType(System.Int32) Then
-                    Dim txtVal As String = _dataSet.Tables(0).Rows(rowcounter - 1).Item(tablecolumnsep)     '- 1 because index starts from 0 
+                    Dim txtVal As String = If(IsDBNull(_dataSet.Tables(0).Rows(rowcounter - 1).Item(tablecolumnsep)), "", CStr(_dataSet.Tables(0).Rows(rowcounter - 1).Item(tablecolumnsep)))     '- 1 because index starts from 0 
                     g.DrawString(txtVal, font, Brushes.Black, m_position.X + lastsep * (tablecolumnsep + 1), m_position.Y + (_rowHeight * (rowcounter)), rowformat)
                 ElseIf _dataSet.Tables(0).Columns(tablecolumnsep).DataType Is GetType(System.Double) Then
                     ' The format F3 gives fixed three decimals, so 2.5 is drawn as 2.500.
@@ -969,7 +980,7 @@ Public Class TableGraphic
                 Else
                     ' Left-aligned at the column's left edge, the same x as the vertical line
                     ' drawn for that column.
-                    Dim txtVal As String = _dataSet.Tables(0).Rows(rowcounter - 1).Item(tablecolumnsep)
+                    Dim txtVal As String = If(IsDBNull(_dataSet.Tables(0).Rows(rowcounter - 1).Item(tablecolumnsep)), "", CStr(_dataSet.Tables(0).Rows(rowcounter - 1).Item(tablecolumnsep)))
                     g.DrawString(txtVal, font, Brushes.Black, m_position.X + lastsep * tablecolumnsep, m_position.Y + (_rowHeight * (rowcounter)))
                 End If
 
@@ -979,6 +990,7 @@ Public Class TableGraphic
         ' Closes the bottom of the last data row, one RowHeight below the last row's top line;
         ' with no rows, y stays 0 and this line falls under the header.
         g.DrawLine(Pens.Black, m_position.X, m_position.Y + y + _rowHeight, m_position.X + TableLength, m_position.Y + y + _rowHeight)
+        font.Dispose()
 
         ' End the new graphics state
         g.EndContainer(oContainer)
