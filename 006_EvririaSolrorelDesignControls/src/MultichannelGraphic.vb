@@ -173,8 +173,8 @@ Public Class MultichannelGraphic
             saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
             g.Transform = saveMatrix
         End If
-        ' Create a new GraphicsPath object.
-        Dim graphicPath As New GraphicsPath
+        ' Declare the GraphicsPath object.
+        Dim graphicPath As GraphicsPath
         ' Get the graphics path.
         graphicPath = Path()
         ' Get the current fill brush (if any)
@@ -194,6 +194,8 @@ Public Class MultichannelGraphic
         End If
         ' End the graphics container.
         g.EndContainer(gContainer)
+        graphicPath.Dispose()
+        saveMatrix.Dispose()
     End Sub
 
     ' Path
