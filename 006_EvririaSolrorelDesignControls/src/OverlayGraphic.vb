@@ -49,12 +49,14 @@ Public Class OverlayGraphic
             saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
             g.Transform = saveMatrix
         End If
+        saveMatrix.Dispose()
         ' Create a new GraphicsPath object.
-        Dim graphicPath As New GraphicsPath
+        Dim graphicPath As GraphicsPath
         ' Get the graphics path.
         graphicPath = Path()
         ' Fill and draw the path.
         FillAndDrawPath(g, graphicPath)
+        graphicPath.Dispose()
         ' End the graphics container.
         g.EndContainer(gContainer)
     End Sub
