@@ -142,14 +142,19 @@ Public Class PurlinElevationGraphic
     Public Overrides Function HitTest(ByVal zoom As Single, ByVal pt As System.Drawing.Point) As Boolean
         Dim hitPath As New GraphicsPath
         Dim m As New Matrix
-        hitPath.AddRectangle(Me.Path.GetBounds())
+        Dim outline As GraphicsPath = Me.Path
+        hitPath.AddRectangle(outline.GetBounds())
+        outline.Dispose()
         ' Applies the same rotation about m_position that Draw applies, so the hit box lines
         ' up with the painted section; a zero m_rotation leaves the identity matrix in place.
         If Not (m_rotation = 0) Then m.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
         hitPath.Transform(m)
+        m.Dispose()
         ' IsVisible tests pt against the interior of the rotated rectangle, in the same
         ' coordinates the path is built in.
-        Return hitPath.IsVisible(pt)
+        Dim hit As Boolean = hitPath.IsVisible(pt)
+        hitPath.Dispose()
+        Return hit
     End Function
 
     ''' <summary>
@@ -173,7 +178,7 @@ Public Class PurlinElevationGraphic
             g.Transform = m
         End If
 
-        Dim p As New GraphicsPath
+        Dim p As GraphicsPath
         p = Me.Path
 
         ' A failed section is painted red only while unselected; once selected it goes to the
@@ -186,11 +191,13 @@ Public Class PurlinElevationGraphic
             If Not (fillBrush Is Nothing) Then
                 Call g.FillPath(fillBrush, p)
             End If
+            fillBrush.Dispose()
 
             Dim penDot As Pen = New Pen(Color.FromArgb(150, 255, 0, 0), -1)
             If Not (penDot Is Nothing) Then
                 Call g.DrawPath(penDot, p)
             End If
+            penDot.Dispose()
 
         Else
 
@@ -199,6 +206,7 @@ Public Class PurlinElevationGraphic
             Call Me.FillAndDrawPath(g, p)
 
         End If
+        p.Dispose()
 
         ' The arrow is drawn after the outline and still inside the rotated transform, so it
         ' turns with the section.
@@ -342,7 +350,7 @@ Public Class PurlinElevationGraphic
         Dim bottomRightEndInnerFourth As New PointF(bottomRightStartInnerFourth.X, bottomRightStartInnerFourth.Y - Me.m_thickness_mm)
 
         Dim bottomRightStartInnerFifth As New PointF(bottomRightEndInnerFourth.X, bottomRightEndInnerFourth.Y)
-        Dim bottomRightEndInnerFifth As New PointF(bottomRightStartInnerFifth.X + innerLipHorizontal, bottomRightEndInnerFourth.Y)
+        Dim bottomRightEndInnerFifth As New PointF(bottomRightStartInnerFifth.X + lipHorizontal, bottomRightEndInnerFourth.Y)
 
         ' The outer bottom lip face runs down lipVertical, from the lip corner arc to the
         ' flange corner arc.
@@ -356,7 +364,7 @@ Public Class PurlinElevationGraphic
         ' webIndent - thickness, keeping one wall thickness left of the inner face at
         ' webIndent.
         Dim bottomLeftStartFirst As New PointF(zeroPoint.X + 0, zeroPoint.Y + Me.m_sectionDepth_mm - Me.m_webArcRadiusOuter_mm)
-        Dim bottomLeftEndFirst As New PointF(bottomLeftStartFirst.X, bottomLeftStartFirst.Y - webVerticalInner)
+        Dim bottomLeftEndFirst As New PointF(bottomLeftStartFirst.X, bottomLeftStartFirst.Y - webVerticalOuter)
 
         Dim bottomLeftStartSecond As New PointF(bottomLeftEndFirst.X, bottomLeftEndFirst.Y)
         Dim bottomLeftEndSecond As New PointF(bottomLeftStartSecond.X + Me.m_webIndent_mm - Me.m_thickness_mm, bottomLeftEndFirst.Y - innerMiddleWebLength)
@@ -506,6 +514,8 @@ Public Class PurlinElevationGraphic
         ' The point is the text's top left, so the text box's bottom edge sits
         ' dimensionHeightAboveLine above the leader.
         g.DrawString(Me._dimensionText, dimensionFont, Brushes.Black, dimensionBottomRightOfEavesTextPosition)
+        dimensionFont.Dispose()
+        dimensionPen.Dispose()
 
     End Sub
 
