@@ -183,7 +183,9 @@ Public Class PurlinPlanGraphic
         Dim m As New Matrix
 
         'Get the rectangle defining the shape to hit test
-        Dim r As RectangleF = Path.GetBounds
+        Dim hitPath As GraphicsPath = Path()
+        Dim r As RectangleF = hitPath.GetBounds
+        hitPath.Dispose()
         'Inflate the rectangle proportionally with Zoom
         r.Inflate(1 / zoom, 1 / zoom)
         'Add the proportionally inflated rectangle to the graphics path g
@@ -196,7 +198,10 @@ Public Class PurlinPlanGraphic
         'Rotate/translate the inflated rectangle path g
         g.Transform(m)
         'Test if the point is visible in the global context
-        Return g.IsVisible(pt.X, pt.Y)
+        Dim hit As Boolean = g.IsVisible(pt.X, pt.Y)
+        g.Dispose()
+        m.Dispose()
+        Return hit
     End Function
 
     ''' <summary>
@@ -220,6 +225,7 @@ Public Class PurlinPlanGraphic
 
         ' This brush is only used for the label text.
         Dim b As New SolidBrush(Me._sectionColor)
+        Dim blackPen As New Pen(Color.Black, 20)
         Dim c As GraphicsContainer = g.BeginContainer
 
         ' Mod works on the Single rotation, so 0, 90, 180 and 270 draw without antialiasing and
@@ -246,6 +252,7 @@ Public Class PurlinPlanGraphic
             ' Play back the current graphics transfromation state 
             g.Transform = currentState
         End If
+        currentState.Dispose()
 
         Dim sectionPath As New GraphicsPath
 
@@ -260,16 +267,20 @@ Public Class PurlinPlanGraphic
             ' outline.
             Dim graySolidBrush As New SolidBrush(Me._sectionColor)
             g.FillPath(graySolidBrush, sectionPath)
+            graySolidBrush.Dispose()
             Dim graySolidPen As New Pen(Me._sectionColor, -1)
             g.DrawPath(graySolidPen, sectionPath)
+            graySolidPen.Dispose()
             '- Draw purlin sections that failed in red.
         ElseIf _sectionFailed AndAlso _selected = False Then
             ' Failed sections are drawn in red at alpha 150 of 255, so geometry underneath stays
             ' partly visible.
             Dim redSolidBrush As New SolidBrush(Color.FromArgb(150, 255, 0, 0))
             g.FillPath(redSolidBrush, sectionPath)
+            redSolidBrush.Dispose()
             Dim redSolidPen As New Pen(Color.FromArgb(150, 255, 0, 0), -1)
             g.DrawPath(redSolidPen, sectionPath)
+            redSolidPen.Dispose()
         Else
             ' Selected sections, and unselected ones caught by neither branch above, use the base
             ' class's fill and outline.
@@ -287,19 +298,19 @@ Public Class PurlinPlanGraphic
                 ' to (6800, 1800).
                 If Me.m_rotation <> 0 Then
                     '- If rotated draw a connection line at the end of the purlin.
-                    g.DrawLine(New Pen(Color.Black, 20), CInt(Me.m_position.X) + sectionLength_mm + 200, CInt(Me.m_position.Y) + 200, CInt(Me.m_position.X) + sectionLength_mm - 200, CInt(Me.m_position.Y) - 200)
+                    g.DrawLine(blackPen, CInt(Me.m_position.X) + sectionLength_mm + 200, CInt(Me.m_position.Y) + 200, CInt(Me.m_position.X) + sectionLength_mm - 200, CInt(Me.m_position.Y) - 200)
                     ' A sleeve adds a 600-long horizontal tick centred on the same point, offset
                     ' by +100 in Y.
                     If Me._sleevedToPreviousBayPurlin = True Then
                         '- If the previous purlin is sleeved to draw another connection line at the end of the purlin.
-                        g.DrawLine(New Pen(Color.Black, 20), CInt(Me.m_position.X) + sectionLength_mm - 300, CInt(Me.m_position.Y) + 100, CInt(Me.m_position.X) + sectionLength_mm + 300, CInt(Me.m_position.Y) + 100)
+                        g.DrawLine(blackPen, CInt(Me.m_position.X) + sectionLength_mm - 300, CInt(Me.m_position.Y) + 100, CInt(Me.m_position.X) + sectionLength_mm + 300, CInt(Me.m_position.Y) + 100)
                     End If
                 Else
                     '- If not rotated draw a connection line at the start of the purlin.
-                    g.DrawLine(New Pen(Color.Black, 20), CInt(Me.m_position.X) + 200, CInt(Me.m_position.Y) + 200, CInt(Me.m_position.X) - 200, CInt(Me.m_position.Y) - 200)
+                    g.DrawLine(blackPen, CInt(Me.m_position.X) + 200, CInt(Me.m_position.Y) + 200, CInt(Me.m_position.X) - 200, CInt(Me.m_position.Y) - 200)
                     If Me._sleevedToPreviousBayPurlin = True Then
                         '- If the previous purlin is sleeved to draw another connection line at the start of the purlin.
-                        g.DrawLine(New Pen(Color.Black, 20), CInt(Me.m_position.X) - 300, CInt(Me.m_position.Y) + 100, CInt(Me.m_position.X) + 300, CInt(Me.m_position.Y) + 100)
+                        g.DrawLine(blackPen, CInt(Me.m_position.X) - 300, CInt(Me.m_position.Y) + 100, CInt(Me.m_position.X) + 300, CInt(Me.m_position.Y) + 100)
                     End If
                 End If
             End If
@@ -314,21 +325,21 @@ Public Class PurlinPlanGraphic
                 ' Span type 1 gets only the end stays; any other span type also gets a pair either
                 ' side of the span A/B junction.
                 If _spantype = 1 Then
-                    g.DrawLine(New Pen(Color.Black, 20), x + 200, CInt(Me.m_position.Y) - 150, x + 500, CInt(Me.m_position.Y) - 150)
-                    g.DrawLine(New Pen(Color.Black, 20), x + sectionLength_mm - 500, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - 200, CInt(Me.m_position.Y) - 150)
+                    g.DrawLine(blackPen, x + 200, CInt(Me.m_position.Y) - 150, x + 500, CInt(Me.m_position.Y) - 150)
+                    g.DrawLine(blackPen, x + sectionLength_mm - 500, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - 200, CInt(Me.m_position.Y) - 150)
                 Else
-                    g.DrawLine(New Pen(Color.Black, 20), x + 200, CInt(Me.m_position.Y) - 150, x + 500, CInt(Me.m_position.Y) - 150)
-                    g.DrawLine(New Pen(Color.Black, 20), x + sectionLength_mm - 500, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - 200, CInt(Me.m_position.Y) - 150)
+                    g.DrawLine(blackPen, x + 200, CInt(Me.m_position.Y) - 150, x + 500, CInt(Me.m_position.Y) - 150)
+                    g.DrawLine(blackPen, x + sectionLength_mm - 500, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - 200, CInt(Me.m_position.Y) - 150)
                     ' The junction lies spanA from x when unrotated, and spanA back from the far
                     ' end when rotated. With length 7000, spanA 4000 and rotation, the junction is
                     ' at x + 3000, and its ticks run from x + 3200 to x + 3500 and from x + 2500
                     ' to x + 2800.
                     If Me.m_rotation = 0 Then
-                        g.DrawLine(New Pen(Color.Black, 20), x + CSng(Me._spanA) + 200, CInt(Me.m_position.Y) - 150, x + CSng(Me._spanA) + 500, CInt(Me.m_position.Y) - 150)
-                        g.DrawLine(New Pen(Color.Black, 20), x + CSng(Me._spanA) - 500, CInt(Me.m_position.Y) - 150, x + CSng(Me._spanA) - 200, CInt(Me.m_position.Y) - 150)
+                        g.DrawLine(blackPen, x + CSng(Me._spanA) + 200, CInt(Me.m_position.Y) - 150, x + CSng(Me._spanA) + 500, CInt(Me.m_position.Y) - 150)
+                        g.DrawLine(blackPen, x + CSng(Me._spanA) - 500, CInt(Me.m_position.Y) - 150, x + CSng(Me._spanA) - 200, CInt(Me.m_position.Y) - 150)
                     Else
-                        g.DrawLine(New Pen(Color.Black, 20), x + sectionLength_mm - CSng(Me._spanA) + 200, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - CSng(Me._spanA) + 500, CInt(Me.m_position.Y) - 150)
-                        g.DrawLine(New Pen(Color.Black, 20), x + sectionLength_mm - CSng(Me._spanA) - 500, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - CSng(Me._spanA) - 200, CInt(Me.m_position.Y) - 150)
+                        g.DrawLine(blackPen, x + sectionLength_mm - CSng(Me._spanA) + 200, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - CSng(Me._spanA) + 500, CInt(Me.m_position.Y) - 150)
+                        g.DrawLine(blackPen, x + sectionLength_mm - CSng(Me._spanA) - 500, CInt(Me.m_position.Y) - 150, x + sectionLength_mm - CSng(Me._spanA) - 200, CInt(Me.m_position.Y) - 150)
                     End If
                 End If
             End If
@@ -418,6 +429,7 @@ Public Class PurlinPlanGraphic
                         g.DrawLine(restraintLinePen, restrainLineX2, CInt(Me.m_position.Y), restrainLineX2, CInt(Me.m_position.Y) - CSng(Me._centresUpSlopeOnPlan_mm))
                 End Select
             End If
+            restraintLinePen.Dispose()
         End If
 
         '- Label and key
@@ -427,6 +439,7 @@ Public Class PurlinPlanGraphic
             ' IIf returns Object, hence ToString before concatenation; failed sections get "
             ' (failed)" appended to the key.
             g.DrawString(Me._multibeamSectionKey & IIf(Me._sectionFailed = True, " (failed)", "").ToString, associated_EnglishUnitsFont, b, x + 125, CInt(Me.m_position.Y) + 50)
+            associated_EnglishUnitsFont.Dispose()
         End If
 
 
@@ -434,26 +447,18 @@ Public Class PurlinPlanGraphic
         If _selected AndAlso Me._viewPurlinCoverZone Then
             ' The cover zone is filled only for the selected purlin, in red at alpha 25 of 255.
             Dim brush1 As New SolidBrush(Color.FromArgb(25, 255, 0, 0))
-            currentState = g.Transform
-
-            If Not Me.m_rotation = 0 Then
-                currentState.RotateAt(m_rotation, _
-            New PointF(CInt(Me.m_position.X), CInt(Me.m_position.Y)), _
-            Drawing2D.MatrixOrder.Append)
-                g.Transform = currentState
-                ' The matrix can be disposed once assigned, because g.Transform keeps its own
-                ' copy.
-                currentState.Dispose()
-            End If
             ' The cover polygon is filled without an outline, with its points drawn under the
-            ' transform set just above.
+            ' rotated transform set at the start of Draw.
             sectionPath = Me.CoverAreaPath
             g.FillPath(brush1, sectionPath)
+            brush1.Dispose()
         End If
 
         ' Ending the container restores the transform and smoothing mode the caller had before
         ' Draw.
         g.EndContainer(c)
+        b.Dispose()
+        blackPen.Dispose()
     End Sub
 
     ''' <summary>
