@@ -150,7 +150,7 @@ Public Class RailPlanGraphic
             g.Transform = currentState
         End If
 
-        Dim railPath As New GraphicsPath
+        Dim railPath As GraphicsPath
 
         ' Path is unrotated; the transform above supplies the rotation.
         railPath = Me.Path
@@ -166,6 +166,9 @@ Public Class RailPlanGraphic
 
         ' Close the graphics container
         g.EndContainer(c)
+
+        railPath.Dispose()
+        currentState.Dispose()
 
     End Sub
 
@@ -187,6 +190,7 @@ Public Class RailPlanGraphic
             translateMatrix = New Matrix
             translateMatrix.Translate(0, -rail.Height)
             .Transform(translateMatrix)
+            translateMatrix.Dispose()
         End With
         Return railPath
     End Function
