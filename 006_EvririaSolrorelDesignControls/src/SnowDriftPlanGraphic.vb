@@ -66,17 +66,18 @@ Public Class SnowDriftPlanGraphic
         Dim saveMatrix As Matrix
         saveMatrix = g.Transform
         If m_rotation <> 0 Then
-            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             ' The rotated copy must be written back because Graphics.Transform returns a copy. The
-            ' pivot m_position is taken after any transform already on g.
+            ' pivot m_position is taken before any transform already on g.
             g.Transform = saveMatrix
         End If
-        ' Create a new GraphicsPath object.
-        Dim graphicPath As New GraphicsPath
+        ' Declare the GraphicsPath object.
+        Dim graphicPath As GraphicsPath
         ' Get the graphics path.
         graphicPath = Path()
         ' Fill and draw the path.
         FillAndDrawPath(g, graphicPath)
+        graphicPath.Dispose()
         ' End the graphics container.
         g.EndContainer(gContainer)
     End Sub
