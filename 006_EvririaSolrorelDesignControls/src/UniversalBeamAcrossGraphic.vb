@@ -77,7 +77,7 @@ Public Class UniversalBeamAcrossGraphic
         ' Obtain the bounds of the path.
         ' Create a new matrix with no translate or scaling or rotating vertices. 
         Dim rotationMatrix As New System.Drawing.Drawing2D.Matrix
-        ' Applies the same rotation about m_position that Draw appends, but without any transform
+        ' Applies the same rotation about m_position that Draw applies, but without any transform
         ' already on a Graphics, so the bounds are in the shape's own coordinates. At zero
         ' rotation the unrotated bounds are returned. The path is newly built by Path, so
         ' transforming it affects nothing else.
@@ -104,7 +104,7 @@ Public Class UniversalBeamAcrossGraphic
         Dim saveMatrix As Matrix
         saveMatrix = g.Transform
         If m_rotation <> 0 Then
-            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = saveMatrix
         End If
 
