@@ -244,7 +244,7 @@ Public Class UniversalBeamPlanGraphic
            End If
 
            'Get the Path to draw
-           Dim shapePath As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath()
+           Dim shapePath As Drawing2D.GraphicsPath = Nothing
            shapePath = Me.Path
 
            'Fill Shape
@@ -282,6 +282,7 @@ Public Class UniversalBeamPlanGraphic
 		' (3000,0) and flange 150 give a rectangle 3000 long from y-75 to y+75.
 		translate.Translate(0, -(rect.Height / 2))
            shapePath.Transform(translate)
+           translate.Dispose()
 
 		Return shapePath
 	End Function
@@ -365,7 +366,7 @@ Public Class UniversalBeamElevationGraphic
 		End If
 
 		'Get the Path to draw
-		Dim shapePath As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath()
+		Dim shapePath As Drawing2D.GraphicsPath = Nothing
 		shapePath = Me.Path
 
 		'Fill Shape
@@ -377,6 +378,7 @@ Public Class UniversalBeamElevationGraphic
 
 		'Restore the previous state
 		g.EndContainer(container)
+		shapePath.Dispose()
 	End Sub
 
 	''' <summary>
