@@ -201,7 +201,7 @@ Public Class UniversalColumnAcrossGraphic
 		End If
 
 		'Get the Path to draw
-		Dim shapePath As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath()
+		Dim shapePath As Drawing2D.GraphicsPath
 		shapePath = Me.Path
 
 		'Fill Shape
@@ -213,6 +213,7 @@ Public Class UniversalColumnAcrossGraphic
 
 		'Restore the previous state
 		g.EndContainer(container)
+		shapePath.Dispose()
 	End Sub
 
 	''' <summary>
@@ -341,7 +342,7 @@ Public Class UniversalColumnAlongGraphic
 		End If
 
 		'Get the Path to draw
-		Dim shapePath As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath()
+		Dim shapePath As Drawing2D.GraphicsPath
 		shapePath = Me.Path
 
 		'Fill Shape
