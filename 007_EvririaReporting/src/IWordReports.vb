@@ -14,7 +14,7 @@ Public Interface IWordReports
     ''' or a file in the same structure
     '''<paramref name="cancel">Cancels the report</paramref>
     '''</summary>
-    Function GetPicture(ByVal pictureName As String, ByVal cancel As Boolean) As Image
+    Function GetPicture(ByVal pictureName As String, ByRef cancel As Boolean) As Image
 
     '''<summary>
     ''' Retrieves a word template from the database
