@@ -145,10 +145,7 @@ Public NotInheritable Class ReportOutput
         ' Printing happens only when the user confirms the dialog; Cancel leaves the report
         ' unprinted.
         If pdlg.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            Try
-                DirectCast(_report, System.Drawing.Printing.PrintDocument).Print()
-            Catch ex As Exception
-            End Try
+            DirectCast(_report, System.Drawing.Printing.PrintDocument).Print()
         End If
 
     End Sub
@@ -243,6 +240,10 @@ Public NotInheritable Class ReportOutput
                 _objword.ActiveDocument.Repaginate()
                 _objword.Visible = False
                 _objword.ActiveDocument.SaveAs(.FileName)
+                _objword = Nothing
+            Else
+                _objword.ActiveDocument.Close(False)
+                If _objword.Documents.Count = 0 Then _objword.Quit()
                 _objword = Nothing
             End If
         End With
@@ -508,6 +509,7 @@ Public NotInheritable Class ReportOutput
                                 End If
                             End With
                             .Cell(tableRow, Column).Range.Text = BookMarkValues(row, i)
+                            If row = 0 Then _objword.ActiveDocument.Bookmarks.Add(BookMarkNames(i), .Cell(tableRow, Column).Range)
                         End With
                     End With
                 End If

@@ -190,6 +190,12 @@ Namespace Global.Microsoft.Office.Interop.Word
             If Not Exists(CStr(Index)) Then Throw New COMException("The requested member of the collection does not exist.")
             Return New Bookmark(_document, CStr(Index))
         End Function
+
+        ''' <summary>Marks the start of the range under the name, in place of any bookmark of that name.</summary>
+        Public Function Add(ByVal Name As String, ByVal Range As Range) As Bookmark
+            _document.Marks(Name) = Range.Start
+            Return New Bookmark(_document, Name)
+        End Function
     End Class
 
     Public Class Bookmark
