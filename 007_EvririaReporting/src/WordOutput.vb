@@ -50,21 +50,26 @@ Partial Public Class WordOutput
     ''' </summary>
     Sub OutputToWordDocument(ByVal print As Boolean, ByVal showPrintDialog As Boolean)
         bStayOpen = True
-        OutputToWord()
+        If OutputToWord() = False Then Exit Sub
 
         Dim blnCancel As Boolean
         Dim dlg As Dialog
+        Dim strDestination As String
+        Dim exSave As Exception = Nothing
         On Error Resume Next
         With m_objword
+            strDestination = _objreports.GetDestinationLocation(m_strReport, blnCancel)
             If blnCancel = False Then
 
                 'Changed after problems were encountered when trying to print
                 'documents that had no printer set up in Windows.
+                Err.Clear()
                 If CSng(.Application.Version) >= 10 Then
-                    .ActiveDocument.SaveAs(_objreports.GetDestinationLocation(m_strReport, blnCancel))
+                    .ActiveDocument.SaveAs(strDestination)
                 Else
-                    .ActiveDocument.SaveAs2000(_objreports.GetDestinationLocation(m_strReport, blnCancel))
+                    .ActiveDocument.SaveAs2000(strDestination)
                 End If
+                If Err.Number <> 0 Then exSave = Err.GetException()
                 If print = True Then
                     If showPrintDialog = True Then
                         ' Use the Word Print dialog box to allow the
@@ -102,6 +107,7 @@ Partial Public Class WordOutput
             End If
         End With
         On Error GoTo 0
+        If exSave IsNot Nothing Then Throw exSave
         Exit Sub
     End Sub
 
@@ -111,6 +117,7 @@ Partial Public Class WordOutput
             ' GetObject with no path attaches to a running Word and throws when none is running.
             ' The Catch then starts a new instance and records that it did so.
             m_objword = GetObject(, "Word.Application")
+            blnCreated = False
         Catch e As Exception
             If m_objword Is Nothing Then
                 m_objword = New ApplicationClass
@@ -120,8 +127,8 @@ Partial Public Class WordOutput
         If m_objword Is Nothing Then
             Return False
         End If
-        ' Word stays hidden while the template is filled.
-        m_objword.Visible = False
+        ' A Word instance started here stays hidden while the template is filled.
+        If blnCreated = True Then m_objword.Visible = False
         ExecuteReport(m_strReport, blnCancelled)
         With m_objword
         End With
@@ -282,9 +289,9 @@ Partial Public Class WordOutput
         PopulateBookMark("DesignFileModified", DesignFileModified, False)
 
         ' Without a supplied time, the current local time is used as day, full month name and
-        ' four-digit year, then hh:mm:ss. Here hh is the 12-hour clock with no AM/PM marker.
+        ' four-digit year, then HH:mm:ss. Here HH is the 24-hour clock.
         If OutputDateAndTime = "" Then
-            OutputDateAndTime = Format(Now, "dd MMMM yyyy hh:mm:ss")
+            OutputDateAndTime = Format(Now, "dd MMMM yyyy HH:mm:ss")
         End If
         PopulateBookMark("OutputDateAndTime", OutputDateAndTime, False)
         PopulateBookMark("ClientName", ClientName, False)
