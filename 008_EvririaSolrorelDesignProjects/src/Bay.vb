@@ -1189,7 +1189,7 @@ Public Class Bay
             Loop
 
             ' Closing far-slope piece, ending at the ridge point at x2 if the bay ends before
-            ' x1HipPlanOffset, otherwise at (x1HipPlanOffset, y1HipPlanOffset).
+            ' x1HipPlanOffset, otherwise at (x1HipPlanOffset, width − y1HipPlanOffset).
             PortalFrameBaySupport = New BaySupport
             With PortalFrameBaySupport
                 .SupportType = BaySupport.SupportTypes.HipRaker
@@ -1202,7 +1202,7 @@ Public Class Bay
                     y1Jack_mm = y2Ridge_mm
                 Else
                     x1Jack_mm = x1HipPlanOffset_mm
-                    y1Jack_mm = y1HipPlanOffset_mm
+                    y1Jack_mm = _parentFrame.Width_mm - y1HipPlanOffset_mm
                 End If
                 .EndCoordinates_mm = New Point3DR(x1Jack_mm, _bayOrigin_mm.Y + y1Jack_mm, rafterSlopeBottom_mm + HipZIntersectFromY_mm(y1Jack_mm))
             End With
@@ -1313,8 +1313,6 @@ Public Class Bay
                     .ExcludeFrom = BaySupport.ExcludeFromTypes.FastrakTransfer Or BaySupport.ExcludeFromTypes.PlanView Or BaySupport.ExcludeFromTypes.AcrossView
                     .MemberID = ""
                 End If
-                .ExcludeFrom = BaySupport.ExcludeFromTypes.AcrossView
-                .MemberID = _baySupports.NextUniqueColumnID
                 .SectionName = westFaceColumnReference
                 .Orientation_Degrees = 270
             End With

@@ -38,15 +38,15 @@ Public Class BaySupports
   Public ReadOnly Property NextUniqueColumnID As String
     Get
       ' Columns are numbered on their own: the result is the highest column MemberID plus one. IDs
-      ' 1, 3 and 2 give "4", gaps are never refilled, and a bay with no columns gives "1". Every
-      ' column MemberID must convert with CInt or this throws.
+      ' 1, 3 and 2 give "4", gaps are never refilled, and a bay with no columns gives "1". The
+      ' empty MemberID of a column copy left out of the plan view and the transfer counts as 0.
       Dim nextID As Integer = 0
       Dim val As BaySupport
       For Each val In Me
         With val
           If .SupportType = BaySupport.SupportTypes.Column Then
-            If CInt(.MemberID) > nextID Then
-              nextID = CInt(.MemberID)
+            If Conversion.Val(.MemberID) > nextID Then
+              nextID = CInt(Conversion.Val(.MemberID))
             End If
           End If
         End With
