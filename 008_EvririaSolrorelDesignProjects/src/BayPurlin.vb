@@ -2438,6 +2438,7 @@ Public Class BayPurlin
 		Next
 
 		If positionFailed Then
+			_distanceFromType = originalDistanceFromType
 			' Put the purlin run back where it was
 			For Each bay As Bay In _parentBays
 				For Each bayPurlin As BayPurlin In bay.BayPurlins
@@ -2665,9 +2666,9 @@ Public Class BayPurlin
 			End If
 		End If
 
-		' A start below the left-hand apex Y is on the left-hand side. Only the apex and eaves
-		' on-slope references rewrite the distance; for any other reference distanceOnPlan_mm
-		' stays 0, so the stored distance becomes 0.
+		' A start below the left-hand apex Y is on the left-hand side. Only the apex, eaves and
+		' support start on-slope references rewrite the distance; for any other reference
+		' distanceOnPlan_mm stays 0, so the stored distance becomes 0.
 		If _startCoordinates_mm.Y < _leftHandApexY_mm Then
 			_bayPosition = BayPositions.LeftHand
 		Else
@@ -2687,6 +2688,13 @@ Public Class BayPurlin
 					distanceOnPlan_mm = _startCoordinates_mm.Y - _leftHandEavesY_mm
 				Else
 					distanceOnPlan_mm = _rightHandEavesY_mm - _startCoordinates_mm.Y
+				End If
+
+			Case DistanceFromTypes.SupportStartOnSlope
+				If _bayPosition = BayPositions.LeftHand Then
+					distanceOnPlan_mm = _startCoordinates_mm.Y - _spanABay.AlongLeftHandRafter.StartCoordinates_mm.Y
+				Else
+					distanceOnPlan_mm = _spanABay.AlongRightHandRafter.StartCoordinates_mm.Y - _startCoordinates_mm.Y
 				End If
 		End Select
 
