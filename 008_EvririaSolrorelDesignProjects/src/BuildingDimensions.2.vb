@@ -156,6 +156,8 @@ Public Class RoofTypeConverter
                     Return BuildingDimensions.RoofTypes.FlatWithParapets
                 Case "Flat Roof Sharp Eaves"
                     Return BuildingDimensions.RoofTypes.FlatWithSharpEaves
+                Case Else
+                    Return MyBase.ConvertFrom(context, culture, value)
             End Select
         Else
             ' Values that are not strings are handed to the base TypeConverter.
