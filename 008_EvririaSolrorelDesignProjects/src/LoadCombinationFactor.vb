@@ -154,12 +154,14 @@ Public Class LoadCombinationFactor
     End Sub
 
     Public Sub CancelEdit() Implements System.ComponentModel.IEditableObject.CancelEdit
-        _editing = False
-        _operator = _oldOperator
-        _loadFactorReference = _oldloadFactorReference
-        ' Restoring the capacity writes to the owning combination, so a cancelled edit also
-        ' undoes a capacity change made through this factor.
-        AssociatedCapacity = _oldAssociatedCapacity
+        If _editing Then
+            _editing = False
+            _operator = _oldOperator
+            _loadFactorReference = _oldloadFactorReference
+            ' Restoring the capacity writes to the owning combination, so a cancelled edit also
+            ' undoes a capacity change made through this factor.
+            AssociatedCapacity = _oldAssociatedCapacity
+        End If
 
         ' _isNew is cleared before RemoveMe is raised so that a repeated cancel cannot remove
         ' the row twice. The owning list subscribed to RemoveMe when the factor was inserted
@@ -171,8 +173,8 @@ Public Class LoadCombinationFactor
     End Sub
 
     Public Sub [EndEdit]() Implements System.ComponentModel.IEditableObject.EndEdit
-        ' Commits by dropping the editing and new-row flags; after this, a CancelEdit restores
-        ' the snapshot but no longer removes the factor.
+        ' Commits by dropping the editing and new-row flags; after this, a CancelEdit neither
+        ' restores the snapshot nor removes the factor.
         _editing = False
         _isNew = False
 
