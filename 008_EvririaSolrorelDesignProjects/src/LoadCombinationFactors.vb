@@ -136,7 +136,7 @@ Public Class LoadCombinationFactors
         ' ItemAdded.
         Dim lcf As New LoadCombinationFactor(Me)
         List.Add(lcf)
-
+        Return lcf
     End Function
 
     ''' <summary>
