@@ -185,7 +185,7 @@ Public Class LoadCombinations
         ' raises ItemAdded for the grid.
         Dim lc As New LoadCombination(Me)
         List.Add(lc)
-
+        Return lc
     End Function
 
     ''' <summary>
