@@ -411,6 +411,7 @@ Public NotInheritable Class Project
 			' FileShare.Read lets other readers open the file while it is deserialized, but blocks
 			' writers.
 			Dim fs As New FileStream(projectPath, FileMode.Open, FileAccess.Read, FileShare.Read)
+			Try
 
 			RaiseEvent LoadStatusUpdate("Loading project", 25)
 
@@ -466,7 +467,9 @@ Public NotInheritable Class Project
 
 			RaiseEvent LoadStatusUpdate("Loading project", 75)
 
-			fs.Close()
+			Finally
+				fs.Close()
+			End Try
 			' Set after deserialization so that the path stored inside the XML is replaced by the
 			' path the file was read from.
 			_sharedInstance.ProjectPath = projectPath
@@ -489,6 +492,7 @@ Public NotInheritable Class Project
 		Me.ProjectPath = projectPath
 
 		Dim fs As New FileStream(projectPath, FileMode.Create, FileAccess.Write, FileShare.None)
+		Try
 
 		RaiseEvent SaveStatusUpdate("Saving project", 25)
 
@@ -504,7 +508,9 @@ Public NotInheritable Class Project
 
 		RaiseEvent SaveStatusUpdate("Saving project", 75)
 
-		fs.Close()
+		Finally
+			fs.Close()
+		End Try
 
 		RaiseEvent SaveStatusUpdate("Project save complete", 100)
 	End Sub
@@ -521,9 +527,10 @@ Public NotInheritable Class Project
 		destinationProperties = System.ComponentModel.TypeDescriptor.GetProperties(destinationObject)
 
 		For x As Integer = 0 To originalProperties.Count - 1
-			destinationProperties(x).SetValue(destinationObject, Nothing)
 			If destinationProperties(x).Name = originalProperties(x).Name Then
 				destinationProperties(x).SetValue(destinationObject, originalProperties(x).GetValue(Me))
+			Else
+				destinationProperties(x).SetValue(destinationObject, Nothing)
 			End If
 		Next
 	End Sub
