@@ -52,8 +52,12 @@ Public Class Projects
             Dim fs As New FileStream(projectsPath, FileMode.Open, FileAccess.Read, FileShare.Read)
 
             Dim x As New XmlSerializer(GetType(Projects))
-            Dim newProjs As Projects = x.Deserialize(fs)
-            fs.Close()
+            Dim newProjs As Projects
+            Try
+                newProjs = x.Deserialize(fs)
+            Finally
+                fs.Close()
+            End Try
 
             ' Each insert goes to the top, so saved order A, B, C loads as C, B, A.
             For Each newProj As ProjectHeader In newProjs
