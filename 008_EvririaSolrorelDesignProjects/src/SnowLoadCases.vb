@@ -385,7 +385,7 @@ Public Class DriftOriginConverter
                 ' Produces exactly the layout that ConvertFrom parses, so values shown in an
                 ' editor can be edited and read back.
                 Return String.Format("x:{0}, y:{1}", p.X, p.Y)
-            ElseIf value Is GetType(System.String) Then
+            ElseIf TypeOf value Is String Then
                 Return value
             End If
         Else
@@ -547,7 +547,7 @@ Public Class DriftTypeConverter
                     Case SnowLoadCase.DriftTypes.DriftAcrossBuilding
                         Return "Drift Across Building"
                 End Select
-            ElseIf value Is GetType(System.String) Then
+            ElseIf TypeOf value Is String Then
                 Return value
             End If
         Else
