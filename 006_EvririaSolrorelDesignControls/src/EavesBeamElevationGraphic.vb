@@ -80,10 +80,10 @@ Public Class EavesBeamElevationGraphic
         Dim t As Matrix
         t = g.Transform
         If Me.m_rotation <> 0 Then
-            ' The rotation turns about the graphic's position and is appended after any transform
+            ' The rotation turns about the graphic's position and is prepended to any transform
             ' already on the Graphics, and the changed matrix is assigned back so that it takes
             ' effect; a rotation of zero skips this step.
-            t.RotateAt(Me.m_rotation, New PointF(CSng(Me.m_position.X), CSng(Me.m_position.Y)), MatrixOrder.Append)
+            t.RotateAt(Me.m_rotation, New PointF(CSng(Me.m_position.X), CSng(Me.m_position.Y)), MatrixOrder.Prepend)
             g.Transform = t
         End If
 

@@ -39,7 +39,7 @@ Public Class EavesBeamPlanGraphic
         g.SmoothingMode = SmoothingMode.HighQuality
         Dim t As Matrix = g.Transform
         If Me.m_rotation <> 0 Then
-            t.RotateAt(Me.m_rotation, New PointF(CSng(Me.m_position.X), CSng(Me.m_position.Y)), MatrixOrder.Append)
+            t.RotateAt(Me.m_rotation, New PointF(CSng(Me.m_position.X), CSng(Me.m_position.Y)), MatrixOrder.Prepend)
             g.Transform = t
         End If
         Me.FillAndDrawPath(g, Me.Path)

@@ -98,9 +98,9 @@ Public Class PolygonGraphic
 
         ' Rotate about shape center and add to the Graphics object's transform.
         If (m_rotation <> 0) Then
-            ' The pivot is m_position, and Append places the rotation after the caller's
+            ' The pivot is m_position, and Prepend places the rotation before the caller's
             ' transform; a rotation of 0 skips this step.
-            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = matrix
             matrix.Dispose()
         End If
@@ -208,7 +208,7 @@ Public Class EllipseGraphic
         If (m_rotation <> 0) Then
             ' Rotates about m_position, the top-left corner of the bounding rectangle, not its
             ' middle.
-            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = matrix
         End If
 
@@ -479,7 +479,7 @@ Public Class LineGraphic
 
         ' Rotate about shape center and add to the Graphics object's transform.
         If (m_rotation <> 0) Then
-            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = matrix
         End If
 
@@ -629,7 +629,7 @@ Public Class TextGraphic
         ' Rotate about shape center
         If (m_rotation <> 0) Then
             ' Rotates about m_position, which is also where the text starts.
-            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = matrix
         End If
 
@@ -746,7 +746,7 @@ Public Class RectangleGraphic
 
         ' Rotate about shape center and add to the Graphics object's transform.
         If (m_rotation <> 0) Then
-            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = matrix
         End If
 
@@ -891,7 +891,7 @@ Public Class TableGraphic
 
         ' Rotate about shape center and add to the Graphics object's transform.
         If (m_rotation <> 0) Then
-            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            matrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = matrix
         End If
 

@@ -167,10 +167,10 @@ Public Class MultichannelGraphic
         ' once it is written back two lines below.
         saveMatrix = g.Transform
         If m_rotation <> 0 Then
-            ' The rotation is appended after whatever transform is already on g, so the pivot
-            ' m_position is taken in that transform's output space. Positive angles turn clockwise
+            ' The rotation is prepended to whatever transform is already on g, so the pivot
+            ' m_position is taken in the shape's own coordinates. Positive angles turn clockwise
             ' on screen because Y points down.
-            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = saveMatrix
         End If
         ' Declare the GraphicsPath object.

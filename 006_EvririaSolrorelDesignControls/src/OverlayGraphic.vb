@@ -46,7 +46,7 @@ Public Class OverlayGraphic
         Dim saveMatrix As Matrix
         saveMatrix = g.Transform
         If m_rotation <> 0 Then
-            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            saveMatrix.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = saveMatrix
         End If
         saveMatrix.Dispose()

@@ -172,9 +172,9 @@ Public Class PurlinElevationGraphic
         ' changed matrix is assigned back to g.Transform.
         Dim m As Matrix = g.Transform
         If Not (m_rotation = 0) Then
-            ' MatrixOrder.Append applies the rotation after the transform already set on the
+            ' MatrixOrder.Prepend applies the rotation before the transform already set on the
             ' Graphics.
-            m.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Append)
+            m.RotateAt(m_rotation, New PointF(m_position.X, m_position.Y), MatrixOrder.Prepend)
             g.Transform = m
         End If
 

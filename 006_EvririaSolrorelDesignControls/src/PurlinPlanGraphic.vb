@@ -242,12 +242,12 @@ Public Class PurlinPlanGraphic
         ' Rotate the transformation about this graphics' position
         If Not Me.m_rotation = 0 Then
             ' g.Transform hands back a copy, so the rotated matrix has to be assigned back to take
-            ' effect. The rotation is appended so it applies after any existing view transform,
+            ' effect. The rotation is prepended so it applies before any existing view transform,
             ' about the same rounded position Path uses as its corner.
             currentState.RotateAt(m_rotation, _
                                 New PointF(CInt(Me.m_position.X), _
                                            CInt(Me.m_position.Y)), _
-                                Drawing2D.MatrixOrder.Append)
+                                Drawing2D.MatrixOrder.Prepend)
 
             ' Play back the current graphics transfromation state 
             g.Transform = currentState

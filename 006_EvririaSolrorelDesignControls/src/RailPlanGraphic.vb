@@ -144,7 +144,7 @@ Public Class RailPlanGraphic
             currentState.RotateAt(m_rotation, _
                                 New PointF(CInt(Me.m_position.X), _
                                            CInt(Me.m_position.Y)), _
-                                Drawing2D.MatrixOrder.Append)
+                                Drawing2D.MatrixOrder.Prepend)
 
             ' Play back the current graphics transfromation state 
             g.Transform = currentState

@@ -238,8 +238,8 @@ Public Class UniversalBeamPlanGraphic
            Dim matrix As Drawing2D.Matrix = g.Transform
            If m_rotation <> 0.0F Then
                ' g.Transform returns a copy, so the rotation takes effect only once the copy is
-               ' assigned back. Append applies it after any transform already on g.
-               matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Append)
+               ' assigned back. Prepend applies it before any transform already on g.
+               matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Prepend)
                g.Transform = matrix
            End If
 
@@ -361,7 +361,7 @@ Public Class UniversalBeamElevationGraphic
 		'Set Transformation Matrix
 		Dim matrix As Drawing2D.Matrix = g.Transform
 		If m_rotation <> 0.0F Then
-			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Append)
+			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Prepend)
 			g.Transform = matrix
 		End If
 

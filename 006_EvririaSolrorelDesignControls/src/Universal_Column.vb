@@ -195,8 +195,8 @@ Public Class UniversalColumnAcrossGraphic
 		Dim matrix As Drawing2D.Matrix = g.Transform
 		If m_rotation <> 0.0F Then
 			' g.Transform is a copy, so the rotation applies only once it is assigned back.
-			' Append puts it after g's existing transform, about the current position.
-			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Append)
+			' Prepend puts it before g's existing transform, about the current position.
+			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Prepend)
 			g.Transform = matrix
 		End If
 
@@ -337,7 +337,7 @@ Public Class UniversalColumnAlongGraphic
 		'Set Transformation Matrix
 		Dim matrix As Drawing2D.Matrix = g.Transform
 		If m_rotation <> 0.0F Then
-			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Append)
+			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Prepend)
 			g.Transform = matrix
 		End If
 
@@ -451,7 +451,7 @@ Public Class UniversalColumnPlanGraphic
 		g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 		Dim matrix As Drawing2D.Matrix = g.Transform
 		If m_rotation <> 0.0F Then
-			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Append)
+			matrix.RotateAt(m_rotation, New PointF(CSng(m_position.X), CSng(m_position.Y)), Drawing2D.MatrixOrder.Prepend)
 			g.Transform = matrix
 		End If
 		Me.FillAndDrawPath(g, Me.Path)
