@@ -122,6 +122,15 @@ Public Class PortalTransferTests
     End Sub
 
     <Fact>
+    Public Sub ASiteWithAnEmptyListOfBuildingGapsImports()
+        Dim withoutGaps As String = Path.Combine(Path.GetTempPath(), "fastrak-test-" & Guid.NewGuid().ToString("N") & ".xml")
+        File.WriteAllText(withoutGaps, File.ReadAllText(SourcePath).Replace("<SiteGroundLevels /></Site>", "<SiteGroundLevels /><BuildingGaps /></Site>"))
+        Dim transfer As New PortalTransfer()
+        Assert.True(transfer.Import(withoutGaps, SchemaPath))
+        File.Delete(withoutGaps)
+    End Sub
+
+    <Fact>
     Public Sub PurlinSettingsAreRequestedWithDefaultsFromTheApplicationSettings()
         ApplicationSettings.SharedInstance("DeflectionLimit_Downward", "180").Value = "200"
         ApplicationSettings.SharedInstance("DeflectionLimit_Upward", "150").Value = "125"

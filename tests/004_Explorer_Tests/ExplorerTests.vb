@@ -49,8 +49,9 @@ Public Class ExplorerTests
 
     ''' <summary>
     ''' Import asks for the imported purlin settings, builds the project from the exchange file and
-    ''' lists the file; Export writes the project back over the file it came from. A missing file
-    ''' is reported and imports nothing.
+    ''' lists the file; Export writes the project back over the file it came from. An import whose
+    ''' purlin settings are cancelled keeps the open project, and a missing file is reported and
+    ''' imports nothing.
     ''' </summary>
     <Fact>
     Public Sub ImportAndExportThePortalFrameExchangeFile()
@@ -74,6 +75,10 @@ Public Class ExplorerTests
         File.Delete(exportPath)
         Command(explorer, "ExportProject", exportPath)
         Assert.Contains("<JobNumber>J100</JobNumber>", File.ReadAllText(exportPath))
+        Assert.Equal(exportPath, Project.SharedInstance.PortalTransferPath)
+
+        WhenShown(Of ImportedPurlinSettings)(Sub(dialog) Press(dialog, "btnCancel"))
+        Command(explorer, "ImportProject", transferPath)
         Assert.Equal(exportPath, Project.SharedInstance.PortalTransferPath)
 
         Dim message As String = Nothing

@@ -51,4 +51,13 @@ Public Class GeometryTests
         Assert.True(jackRafters > 0)
         Assert.Equal(frame.Width_mm / 2, frame.HippedRoofSlopeDistanceAcrossOnPlan_mm, 1)
     End Sub
+
+    <Fact>
+    Public Sub AHippedFrameBeforeTheLastKeepsTheCopiesOfItsEndColumnsOutOfThePlanAndTheTransfer()
+        Dim prj As Project = NewProject(BuildingDimensions.RoofTypes.Hipped, 2, 5, 4)
+        Dim bays As Bays = prj.BuildingDimensions.BuildingDimensionsFrames(0).BuildingBays.AcrossTheBuildingBays
+        Dim copies As BaySupport() = bays(bays.Count - 1).BaySupports.Cast(Of BaySupport)().Where(Function(s) s.SupportType = BaySupport.SupportTypes.Column AndAlso s.MemberID = "").ToArray()
+        Assert.Equal(2, copies.Length)
+        Assert.All(copies, Sub(s) Assert.Equal(BaySupport.ExcludeFromTypes.PlanView, s.ExcludeFrom And BaySupport.ExcludeFromTypes.PlanView))
+    End Sub
 End Class
