@@ -198,8 +198,8 @@ Public Module ThemeControlPaint
             ByRef pBoundingRect As RECT, ByRef pExtentRect As RECT) As Integer
     End Function
     <DllImport("uxtheme.dll", _
-             CharSet:=CharSet.Unicode, EntryPoint:="DrawThemeEdge")> _
-    Public Function DrawThemeBackground(ByVal hTheme As IntPtr, ByVal hDC As IntPtr, _
+             CharSet:=CharSet.Unicode)> _
+    Public Function DrawThemeEdge(ByVal hTheme As IntPtr, ByVal hDC As IntPtr, _
             ByVal iPartId As Integer, ByVal iStateId As Integer, _
             ByRef pDestRect As RECT, ByVal uEdge As Integer, _
             ByVal uFlags As Integer, ByRef pContentRect As RECT) As Integer
