@@ -265,7 +265,7 @@ Public Class DataGridNumericTextBoxColumn
         ElseIf (_numerictextbox.Numeric) Then
             cellValue = CDbl(rawValue)
         Else
-            cellValue = CStr(GetColumnValueAtRow(source, rowNum))
+            cellValue = CStr(rawValue)
         End If
 
         Dim rect As Rectangle
