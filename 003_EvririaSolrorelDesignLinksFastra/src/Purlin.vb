@@ -605,7 +605,7 @@ Public Class Purlin
         temp = distanceVertical
         ' Plan length along the angled support: the Y run divided by the sine of its plan
         ' angle.
-        height = If(startSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(startSupportCoordinates_mm.AbsXYSlope_radiansR))
+        height = PlanLengthAlongSupport(temp, startSupportCoordinates_mm.AbsXYSlope_radiansR)
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -649,7 +649,7 @@ Public Class Purlin
         purlinEndCoordinates_mm.Z = endSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        height = If(endSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(endSupportCoordinates_mm.AbsXYSlope_radiansR))
+        height = PlanLengthAlongSupport(temp, endSupportCoordinates_mm.AbsXYSlope_radiansR)
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -812,7 +812,7 @@ Public Class Purlin
         purlinStartCoordinates_mm.Z = startSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        height = If(startSupportCoordinates_mm.AbsYXSlope_radiansR = 0, temp, temp / Math.Sin(startSupportCoordinates_mm.AbsYXSlope_radiansR))
+        height = PlanLengthAlongSupport(temp, startSupportCoordinates_mm.AbsYXSlope_radiansR)
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -851,7 +851,7 @@ Public Class Purlin
         purlinEndCoordinates_mm.Z = endSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        height = If(endSupportCoordinates_mm.AbsYXSlope_radiansR = 0, temp, temp / Math.Sin(endSupportCoordinates_mm.AbsYXSlope_radiansR))
+        height = PlanLengthAlongSupport(temp, endSupportCoordinates_mm.AbsYXSlope_radiansR)
         distanceHorizontal = height
 
         temp = sin * distanceSlope
@@ -1012,7 +1012,7 @@ Public Class Purlin
         temp = distanceVertical
         ' The plan length along the angled support is the Y run divided by the sine of its
         ' plan angle.
-        distanceSlope = If(startSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(startSupportCoordinates_mm.AbsXYSlope_radiansR))
+        distanceSlope = PlanLengthAlongSupport(temp, startSupportCoordinates_mm.AbsXYSlope_radiansR)
         distanceHorizontal = distanceSlope
 
         temp = sin * normalDistanceAlongSupportOnSlope_mm
@@ -1055,7 +1055,7 @@ Public Class Purlin
         purlinEndCoordinates_mm.Z = endSupportCoordinates_mm.StartPoint.Z + temp + sheetingOffsetHeight_mm
 
         temp = distanceVertical
-        distanceSlope = If(endSupportCoordinates_mm.AbsXYSlope_radiansR = 0, temp, temp / Math.Sin(endSupportCoordinates_mm.AbsXYSlope_radiansR))
+        distanceSlope = PlanLengthAlongSupport(temp, endSupportCoordinates_mm.AbsXYSlope_radiansR)
         distanceHorizontal = distanceSlope
 
         temp = sin * normalDistanceAlongSupportOnSlope_mm
@@ -1063,5 +1063,15 @@ Public Class Purlin
         distanceAlongEndSupportOnSlope_mm = Math.Sqrt((distanceHorizontal ^ 2) + (temp ^ 2))
 
     End Sub
+
+    ''' <summary>
+    ''' The plan length along a support for a run across it: the run divided by the sine of the
+    ''' support's plan angle. A plan angle of 0 is the support taken to run straight along the
+    ''' axis of the run, so the length is the run itself.
+    ''' </summary>
+    Private Shared Function PlanLengthAlongSupport(ByVal run_mm As Double, ByVal planAngle_radians As Double) As Double
+        If planAngle_radians = 0 Then Return run_mm
+        Return run_mm / Math.Sin(planAngle_radians)
+    End Function
 
 End Class
