@@ -277,6 +277,7 @@ Public Class DataGridNumericTextBoxColumn
         Else
             formatText = "{0}"
         End If
+        Dim cellText As String = String.Format(formatText, cellValue)
         rect = bounds
         textBrush = foreBrush
 
@@ -298,7 +299,7 @@ Public Class DataGridNumericTextBoxColumn
 
         ' The width is measured on the formatted string, which is what gets
         ' drawn.
-        textSize = g.MeasureString(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font)
+        textSize = g.MeasureString(cellText, Me.DataGridTableStyle.DataGrid.Font)
         If Me.Alignment = HorizontalAlignment.Right Then
             Dim regions() As Region
             ' The text rectangle sits flush against the cell's right edge: a cell from X 0 to 100
@@ -306,15 +307,15 @@ Public Class DataGridNumericTextBoxColumn
             ' would start left of X, so the whole cell is used instead.
             Dim textRect As RectangleF = RectangleF.FromLTRB((rect.X + rect.Width) - textSize.Width, rect.Y, rect.Right, rect.Bottom)
             Dim cellRect As RectangleF = RectangleF.FromLTRB(rect.X, rect.Y, rect.Right, rect.Bottom)
-            regions = g.MeasureCharacterRanges(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font, textRect, New StringFormat(StringFormatFlags.NoWrap))
+            regions = g.MeasureCharacterRanges(cellText, Me.DataGridTableStyle.DataGrid.Font, textRect, New StringFormat(StringFormatFlags.NoWrap))
             If textRect.X < cellRect.X Then
-                g.DrawString(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font, textBrush, cellRect, New StringFormat(StringFormatFlags.FitBlackBox Or StringFormatFlags.NoWrap))
+                g.DrawString(cellText, Me.DataGridTableStyle.DataGrid.Font, textBrush, cellRect, New StringFormat(StringFormatFlags.FitBlackBox Or StringFormatFlags.NoWrap))
             Else
-                g.DrawString(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font, textBrush, textRect, New StringFormat(StringFormatFlags.FitBlackBox Or StringFormatFlags.NoWrap))
+                g.DrawString(cellText, Me.DataGridTableStyle.DataGrid.Font, textBrush, textRect, New StringFormat(StringFormatFlags.FitBlackBox Or StringFormatFlags.NoWrap))
             End If
         Else
             ' Any other alignment draws from the cell's left edge.
-            g.DrawString(String.Format(formatText, cellValue), Me.DataGridTableStyle.DataGrid.Font, textBrush, RectangleF.FromLTRB(rect.X, rect.Y, rect.Right, rect.Bottom))
+            g.DrawString(cellText, Me.DataGridTableStyle.DataGrid.Font, textBrush, RectangleF.FromLTRB(rect.X, rect.Y, rect.Right, rect.Bottom))
         End If
 
         ' Only the brush created for the selected row is disposed; the brushes passed in belong to
