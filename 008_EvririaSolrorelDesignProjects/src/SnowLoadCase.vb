@@ -203,6 +203,15 @@ Public Class SnowLoadCase
         End Get
     End Property
     ''' <summary>
+    ''' Fall of the second drift's load per metre from its peak.
+    ''' </summary>
+    Public ReadOnly Property Drift2_UnfactoredSnowDriftLoadGradient() As Double
+        Get
+            If DriftLength_Ls2_m <= 0 Then Return 0
+            Return DriftLoad_Sd2_kNm2 / DriftLength_Ls2_m
+        End Get
+    End Property
+    ''' <summary>
     ''' A drift lies along the whole obstruction: the building length for a drift across the
     ''' building, the building width for one along it.
     ''' </summary>

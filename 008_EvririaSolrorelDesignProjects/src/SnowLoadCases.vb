@@ -300,8 +300,8 @@ Public Class SnowLoadCases
                             distanceBetweenDriftPolygonEdgeAndPurlinCoverEdge_mm = driftPolygonLeftHandTopOrRightHandBottom - rightHandDriftRectangle.Top
                         End If
 
-                        driftUnfactoredSnowLoadPurlinLeftEdge = loadCase.DriftLoad_Sd1_kNm2 - (distanceBetweenDriftPolygonEdgeAndBuildingCoverEdge_mm / 1000) * loadCase.Drift1_UnfactoredSnowDriftLoadGradient
-                        driftUnfactoredSnowLoadPurlinRightEdge = loadCase.DriftLoad_Sd1_kNm2 - (distanceBetweenDriftPolygonEdgeAndPurlinCoverEdge_mm / 1000) * loadCase.Drift1_UnfactoredSnowDriftLoadGradient
+                        driftUnfactoredSnowLoadPurlinLeftEdge = loadCase.DriftLoad_Sd2_kNm2 - (distanceBetweenDriftPolygonEdgeAndBuildingCoverEdge_mm / 1000) * loadCase.Drift2_UnfactoredSnowDriftLoadGradient
+                        driftUnfactoredSnowLoadPurlinRightEdge = loadCase.DriftLoad_Sd2_kNm2 - (distanceBetweenDriftPolygonEdgeAndPurlinCoverEdge_mm / 1000) * loadCase.Drift2_UnfactoredSnowDriftLoadGradient
                         driftUnfactoredSnowLoadPurlin = (driftUnfactoredSnowLoadPurlinLeftEdge + driftUnfactoredSnowLoadPurlinRightEdge) / 2
 
                         ' Keeps the larger of this candidate and the running maximum. Ties leave
