@@ -2257,8 +2257,7 @@ Public Class MultibeamSection
 		If ls_m >= spanX_m + spanY_m Then
 			' Drift covers both spans. areaX and areaY combine fsinArea terms, cgX and cgY are
 			' their centroids from fsinCG, and momentCorrection sums area × lever arm over
-			' both spans. When ls_m is below spanX_m neither span Y branch runs, and the Y
-			' ratio comes out 0.
+			' both spans.
 			Dim areaX As Double = fsinArea(1, totalLoad_kNm, spanX_m, 0) + fsinArea(6, driftLoad_kN, spanX_m, ls_m) + fsinArea(8, driftLoad_kN, spanX_m, ls_m)
 			Dim areaY As Double
 			Dim cgX As Double = (fsinArea(1, totalLoad_kNm, spanX_m, 0) * fsinCG(1, spanX_m, 0, 0) + fsinArea(6, driftLoad_kN, spanX_m, ls_m) * fsinCG(6, spanX_m, 0, 0) + fsinArea(8, driftLoad_kN, spanX_m, ls_m) * fsinCG(8, spanX_m, 0, 0)) / areaX
@@ -2291,6 +2290,14 @@ Public Class MultibeamSection
 				spanYMoment_kNm = rc_kN * (spanY_m - position_m) - totalLoad_kNm * (spanY_m - position_m) ^ 2 / 2
 				spanMoment_kNm = spanYMoment_kNm - ms_kNm * (spanY_m - position_m) / spanY_m
 			End If
+		ElseIf ls_m < spanX_m Then
+			' Drift ends inside span X: span Y carries the uniform load alone, and the drift
+			' reaches it only through the support moment, by fsinArea(5), the drift shape that
+			' ends short of its span.
+			rc_kN = totalLoad_kNm * spanY_m / 2 - totalLoad_kNm * spanY_m / 8 - 6 / (4 * spanY_m * spanY_m) * (fsinArea(5, driftLoad_kN, spanX_m, ls_m) * fsinCG(5, spanX_m, driftLoad_kN, ls_m) / spanX_m)
+			position_m = Solve_Skii(totalLoad_kNm, driftLoad_kN, spanY_m, ls_m, rc_kN, ms_kNm)
+			spanYMoment_kNm = rc_kN * (spanY_m - position_m) - totalLoad_kNm * (spanY_m - position_m) ^ 2 / 2
+			spanMoment_kNm = spanYMoment_kNm - ms_kNm * (spanY_m - position_m) / spanY_m
 		End If
 
 		' Ratio
@@ -2414,9 +2421,8 @@ Public Class MultibeamSection
 				positionY_m = (rc_kN - driftReaction_kN) / y2t
 				yrc_ = rc_kN * positionY_m - driftReaction_kN * (positionY_m - (ls_m - spanY_m) / 3) - y2t * positionY_m ^ 2 / 2
 			End If
-		ElseIf ls_m < spanY_m Then
-			' Drift shorter than span Y: uniform load only, w·L²/8. An ls_m exactly equal to
-			' spanY_m matches no branch and leaves yrc_ at 0.
+		ElseIf ls_m <= spanY_m Then
+			' Drift no longer than span Y: uniform load only, w·L²/8.
 			yrc_ = y2t * spanY_m * spanY_m / 8
 		End If
 
@@ -2832,8 +2838,7 @@ Public Class MultibeamSection
 				capacity_kNm = (intMs_kNm + intMy_kNm) * ((internalMultibeamSection.Download_AdjustmentFactor + 1) / 2)
 			End If
 			' intMy_kNm is overwritten with the capacity so that the final ratio divides by
-			' it. For ls_m from spanY_m up to spanX_m no branch runs, so the ratio uses the
-			' plain moment and spanYMoment_kNm stays 0.
+			' it.
 			intMy_kNm = capacity_kNm
 		ElseIf spanX_m <= ls_m And ls_m < spanX_m + spanY_m Then
 			Dim rc_kN As Double = spanYLoad_kNm * spanY_m / 2 + 2 * spanYDrift_kN / ls_m * (1 - spanY_m / ls_m) * (ls_m - spanY_m) / 2 * (1 - (ls_m - spanY_m) / (3 * spanY_m))
@@ -2860,7 +2865,7 @@ Public Class MultibeamSection
 				End If
 				intMy_kNm = capacity_kNm
 			End If
-		ElseIf ls_m < spanY_m Then
+		ElseIf ls_m < spanX_m Then
 			spanYMoment_kNm = spanYLoad_kNm * spanY_m * spanY_m / 8
 			If isSingleSpan Then
 				capacity_kNm = intMs_kNm + intMy_kNm

@@ -65,4 +65,29 @@ Public Class SectionsTests
         Assert.InRange(ratio, 0.0, 1.0)
     End Sub
 
+    ''' <summary>
+    ''' A snow drift along the bay that ends short of span Y still leaves span Y its uniform load
+    ''' to check, much as a slightly longer drift does: for two equal 6 m spans, where the drift
+    ''' reaches span Y only through the support moment; for single spans, a drift exactly as long
+    ''' as span Y; for a continuous run, a 6 m span X and a 5 m span Y.
+    ''' </summary>
+    <Fact>
+    Public Sub ASnowDriftEndingShortOfSpanYStillLeavesSpanYLoaded()
+        Dim section As MultibeamSection = _loaded.MultibeamSections("P265/220")
+        Dim spanX, spanYShort, spanYLonger As Double
+        section.CalculateAppliedCapacity_SnowDriftAlong_DoubleSpan(1.5, 5.99, 5990, 6, 6000, 6, 6000, 6, 6000, 1.8, 0.98, 0.2, 0.1, 1.4, 1.4, 1.05, spanX, spanYShort)
+        section.CalculateAppliedCapacity_SnowDriftAlong_DoubleSpan(1.5, 6, 6000, 6, 6000, 6, 6000, 6, 6000, 1.8, 0.98, 0.2, 0.1, 1.4, 1.4, 1.05, spanX, spanYLonger)
+        Assert.True(spanYLonger > 0)
+        Assert.Equal(spanYLonger, spanYShort, 3)
+
+        section.CalculateAppliedCapacity_SnowDriftAlong_SingleSpan(1.5, 6, 6000, 6, 6, 1.8, 0.98, 0.2, 0.1, 1.4, 1.4, 1.05, spanX, spanYShort)
+        section.CalculateAppliedCapacity_SnowDriftAlong_SingleSpan(1.5, 5.99, 6000, 6, 6, 1.8, 0.98, 0.2, 0.1, 1.4, 1.4, 1.05, spanX, spanYLonger)
+        Assert.True(spanYLonger > 0)
+        Assert.Equal(spanYLonger, spanYShort, 3)
+
+        section.CalculateAppliedCapacity_SnowDriftAlong_Continuous(False, 3, section, section, 1.5, 4.9, 6, 6000, 6, 5, 1.8, 0.98, 0.2, 0.1, 1.4, 1.4, 1.05, spanX, spanYLonger)
+        section.CalculateAppliedCapacity_SnowDriftAlong_Continuous(False, 3, section, section, 1.5, 5.5, 6, 6000, 6, 5, 1.8, 0.98, 0.2, 0.1, 1.4, 1.4, 1.05, spanX, spanYShort)
+        Assert.True(spanYLonger > 0)
+        Assert.Equal(spanYLonger, spanYShort, 3)
+    End Sub
 End Class
