@@ -858,12 +858,11 @@ Public Class ExternalPressureCoefficientZones
                     isNewZone = True
                     extPressureZone = New ExternalPressureCoefficientZone(Me)
                 End If
-                ' Cleared before the dimension check. An existing zone whose new
-                ' ZoneDimensions are not Valid therefore survives the purge with the values
-                ' from its previous calculation.
-                extPressureZone.PurgeZone = False
+                ' Cleared only once the dimensions are Valid, so an existing zone whose new
+                ' ZoneDimensions are not Valid is purged, as a new one is dropped.
                 Dim zoneDims As New ZoneDimensions(extPressureZone, breCpControl, frame, buildingDims)
                 If zoneDims.Valid Then
+                    extPressureZone.PurgeZone = False
                     extPressureZone.ZoneIndex = zoneIndex
                     ' ZoneString and ZoneString_Original start equal. Calculate may later
                     ' rewrite ZoneString for display but keeps matching on the original.

@@ -52,4 +52,27 @@ Public Class WindTests
         Assert.Equal(zone.ZoneString, overall.ZoneString)
         Assert.Equal(-zone.ExternalAppliedLoad_Suction - internalFace.InternalAppliedLoad_Pressure, overall.OverallAppliedLoad_Suction, 6)
     End Sub
+    Private Shared Function Face1ZoneStrings(ByVal prj As Project) As String()
+        Dim zones As ExternalPressureCoefficientZones = prj.ExternalPressureCoefficients.RoofExternalPressureCoefficientFrames(0).ExternalPressureCoefficientFaces(Project.Faces.Face1).ExternalPressureCoefficientZones
+        Return zones.Cast(Of ExternalPressureCoefficientZone)().Select(Function(zone) zone.ZoneString).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Recalculated after the building shrinks to 9 m square, face 1 loses the B and F zones that
+    ''' the scaling length now takes the width of, rather than keeping them from the larger building.
+    ''' </summary>
+    <Fact>
+    Public Sub RecalculatingAfterTheBuildingShrinksDropsTheZonesItNoLongerHas()
+        Dim prj As Project = ProjectOnSite(50)
+        prj.DynamicPressures.Calculate()
+        prj.ExternalPressureCoefficients.Calculate()
+        Assert.Equal({"A+ve", "B+ve", "C+ve", "E+ve", "F+ve", "G+ve"}, Face1ZoneStrings(prj))
+        With prj.BuildingDimensions
+            .LengthOfFaces1And3_mm = 9000
+            .LengthOfFaces2And4_mm = 9000
+            .UpdateFrames()
+        End With
+        prj.ExternalPressureCoefficients.Calculate()
+        Assert.Equal({"A+ve", "C+ve", "E+ve", "G+ve"}, Face1ZoneStrings(prj))
+    End Sub
 End Class
