@@ -474,8 +474,9 @@ Public Class DesignSurface
             'dont use to zoom when an object is added to anythere set by scrolling var
             scrollPosition = New Point(m_zoomHistory.ScrollPosition.X, m_zoomHistory.ScrollPosition.Y)
             ' Restores the scroll offset stored with the current history entry. Afterwards
-            ' later paints keep whatever position results.
-            Me.AutoScrollPosition = scrollPosition
+            ' later paints keep whatever position results. The history stores
+            ' AutoScrollPosition as read, negative, and the setter takes the offset positive.
+            Me.AutoScrollPosition = New Point(-scrollPosition.X, -scrollPosition.Y)
             m_useZoomHistory = False
             m_useAutoScroll = True
         Else
@@ -1006,10 +1007,10 @@ Public Class DesignSurface
                 ' DrawGrid scrolls once to the band's corner, in drawing units as the rubber
                 ' band takes them.
                 m_nonAutoScrollPoint = DeZoomRectangle(New Rectangle(selectionRect.X - AutoScrollPosition.X, selectionRect.Y - AutoScrollPosition.Y, 0, 0)).Location
-                ZoomIt(selectionRectangle)
-                ' A rectangle with area triggers a one-shot scroll recomputation in DrawGrid.
-                ' A zero-size one keeps the current scroll.
+                ' A rectangle with area zooms and triggers a one-shot scroll recomputation in
+                ' DrawGrid. A zero-size one keeps the current zoom and scroll.
                 If selectionRectangle.Height > 0 AndAlso selectionRectangle.Width > 0 Then
+                    ZoomIt(selectionRectangle)
                     m_useAutoScroll = False
                 Else
                     m_useAutoScroll = True
@@ -1195,7 +1196,7 @@ Public Class DesignSurface
         If CInt(keyData) = (CInt(Keys.Control) Or CInt(keyData)) Then
             bControlOn = True
         End If
-        MyBase.ProcessCmdKey(msg, keyData)
+        Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 #End Region
 

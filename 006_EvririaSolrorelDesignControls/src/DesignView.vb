@@ -385,7 +385,7 @@
             ' they scroll nearly a screen.
             Case Keys.PageDown
                 If dsu.SelectedObjects.Count <> 0 Then
-                    dsu.MoveObjects(0, -5)
+                    dsu.MoveObjects(0, 5)
                 Else
                     ' Uses this control's client height, which includes the toolbar. With Y
                     ' reading -100 and height 206: 0 - (-100 - 201) = 301, so the view moves down
@@ -395,7 +395,7 @@
                 Return True
             Case Keys.PageUp
                 If dsu.SelectedObjects.Count <> 0 Then
-                    dsu.MoveObjects(0, 5)
+                    dsu.MoveObjects(0, -5)
                 Else
                     dsu.AutoScrollPosition = New Point(0 - dsu.AutoScrollPosition.X, 0 - (dsu.AutoScrollPosition.Y + (Me.ClientRectangle.Height - 5)))
                 End If

@@ -420,6 +420,7 @@ Public Class LineGraphic
     Public Sub New(ByVal startPosition As Point, ByVal endPosition As Point, ByVal lineWidth As Single, ByVal lineColor As Color)
         Me.New(startPosition)
         Me.EndPosition = endPosition
+        Me.DefaultDrawPen = New Pen(lineColor, lineWidth)
     End Sub
 
 #End Region

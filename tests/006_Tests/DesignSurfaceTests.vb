@@ -44,6 +44,10 @@ Public Class DesignSurfaceTests
         Public Sub PressKey(ByVal keyData As Keys)
             OnKeyDown(New KeyEventArgs(keyData))
         End Sub
+
+        Public Function CommandKey(ByVal keyData As Keys) As Boolean
+            Return ProcessCmdKey(New Message(), keyData)
+        End Function
     End Class
 
     ''' <summary>
@@ -59,7 +63,28 @@ Public Class DesignSurfaceTests
         Public Sub ClickButton(ByVal index As Integer)
             GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ToolbarControl, New Object() {New ToolBarButtonClickEventArgs(ToolbarControl.Buttons(index))})
         End Sub
+
+        Public ReadOnly Property Surface As DesignSurface
+            Get
+                Return CType(GetType(DesignView).GetProperty("dsu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Me), DesignSurface)
+            End Get
+        End Property
     End Class
+
+    ''' <summary>
+    ''' A design view 400 by 331 pixels, its tool bar included, showing a page of the given bounds.
+    ''' </summary>
+    Private Shared Function ShownView(ByVal surfaceBounds As Rectangle) As TestView
+        Dim view As New TestView With {.Size = New Size(400, 331)}
+        view.CreateControl()
+        view.SurfaceBounds = surfaceBounds
+        view.SurfaceVisible = True
+        Return view
+    End Function
+
+    Private Shared Sub Paint(ByVal surface As DesignSurface, ByVal g As Graphics)
+        GetType(Control).GetMethod("OnPaint", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(surface, New Object() {New PaintEventArgs(g, surface.ClientRectangle)})
+    End Sub
 
     Private _refuseMoves As Boolean
 
@@ -69,10 +94,7 @@ Public Class DesignSurfaceTests
 
     <Fact>
     Public Sub DrawsAtAZoomAndStepsBackAndForwardThroughTheZoomHistory()
-        Using view As New TestView With {.Size = New Size(400, 331)}
-            view.CreateControl()
-            view.SurfaceBounds = New Rectangle(0, 0, 1000, 800)
-            view.SurfaceVisible = True
+        Using view As TestView = ShownView(New Rectangle(0, 0, 1000, 800))
             view.DrawingObjects.Add(New RectangleGraphic(New Point(100, 100), New Size(200, 100)) With {.DefaultFillBrush = Brushes.Black})
 
             view.Zoom = 0.5F
@@ -99,6 +121,47 @@ Public Class DesignSurfaceTests
             Assert.False(view.ToolbarControl.Buttons(8).Enabled)
             view.ClickButton(9)
             Assert.Equal(fit + 0.001F, view.Zoom)
+
+            ' A step back to a zoom kept while scrolled scrolls back there.
+            view.Zoom = 1
+            Assert.True(view.Key(Keys.PageDown))
+            Dim scrolled As Point = view.Surface.AutoScrollPosition
+            Assert.True(scrolled.Y < 0)
+            Assert.True(view.Key(Keys.Control Or Keys.Oemplus))
+            Assert.True(view.Key(Keys.PageUp))
+            Assert.True(view.Key(Keys.Control Or Keys.OemMinus))
+            view.ClickButton(8)
+            Using image As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(image)
+                Paint(view.Surface, g)
+            End Using
+            Assert.Equal(scrolled, view.Surface.AutoScrollPosition)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ArrowAndPageKeysMoveTheSelectionTheWayTheyPoint()
+        Using view As TestView = ShownView(New Rectangle(0, 0, 400, 300))
+            Dim a As New RectangleGraphic(New Point(100, 100), New Size(20, 20)) With {.AllowMove = True}
+            view.DrawingObjects.Add(a)
+            view.SelectedObject = a
+            Assert.True(view.Key(Keys.Down))
+            Assert.True(view.Key(Keys.PageDown))
+            Assert.Equal(New Point(100, 106), a.Position)
+            Assert.True(view.Key(Keys.PageUp))
+            Assert.Equal(New Point(100, 101), a.Position)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A shortcut of the surface's menu is handled once, and the surface says so.
+    ''' </summary>
+    <Fact>
+    Public Sub AMenuShortcutIsReportedHandled()
+        Using surface As New TestSurface
+            Dim runs As Integer = 0
+            surface.ContextMenu = New ContextMenu({New MenuItem("Zoom all", Sub() runs += 1, Shortcut.CtrlK)})
+            Assert.True(surface.CommandKey(Keys.Control Or Keys.K))
+            Assert.Equal(1, runs)
         End Using
     End Sub
 
@@ -185,17 +248,21 @@ Public Class DesignSurfaceTests
             surface.Zoom = 0.05F
             surface.DrawingObjects.Add(New PurlinPlanGraphic(New Point3DR(1000, 3000, 0), New Point3DR(7000, 3000, 0)) With {.FlangeWidth_mm = 65})
             g.SetClip(surface.ClientRectangle)
-            GetType(Control).GetMethod("OnPaint", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(surface, New Object() {New PaintEventArgs(g, surface.ClientRectangle)})
+            Paint(surface, g)
             Assert.True(Enumerable.Range(148, 5).Any(Function(y) image.GetPixel(200, y).GetBrightness() < 0.5F))
         End Using
     End Sub
 
     ''' <summary>
-    ''' A zoom window zooms to the rectangle dragged and scrolls to it.
+    ''' A zoom window zooms to the rectangle dragged and scrolls to it; a click that drags out no
+    ''' rectangle keeps the zoom.
     ''' </summary>
     <Fact>
     Public Sub ZoomWindowZoomsAndScrollsToTheRectangle()
         Using surface As New TestSurface
+            surface.Mode = DesignSurface.SelectionMode.Zoom
+            surface.Drag(New Point(200, 150), New Point(200, 150))
+            Assert.Equal(1.0F, surface.Zoom)
             surface.Mode = DesignSurface.SelectionMode.Zoom
             surface.Drag(New Point(200, 150), New Point(250, 180), New Point(300, 225))
             Assert.True(surface.Zoom > 3)
@@ -302,4 +369,13 @@ Public Class DesignSurfaceTests
         End Using
     End Sub
 
+
+    <Fact>
+    Public Sub ALineDrawsInTheWidthAndColourItIsMadeWith()
+        Using image As New Bitmap(120, 40), g As Graphics = Graphics.FromImage(image)
+            Dim line As New LineGraphic(New Point(10, 20), New Point(110, 20), 8, Color.Red)
+            line.Draw(g)
+            Assert.Equal(Color.Red.ToArgb(), image.GetPixel(60, 23).ToArgb())
+        End Using
+    End Sub
 End Class
