@@ -278,8 +278,9 @@ Public Module ThemeControlPaint
     End Sub
 
     ''' <summary>
-    ''' Picks a themed arrow state for the Down and Left buttons in the Normal or Pushed state. The
-    ''' classic fallback passes button and state unchanged to ControlPaint.DrawScrollButton.
+    ''' Picks a themed arrow state for each button in the Normal or Pushed state. Any other state,
+    ''' and a failed theme, takes the classic fallback, which passes button and state unchanged to
+    ''' ControlPaint.DrawScrollButton.
     ''' </summary>
     Public Sub DrawScrollButton(ByVal parentControl As Control, ByVal gfx As Graphics, ByVal rect As Rectangle, ByVal button As ScrollButton, ByVal state As ButtonState, ByVal contentRect As Rectangle)
         Dim st As ThemeScrollButton
@@ -301,12 +302,25 @@ Public Module ThemeControlPaint
                 End If
 
             Case ScrollButton.Right
+                If state = ButtonState.Normal Then
+                    st = ThemeScrollButton.ABS_RIGHTNORMAL
+                End If
+                If state = ButtonState.Pushed Then
+                    st = ThemeScrollButton.ABS_RIGHTPRESSED
+                End If
+
             Case ScrollButton.Up
+                If state = ButtonState.Normal Then
+                    st = ThemeScrollButton.ABS_UPNORMAL
+                End If
+                If state = ButtonState.Pushed Then
+                    st = ThemeScrollButton.ABS_UPPRESSED
+                End If
         End Select
 
         Dim result As Boolean
         ' bDrawText is False, so only the arrow background is painted.
-        result = DrawTheme(parentControl, gfx, rect, UXTHEMESCROLLBARCLASS, SBP_ARROWBTN, st, False, "", contentRect)
+        If st <> 0 Then result = DrawTheme(parentControl, gfx, rect, UXTHEMESCROLLBARCLASS, SBP_ARROWBTN, st, False, "", contentRect)
         If result = False Then
             ControlPaint.DrawScrollButton(gfx, rect, button, state)
         End If
