@@ -18,6 +18,7 @@ Public Class BuildingProjectWizardPage3
     ''' <summary>
     ''' Bays of the first frame in prjBD; set in the ShowWindow handler and read by the refresh and
     ''' draw routines, so those must not run before the page has been shown with at least one frame.
+    ''' With no frames it stays Nothing, and Next and OK have nothing to write.
     ''' </summary>
     Private prjBB As BuildingBays
     ''' <summary>
@@ -179,6 +180,7 @@ Public Class BuildingProjectWizardPage3
         Dim MessageCount As Integer = 0
         Dim MessageString As String = ""
         Dim FirstControlWithFocus As Control = Nothing
+        If prjBB Is Nothing Then Return True
 
 
         ' Pushes the typed counts into the model and rebinds the grids before validating, so the
@@ -201,6 +203,12 @@ Public Class BuildingProjectWizardPage3
             FirstControlWithFocus = dgAlong
         End If
 
+        ' The across grid likewise; ValidateDataGrid passes it while it is disabled, for every roof
+        ' but the duopitch gable.
+        If Not ValidateDataGrid(MessageCount, MessageString, dgAcross, "Bay Size (mm)", 1, 1, 10000) And FirstControlWithFocus Is Nothing Then
+            FirstControlWithFocus = dgAcross
+        End If
+
         If MessageCount = 0 Then
             ' The model is updated only when no message was collected; otherwise nothing is
             ' written and the page stays open.
@@ -219,6 +227,7 @@ Public Class BuildingProjectWizardPage3
     ''' after the pressures and coefficients.
     ''' </summary>
     Public Overrides Function OkValidation() As Boolean
+        If prjBB Is Nothing Then Return True
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
 
@@ -372,7 +381,7 @@ Public Class BuildingProjectWizardPage3
 
         prjBD = Project.SharedInstance.BuildingDimensions()
 
-        ' With no frames there are no bays to edit; every input is disabled and prjBB is not set.
+        ' With no frames there are no bays to edit; every input is disabled and prjBB is cleared.
         If prjBD.BuildingDimensionsFrames.Count > 0 Then
             prjBB = prjBD.BuildingDimensionsFrames(0).BuildingBays
             ' Only the duopitch gable roof has bays across the building; for other roofs the
@@ -398,6 +407,7 @@ Public Class BuildingProjectWizardPage3
             dgAlong.Enabled = True
             DrawBays()
         Else
+            prjBB = Nothing
             txtBaysAlong.Enabled = False
             dgAlong.Enabled = False
             txtBaysAcross.Enabled = False

@@ -39,6 +39,11 @@ Public Class PageTests
         Assert.Equal(DialogResult.Cancel, cancel)
         Assert.Equal(0.5, _project.GeneralLoads.UnfactoredDeadLoad_kNm2)
         Assert.True(_project.IsDesignDirty)
+
+        ' A project with no frames yet has no bays to edit, and OK closes its bay page.
+        Dim baysPage As New BuildingProjectWizardPage3()
+        Assert.Equal(DialogResult.OK, Drive(Function() New PageContainer().ShowDialog(_explorer, baysPage),
+            Sub() Click(baysPage.ParentForm, "btnOK")))
     End Sub
 
     ''' <summary>

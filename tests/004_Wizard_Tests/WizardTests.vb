@@ -84,7 +84,7 @@ Public Class WizardTests
     Public Sub BackKeepsTheEntriesAndAnInvalidEntryKeepsThePage()
         If Not Started() Then Return
         Dim shownAfterBack As Double
-        Dim stillOnPage2 As Boolean
+        Dim stillOnPage2, stillOnPage3 As Boolean
         Dim result As DialogResult = Drive(Function() _wizard.ShowDialog(_explorer, _pages),
             AddressOf NextPage,
             Sub()
@@ -100,13 +100,30 @@ Public Class WizardTests
             End Sub,
             Sub()
                 stillOnPage2 = _page2.Visible AndAlso _page2.PageParent IsNot Nothing
+                Type(_page2, "txtApexHeight", "8000")
+                NextPage()
+            End Sub,
+            Sub()
+                Type(_pages(2), "txtBaysAlong", "5")
+                Type(_pages(2), "txtBaysAcross", "2")
+                NextPage()
+            End Sub,
+            Sub() Click(_wizard, "btnBack"),
+            Sub()
+                ' An across bay of no size is as invalid as an along one.
+                Project.SharedInstance.BuildingDimensions.BuildingDimensionsFrames(0).BuildingBays.AcrossTheBuildingBays(0).BaySize_mm = 0
+                NextPage()
+            End Sub,
+            Sub()
+                stillOnPage3 = _pages(2).Visible AndAlso _pages(2).PageParent IsNot Nothing
                 Click(_wizard, "btnCancel")
             End Sub)
 
         Assert.Equal(DialogResult.Cancel, result)
         Assert.Equal(12.0, shownAfterBack)
-        Assert.Equal(1, MessageBoxes)
+        Assert.Equal(2, MessageBoxes)
         Assert.True(stillOnPage2)
+        Assert.True(stillOnPage3)
         Assert.Equal(8000.0F, Project.SharedInstance.BuildingDimensions.ApexHeight_mm)
         ' The wizard gives its pages back when it closes.
         Assert.Null(_page2.PageParent)
