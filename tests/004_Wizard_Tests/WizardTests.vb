@@ -30,6 +30,15 @@ Public Class WizardTests
         Click(_wizard, "btnNext")
     End Sub
 
+    ''' <summary>
+    ''' Five bays along and two across on the bay page, then Next.
+    ''' </summary>
+    Private Sub EnterBays()
+        Type(_pages(2), "txtBaysAlong", "5")
+        Type(_pages(2), "txtBaysAcross", "2")
+        NextPage()
+    End Sub
+
     <Fact>
     Public Sub NextThroughTheNinePagesWritesEachPageIntoTheProject()
         If Not Started() Then Return
@@ -44,11 +53,7 @@ Public Class WizardTests
                 EnterDuoBuilding(_page2)
                 NextPage()
             End Sub,
-            Sub()
-                Type(_pages(2), "txtBaysAlong", "5")
-                Type(_pages(2), "txtBaysAcross", "2")
-                NextPage()
-            End Sub,
+            AddressOf EnterBays,
             Sub()
                 Type(_pages(3), "txtDeadLoad", "0.25")
                 NextPage()
@@ -103,11 +108,7 @@ Public Class WizardTests
                 Type(_page2, "txtApexHeight", "8000")
                 NextPage()
             End Sub,
-            Sub()
-                Type(_pages(2), "txtBaysAlong", "5")
-                Type(_pages(2), "txtBaysAcross", "2")
-                NextPage()
-            End Sub,
+            AddressOf EnterBays,
             Sub() Click(_wizard, "btnBack"),
             Sub()
                 ' An across bay of no size is as invalid as an along one.
